@@ -1,0 +1,30 @@
+#!/usr/bin/env bash
+# Build-and-test command: installs what a fresh Debian machine lacks, builds Enterprise.sln,
+# and runs every test assembly under Mono inside Xvfb. Fails on any build or test failure.
+set -euo pipefail
+cd "$(dirname "$0")/.."
+ROOT=$PWD
+
+need=()
+for p in mono-complete xvfb xauth gss-ntlmssp; do dpkg -s "$p" >/dev/null 2>&1 || need+=("$p"); done
+if [ ${#need[@]} -gt 0 ]; then
+  apt-get update -qq
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null
+fi
+
+export MONO_IOMAP=all
+dotnet build Enterprise.sln -c Debug -nologo -v q -clp:NoSummary
+
+NUGET_PACKAGES=${NUGET_PACKAGES:-$HOME/.nuget/packages}
+RUNNER=$NUGET_PACKAGES/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe
+mkdir -p TestResults
+passed=0; failed=0; status=0
+for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
+  name=$(basename "$dll" .dll)
+  xvfb-run -a mono "$RUNNER" "$dll" -noshadow -xml "TestResults/$name.xml" || status=1
+  p=$(grep -o 'passed="[0-9]*"' "TestResults/$name.xml" | head -1 | tr -dc 0-9)
+  f=$(grep -o 'failed="[0-9]*"' "TestResults/$name.xml" | head -1 | tr -dc 0-9)
+  passed=$((passed + ${p:-0})); failed=$((failed + ${f:-0}))
+done
+echo "tests: $passed passed, $failed failed"
+exit $status
