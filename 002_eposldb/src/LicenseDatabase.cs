@@ -141,7 +141,7 @@ namespace eposldb
                 {
                 var ctx = new eposlEntities(ConnectionString);
                 Message = "OK";
-                return ctx.ESCMessages.ToList();
+                return ctx.ESCMessages.Where(message => message.SN == SN).ToList();
                 }
             catch
                 {

@@ -180,7 +180,7 @@ namespace Utilities
                 // Create tables.
                 //
                 SR = new StreamReader(Application.StartupPath + "\\create_fenvotial_tables.sql");
-                Database.ExecuteSQL(SR.ReadToEnd(), ServerName, "esc_v20");
+                Database.ExecuteSQL(SR.ReadToEnd(), ServerName, "fenvotial");
                 SR.Close();
                 return true;
 
