@@ -13,7 +13,14 @@ if [ ${#need[@]} -gt 0 ]; then
 fi
 
 export MONO_IOMAP=all
+# Windows sign-in for SqlClient (GSSAPI through gss-ntlmssp) and the Windows "Administrators" group.
+export NTLM_USER_FILE=$ROOT/stubs/ntlm_users
+getent group Administrators >/dev/null || groupadd Administrators
+id -nG | grep -qw Administrators || usermod -aG Administrators "$(id -un)"
 dotnet build Enterprise.sln -c Debug -nologo -v q -clp:NoSummary
+# The SQL Server stand-in, on a fresh data folder.
+rm -rf "$ROOT/.data/test"
+bash stubs/SqlServer/start.sh "$ROOT/.data/test"
 
 NUGET_PACKAGES=${NUGET_PACKAGES:-$HOME/.nuget/packages}
 RUNNER=$NUGET_PACKAGES/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe
@@ -21,7 +28,9 @@ mkdir -p TestResults
 passed=0; failed=0; status=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   name=$(basename "$dll" .dll)
-  xvfb-run -a mono "$RUNNER" "$dll" -noshadow -xml "TestResults/$name.xml" || status=1
+  # The runner sits beside the tests, so Application.StartupPath is the folder of the shipped scripts.
+  cp "$(dirname "$RUNNER")"/* "$(dirname "$dll")/"
+  xvfb-run -a mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -xml "TestResults/$name.xml" || status=1
   p=$(grep -o 'passed="[0-9]*"' "TestResults/$name.xml" | head -1 | tr -dc 0-9)
   f=$(grep -o 'failed="[0-9]*"' "TestResults/$name.xml" | head -1 | tr -dc 0-9)
   passed=$((passed + ${p:-0})); failed=$((failed + ${f:-0}))

@@ -1,0 +1,2 @@
+-- Licence database. Runs on master, in the server's default data folder.
+CREATE DATABASE [FenvotiaL];
