@@ -25,6 +25,16 @@ sealed partial class Session
         return rows.Count;
     }
 
+    /// <summary>The declared type with its size (the reader's type name drops the size).</summary>
+    string DeclaredType(string catalog, string table, string column)
+    {
+        if (string.IsNullOrEmpty(table)) return null;
+        using var c = conn.CreateCommand();
+        c.CommandText = "SELECT type FROM pragma_table_info(@t, @s) WHERE name = @c COLLATE NOCASE";
+        c.Parameters.AddWithValue("@t", table); c.Parameters.AddWithValue("@s", string.IsNullOrEmpty(catalog) ? "main" : catalog); c.Parameters.AddWithValue("@c", column);
+        return c.ExecuteScalar() as string;
+    }
+
     (List<Col>, List<object[]>) Read(SqliteDataReader r, List<Tok> toks)
     {
         int n = r.FieldCount;
@@ -38,7 +48,8 @@ sealed partial class Session
             var bc = row?["BaseColumnName"] as string;
             if (!string.IsNullOrEmpty(bc))
             {
-                c.Type = SqlT.FromDecl(row["DataTypeName"] as string);
+                c.Type = SqlT.FromDecl(DeclaredType(row["BaseCatalogName"] as string, row["BaseTableName"] as string, bc) ?? row["DataTypeName"] as string);
+                c.NotNull = row["AllowDBNull"] is false;
                 c.BaseColumn = bc; c.BaseTable = row["BaseTableName"] as string;
                 c.Key = row["IsKey"] is true; c.Identity = row["IsAutoIncrement"] is true; c.Updatable = !c.Identity;
             }
@@ -52,6 +63,7 @@ sealed partial class Session
             var c = cols[i];
             var hint = hints != null && i < hints.Count ? hints[i] : null;
             if (c.Type == null) c.Type = Infer(hint, rows, i);
+            if (c.NotNull && rows.Any(x => x[i] is null or DBNull)) c.NotNull = false;
             if (c.Type.K == K.Str && !c.Type.Max && rows.Any(x => x[i] is string s && s.Length > 4000)) c.Type = SqlT.NVarMax;
             if (c.Type.K == K.Dec)
             {

@@ -85,9 +85,10 @@ sealed class TdsOut
         foreach (var c in cols)
         {
             I32(0);
-            int flags = 0x01 | (c.Updatable ? 0x08 : 0) | (c.Identity ? 0x10 : 0);
+            int flags = (c.NotNull ? 0 : 0x01) | (c.Updatable ? 0x08 : 0) | (c.Identity ? 0x10 : 0);
             U16(flags);
             var t = c.Type;
+            if (c.NotNull && Fixed(t) != 0) { B(Fixed(t)); BVar(c.Name); continue; }
             switch (t.K)
             {
                 case K.Int: B(0x26); B((byte)t.Size); break;
@@ -107,8 +108,18 @@ sealed class TdsOut
     public void Row(IList<Col> cols, object[] vals)
     {
         B(0xD1);
-        for (int i = 0; i < cols.Count; i++) Value(cols[i].Type, vals[i]);
+        for (int i = 0; i < cols.Count; i++) { noLen = cols[i].NotNull && Fixed(cols[i].Type) != 0; Value(cols[i].Type, vals[i]); noLen = false; }
     }
+
+    /// <summary>The fixed-length type SQL Server sends for a NOT NULL column of this type (0 where it has none).</summary>
+    static byte Fixed(SqlT t) => t.K switch
+    {
+        K.Int => t.Size switch { 1 => 0x30, 2 => 0x34, 4 => 0x38, _ => 0x7F },
+        K.Bit => 0x32, K.Money => 0x3C, K.DateTime => 0x3D, K.Float => t.Size == 4 ? (byte)0x3B : (byte)0x3E,
+        _ => 0
+    };
+    bool noLen;
+    void Len(int n) { if (!noLen) B((byte)n); }
 
     void Plp(byte[] data)
     {
@@ -123,14 +134,15 @@ sealed class TdsOut
             try { v = Conv.To(t, v); } catch { v = null; }
         }
         bool nul = v == null || v is DBNull;
+        if (nul && noLen) { Bytes(new byte[t.K == K.Bit ? 1 : t.K is K.Money or K.DateTime ? 8 : t.Size]); return; }
         switch (t.K)
         {
             case K.Int:
                 if (nul) { B(0); break; }
-                long l = (long)v; B((byte)t.Size);
+                long l = (long)v; Len(t.Size);
                 if (t.Size == 1) B((byte)l); else if (t.Size == 2) U16((int)l); else if (t.Size == 4) I32((int)l); else I64(l);
                 break;
-            case K.Bit: if (nul) B(0); else { B(1); B((bool)v ? (byte)1 : (byte)0); } break;
+            case K.Bit: if (nul) B(0); else { Len(1); B((bool)v ? (byte)1 : (byte)0); } break;
             case K.Dec:
                 if (nul) { B(0); break; }
                 {
@@ -142,11 +154,11 @@ sealed class TdsOut
                 break;
             case K.Money:
                 if (nul) { B(0); break; }
-                { long m = (long)Math.Round((decimal)v * 10000m, MidpointRounding.AwayFromZero); B(8); I32((int)(m >> 32)); I32((int)m); }
+                { long m = (long)Math.Round((decimal)v * 10000m, MidpointRounding.AwayFromZero); Len(8); I32((int)(m >> 32)); I32((int)m); }
                 break;
             case K.Float:
                 if (nul) { B(0); break; }
-                if (t.Size == 4) { B(4); Bytes(BitConverter.GetBytes((float)(double)v)); } else { B(8); Bytes(BitConverter.GetBytes((double)v)); }
+                if (t.Size == 4) { Len(4); Bytes(BitConverter.GetBytes((float)(double)v)); } else { Len(8); Bytes(BitConverter.GetBytes((double)v)); }
                 break;
             case K.DateTime:
                 if (nul) { B(0); break; }
@@ -155,7 +167,7 @@ sealed class TdsOut
                     int days = (int)(dt.Date - baseD).TotalDays;
                     long ticks = (long)Math.Round((dt - dt.Date).Ticks / 10000.0 * 0.3);
                     if (ticks >= 25920000) { ticks = 0; days++; }
-                    B(8); I32(days); I32((int)ticks);
+                    Len(8); I32(days); I32((int)ticks);
                 }
                 break;
             case K.Guid: if (nul) B(0); else { B(16); Bytes(((Guid)v).ToByteArray()); } break;
@@ -244,7 +256,7 @@ sealed class SqlT
 /// <summary>A result column.</summary>
 sealed class Col
 {
-    public string Name; public SqlT Type; public bool Key, Hidden, Identity, Updatable; public int TableNum; public string BaseColumn, BaseTable;
+    public string Name; public SqlT Type; public bool Key, Hidden, Identity, Updatable, NotNull; public int TableNum; public string BaseColumn, BaseTable;
 }
 
 /// <summary>Converting stored SQLite values to CLR values of a SQL Server type.</summary>
