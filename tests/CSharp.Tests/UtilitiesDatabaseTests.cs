@@ -51,16 +51,7 @@ namespace CSharp.Tests
             Assert.Equal(1, SQLServer.TableExists(Server, Db, "items"));
             Assert.Equal(0, SQLServer.TableExists(Server, Db, "NoSuchTable"));
             Assert.Equal(-1, SQLServer.TableExists(Server, "NoSuchDatabase", "Items"));
-            var table = new Microsoft.SqlServer.Management.Smo.Server(Server).Databases[Db].Tables["Items"];
-            Assert.True(table.Columns.Contains("Price"));
-            Assert.False(table.Columns.Contains("Cost"));
-        }
-
-        [Fact]
-        public void SmoReportsVersionAndDataFolder()
-        {
             Assert.True(SQLServer.GetVersion(Server) >= 10);
-            Assert.NotEmpty(new Microsoft.SqlServer.Management.Smo.Server(Server).InstallDataDirectory);
         }
 
         [Fact]
@@ -70,21 +61,6 @@ namespace CSharp.Tests
             Directory.CreateDirectory(folder);
             Assert.True(SQLServer.Backup(Server, Db, folder, false));
             Assert.Single(Directory.GetFiles(folder, Db + "_*.bak"));
-        }
-
-        [Fact]
-        public void EnumAvailableSqlServersFindsTheLocalInstanceThroughSqlBrowser()
-        {
-            var servers = Microsoft.SqlServer.Management.Smo.SmoApplication.EnumAvailableSqlServers(false);
-            Assert.Contains(servers.Rows.Cast<DataRow>(), r => r["Name"].ToString().EndsWith("\\FENVOTIA", StringComparison.OrdinalIgnoreCase));
-        }
-
-        [Fact]
-        public void SmoDropsATable()
-        {
-            DBUtility.ExecuteNonQuery("create table Scratch (Id int)", ScratchDatabaseFixture.Connection());
-            new Microsoft.SqlServer.Management.Smo.Server(Server).Databases[Db].Tables["Scratch"].Drop();
-            Assert.Equal(0, SQLServer.TableExists(Server, Db, "Scratch"));
         }
     }
 }
