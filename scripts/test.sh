@@ -19,8 +19,10 @@ getent group Administrators >/dev/null || groupadd Administrators
 id -nG | grep -qw Administrators || usermod -aG Administrators "$(id -un)"
 dotnet build Enterprise.sln -c Debug -nologo -v q -clp:NoSummary
 # The SQL Server stand-in, on a fresh data folder.
+pkill -f "SqlServer.dll $ROOT/.data/test" 2>/dev/null && sleep 1 || true
 rm -rf "$ROOT/.data/test"
 bash stubs/SqlServer/start.sh "$ROOT/.data/test"
+trap 'pkill -f "SqlServer.dll $ROOT/.data/test" || true' EXIT
 
 NUGET_PACKAGES=${NUGET_PACKAGES:-$HOME/.nuget/packages}
 RUNNER=$NUGET_PACKAGES/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe
