@@ -169,8 +169,13 @@ Public Class DSIPDCXWrapper
         Catch ex As Exception
             Response = New PDCXResponse With {.CmdStatus = "Error", .HasError = True, .TextResponse = ex.Message}
         End Try
+        ' A log that cannot be written leaves the transaction's result as it is.
         If Logging AndAlso Not String.IsNullOrEmpty(LogFile) Then
-            File.AppendAllText(LogFile, Now.ToString("yyyy-MM-dd HH:mm:ss") & vbCrLf & Command & vbCrLf & If(Reply, Response.TextResponse) & vbCrLf)
+            Try
+                File.AppendAllText(LogFile, Now.ToString("yyyy-MM-dd HH:mm:ss") & vbCrLf & Command & vbCrLf & If(Reply, Response.TextResponse) & vbCrLf)
+            Catch ex As IOException
+            Catch ex As UnauthorizedAccessException
+            End Try
         End If
         Return Response
     End Function
