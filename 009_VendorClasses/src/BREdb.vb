@@ -12,9 +12,9 @@ Public Class BREdb
 
     Private FilePath As String
     Private DownloadedPath As String
-    Private DatFile As String = "ftp://ftp.pricebook.example/BRE/BRE.dat"
-    Private DBFile As String = "ftp://ftp.pricebook.example/BRE/BRE.txt"
-    Private SchemaFile As String = "ftp://ftp.pricebook.example/BRE/Schema.ini"
+    Private DatFile As String = My.Settings.BREDatFile
+    Private DBFile As String = My.Settings.BREDBFile
+    Private SchemaFile As String = My.Settings.BRESchemaFile
     Private ConnBRE As SqlConnection
     Private ConnMaster As SqlConnection
     Public dsText As DataSet
@@ -267,7 +267,7 @@ Public Class BREdb
             SQL = String.Empty
             For Each s As String In My.Settings.CatPercents
                 Dim entry() As String = s.Split(vbTab)
-                If CBool(entry(3)) Then
+                If entry.Length < 4 OrElse CBool(entry(3)) Then
                     'this category should be updated
                     If SQL = String.Empty Then
                         SQL += " And Items.category_abbr in ('" & entry(0).Replace("'", "''") & "'"

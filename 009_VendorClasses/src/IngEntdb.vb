@@ -389,7 +389,7 @@ Public Class IngEntdb
     End Function
 
     Public Function GetItemCategories() As DataSet
-        Return DBUtility.GetDataset("Select Distinct Music_Cat_3 from Products", "Category", Conn)
+        Return DBUtility.GetDataset("Select Distinct Category from Products", "Category", Conn)
     End Function
 
 End Class

@@ -10,7 +10,7 @@ Public Class STLdb
     Private FilePath As String           'Root download file path
     Private DownloadedPath As String     'Location of files which are downloaded
     Private ConvertedPath As String      'Location of files which are converted to csva
-    Private STLServerFile As String = "http://www.stl-distribution.com/downloads/active-large.csv"    'The file which will updated downloaded
+    Private STLServerFile As String = My.Settings.STLServerFile    'The file which will updated downloaded
     Public dsText As DataSet        'Current file converted to a dataset
 
     Private myLicense As eposl.License 'license object to validate drive loads
@@ -77,7 +77,7 @@ Public Class STLdb
                 Dim CRSTLTBLSQL As String
                 Dim CRSTLTBLSR As IO.StreamReader = New IO.StreamReader(AppPath & "\createSTLTables.sql")
                 CRSTLTBLSQL = CRSTLTBLSR.ReadToEnd()
-                DBClasses.DBUtility.ExecuteNonQuery(CRSTLTBLSQL, GConn)
+                DBClasses.DBUtility.ExecuteNonQuery(CRSTLTBLSQL, Conn)
             End If
 
         Catch ex As Exception
@@ -101,22 +101,22 @@ Public Class STLdb
         For Each dr As DataRow In dsText.Tables(0).Rows
             Dim drNew As DataRow = dc.Table.NewRow
             If IsDBNull(dr.Item("ISBN/UPC")) Then
-                drNew.Item("ISBN/UPC") = "''"
+                drNew.Item("ISBN/UPC") = ""
             Else
                 drNew.Item("ISBN/UPC") = dr.Item("ISBN/UPC")
             End If
             If IsDBNull(dr.Item("TITLE")) Then
-                drNew.Item("TITLE") = "''"
+                drNew.Item("TITLE") = ""
             Else
                 drNew.Item("TITLE") = dr.Item("TITLE").ToString
             End If
             If IsDBNull(dr.Item("Author")) Then
-                drNew.Item("Author") = "''"
+                drNew.Item("Author") = ""
             Else
                 drNew.Item("Author") = dr.Item("author").ToString
             End If
             If IsDBNull(dr.Item("Category")) Then
-                drNew.Item("Category") = "'ZZ'"
+                drNew.Item("Category") = "ZZ"
             Else
                 drNew.Item("Category") = dr.Item("Category")
             End If

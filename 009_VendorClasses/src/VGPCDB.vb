@@ -7,9 +7,9 @@ Public Class VGPCdb
     Private DownloadedPath As String
     Private ConnVGPC As SqlClient.SqlConnection
     Private ConnMaster As SqlClient.SqlConnection
-    Private DatFile As String = "ftp://ftp.pricefeed.example/VGPC/VGPC.dat"
-    Private DBFile As String = "ftp://ftp.pricefeed.example/VGPC/VGPCNew.txt"
-    Private SchemaFile As String = "ftp://ftp.pricefeed.example/VGPC/Schema.ini"
+    Private DatFile As String = My.Settings.VGPCDatFile
+    Private DBFile As String = My.Settings.VGPCDBFile
+    Private SchemaFile As String = My.Settings.VGPCSchemaFile
     Public dsText As DataSet
     Private myLicense As eposl.License
     Private ServerName As String
@@ -121,7 +121,7 @@ Public Class VGPCdb
         Dim ConnectionString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + DownloadedPath + ";Extended Properties='text;FMT=TabDelimited;HDR=NO'"
         Dim SQL As String = "SELECT * FROM VGPCNew.txt"
         Try
-            dsText = DBClasses.DBUtility.GetDataset(SQL, "Itemsnew", ConnectionString, DBClasses.ConnectionTypes.ODBC)
+            dsText = DBClasses.DBUtility.GetDataset(SQL, "Itemsnew", ConnectionString, DBClasses.ConnectionTypes.OleDb)
         Catch
             Return False
         End Try
