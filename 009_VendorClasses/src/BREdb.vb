@@ -80,7 +80,7 @@ Public Class BREdb
 
         Try
             My.Computer.Network.DownloadFile(DatFile, DownloadedPath & "\BRE.dat", myLicense.FTPUserName, myLicense.FTPPassword, False, 10000, True)
-            My.Computer.Network.DownloadFile(DBFile, DownloadedPath & "\BREENC.txt", myLicense.FTPUserName, myLicense.FTPPassword, True, 10000, True)
+            My.Computer.Network.DownloadFile(DBFile, DownloadedPath & "\BREENC.txt", myLicense.FTPUserName, myLicense.FTPPassword, ShowUI, 10000, True)
             Dim SR As New StreamReader(DownloadedPath & "\BREENC.txt")
             Dim SW As New StreamWriter(DownloadedPath & "\BRE.txt", False)
             SW.Write(AESDecrypt(SR.ReadToEnd))

@@ -71,7 +71,7 @@ Public Class VGPCdb
             ' Arguments are user, password, showUI (only for the large text file), a 10000 ms
             ' timeout and overwrite. A failure part way leaves the earlier files already replaced.
             My.Computer.Network.DownloadFile(DatFile, DownloadedPath + "\VGPC.dat", myLicense.FTPUserName, myLicense.FTPPassword, False, 10000, True)
-            My.Computer.Network.DownloadFile(DBFile, DownloadedPath + "\VGPCNew.txt", myLicense.FTPUserName, myLicense.FTPPassword, True, 10000, True)
+            My.Computer.Network.DownloadFile(DBFile, DownloadedPath + "\VGPCNew.txt", myLicense.FTPUserName, myLicense.FTPPassword, ShowUI, 10000, True)
             My.Computer.Network.DownloadFile(SchemaFile, DownloadedPath + "\Schema.ini", myLicense.FTPUserName, myLicense.FTPPassword, False, 10000, True)
         Catch ex As Exception
             My.Application.Log.WriteException(ex, TraceEventType.Error, ex.TargetSite.Module.Name + ", " + ex.TargetSite.Name + ", " + ex.StackTrace.ToString)

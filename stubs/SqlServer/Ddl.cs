@@ -39,8 +39,27 @@ sealed partial class Session
             DoneCount(0, 0, false); return;
         }
         if (what == "VIEW") { Query(t); return; }
+        if (what == "FUNCTION" && t.FindIndex(k => k.Is("RETURN")) is var ret and > 0)
+        {
+            // scalar functions whose body is one RETURN expression: kept in __udf, expanded where called
+            int lp = t.FindIndex(i, k => k.K == T.LP), end = t.FindLastIndex(k => k.Is("END"));
+            var ps = t.GetRange(lp, Rewriter.Close(t, lp) - lp).Where(k => k.K == T.Var).Select(k => k.S);
+            Exec("CREATE TABLE IF NOT EXISTS __udf (name TEXT PRIMARY KEY COLLATE NOCASE, params TEXT, body TEXT)");
+            Exec("INSERT OR REPLACE INTO __udf VALUES (@n, @p, @b)", ("@n", t[lp - 1].S), ("@p", string.Join(",", ps)), ("@b", Rewriter.Render(t.GetRange(ret + 1, (end > ret ? end : t.Count) - ret - 1))));
+            DoneCount(0, 0, false); return;
+        }
         // procedures, functions, triggers, logins, users, schemas: accepted, not kept
         DoneCount(0, 0, false);
+    }
+
+    /// <summary>The parameters and RETURN expression of a scalar function kept in the database, or null.</summary>
+    public (List<string>, List<Tok>)? Udf(string db, string name)
+    {
+        string schema = db == null || IsCurrent(db) ? "main" : Server.Canonical(db) == null ? null : Attach(db);
+        if (schema == null || Scalar($"SELECT count(*) FROM {Q(schema)}.sqlite_master WHERE name = '__udf'") is not long n || n == 0) return null;
+        using var c = conn.CreateCommand(); c.CommandText = $"SELECT params, body FROM {Q(schema)}.__udf WHERE name = @n"; c.Parameters.AddWithValue("@n", name);
+        using var r = c.ExecuteReader();
+        return r.Read() ? (r.GetString(0).Split(',', StringSplitOptions.RemoveEmptyEntries).ToList(), Lexer.Lex(r.GetString(1))) : null;
     }
 
     void CreateTable(List<Tok> t, int at)

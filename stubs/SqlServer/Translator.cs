@@ -137,6 +137,7 @@ static class Parser
             { i += 2; int d = 1; while (i < t.Count && d > 0) { if (t[i].Is("BEGIN")) d++; if (t[i].Is("END")) d--; i++; } if (i < t.Count && t[i].Is("CATCH")) i++; }
             return b;
         }
+        if (t[i].Is("CREATE") && i + 1 < t.Count && t[i + 1].Is("FUNCTION")) { var f = t.GetRange(i, t.Count - i); i = t.Count; return new Stmt { Toks = f }; }
         var toks = new List<Tok> { t[i++] }; string first = toks[0].U;
         int depth = 0, cases = 0; bool sawSet = false, sawBody = false;
         for (; i < t.Count; i++)
@@ -197,6 +198,7 @@ sealed class Rewriter
         t = Top(t);
         t = Misc(t);
         t = Concat(t);
+        t = Divide(t);
         return Render(t);
     }
 
@@ -240,6 +242,17 @@ sealed class Rewriter
             else if (parts.Count == 2 && (low[0] == "sys" || low[0] == "information_schema")) obj = low[0] + "." + parts[1];
             else { for (int p = 0; p < parts.Count; p++) { if (p > 0) r.Add(new Tok(T.Dot, ".")); r.Add(Part(parts[p])); } continue; }
             bool isFunc = j < t.Count && t[j].K == T.LP;
+            if (isFunc && ses.Udf(db, obj) is var (ps, body))
+            {
+                // a scalar function: its RETURN expression with the arguments in place of the parameters
+                int close = Close(t, j); var args = Args(t, j, close); var x = new List<Tok> { new(T.LP, "(") };
+                foreach (var k in body)
+                {
+                    int a = k.K == T.Var ? ps.FindIndex(p => p.Equals(k.S, StringComparison.OrdinalIgnoreCase)) : -1;
+                    if (a < 0 || a >= args.Count) x.Add(k); else { x.Add(new Tok(T.LP, "(")); x.AddRange(args[a]); x.Add(new Tok(T.RP, ")")); }
+                }
+                x.Add(new Tok(T.RP, ")")); r.AddRange(Names(x)); i = close; continue;
+            }
             if (obj.StartsWith("sys.") || obj.StartsWith("information_schema."))
             { r.AddRange(ses.SysView(obj, db)); continue; }
             if (db != null && !isFunc && !ses.IsCurrent(db)) { r.Add(new Tok(T.Name, ses.Attach(db))); r.Add(new Tok(T.Dot, ".")); }
@@ -394,6 +407,14 @@ sealed class Rewriter
             if (t[i].K != T.Op || t[i].S != "+") continue;
             if (IsStrLeft(t, i - 1) || IsStrRight(t, i + 1)) t[i] = new Tok(T.Op, "||");
         }
+        return t;
+    }
+    /// <summary>A money/decimal/float column divided keeps its fraction (SQLite would divide the whole numbers it stores as integers).</summary>
+    List<Tok> Divide(List<Tok> t)
+    {
+        for (int i = 1; i < t.Count; i++)
+            if (t[i].K == T.Op && t[i].S == "/" && t[i - 1].IsName && ses.ColumnType(t[i - 1].S)?.K is K.Dec or K.Money or K.Float)
+            { t.InsertRange(i, new[] { new Tok(T.Op, "*"), new Tok(T.Num, "1.0") }); i += 2; }
         return t;
     }
     bool IsStrLeft(List<Tok> t, int j)
