@@ -11,6 +11,8 @@ Imports Xunit
 ''' </summary>
 <Collection("VendorFeeds")>
 Public Class VendorClassesTests
+    Implements IDisposable
+
     Private Const Server As String = VendorFeedsFixture.Server
     Private ReadOnly Fixture As VendorFeedsFixture
     Private ReadOnly AppPath As String = AppContext.BaseDirectory
@@ -208,6 +210,10 @@ Public Class VendorClassesTests
     End Sub
 
     ' ---------------- helpers ----------------
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Folder, True)
+    End Sub
 
     ' A feed file dropped into the loader's Downloaded folder as jbddata.txt or jbddata0.txt.
     Private Sub Feed(Vendor As String, Name As String)

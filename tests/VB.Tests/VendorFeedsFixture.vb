@@ -18,6 +18,7 @@ Public Class VendorFeedsFixture
     Public Const Server As String = "localhost"
     Public ReadOnly License As eposl.License
     Private ReadOnly Hosts As New List(Of Process)
+    Private ReadOnly Root As String = NewFolder()
 
     Public Sub New()
         Assert.True(Utilities.SQLServer.CheckDB(Server))
@@ -33,7 +34,6 @@ Public Class VendorFeedsFixture
 
         ' The feed files as the vendors publish them: BRE's price book encrypted, the rest plain.
         Dim Feeds As String = Path.Combine(AppContext.BaseDirectory, "Feeds")
-        Dim Root As String = NewFolder()
         For Each Feed As String In {"BRE", "VGPC", "STL"}
             Directory.CreateDirectory(Path.Combine(Root, Feed))
             For Each FeedFile As String In Directory.GetFiles(Path.Combine(Feeds, Feed))
@@ -105,6 +105,7 @@ Public Class VendorFeedsFixture
             If Not Host.HasExited Then Host.Kill()
             Host.WaitForExit()
         Next
+        Directory.Delete(Root, True)
     End Sub
 End Class
 
