@@ -75,11 +75,15 @@ Public Class VendorClassesTests
     <Fact>
     Public Sub FeedsAreRefusedWithoutTheLicensedFTPCredentials()
         Dim Other As New eposl.License("VC9", "Enterprise", Date.Today.AddYears(1), Fixture.License.FTPUserName, "wrong")
+        Dim VGPC As New VGPCdb(Folder, AppPath, Server, Other, False)
         Using Boxes As New MessageBoxes
             Assert.Equal(-1, New BREdb(Folder, AppPath, Server, Other).CheckForUpdate())
-            Assert.False(New VGPCdb(Folder, AppPath, Server, Other, False).DownloadFile(False))
+            Assert.False(VGPC.DownloadFile(False))
             Assert.NotEmpty(Boxes.Shown)
         End Using
+        ' The screens clean up after a failed download.
+        VGPC.Cleanup()
+        Assert.False(Directory.Exists(Path.Combine(Folder, "Downloaded")))
     End Sub
 
     <Fact>
@@ -181,11 +185,14 @@ Public Class VendorClassesTests
         Using New MessageBoxes
             Feed("AEC", "jbddata0.txt")
             Assert.True(Superfile.ConvertFile(1))
+            Feed("AEC", "jbddata.txt")
+            Assert.True(Superfile.UpdateFile())
         End Using
+        Assert.Equal(3, Superfile.NumItems())
         Assert.Equal("Second Album", Value("Superfile", "select Item_Title from Items where UPC_Number = '0746460000241'"))
-        Assert.Equal(21.99D, CDec(Value("Superfile", "select Suggested_Retail_Price from Items where UPC_Number = '0746460000241'")))
+        Assert.Equal(23.99D, CDec(Value("Superfile", "select Suggested_Retail_Price from Items where UPC_Number = '0746460000241'")))
         Assert.Equal(1, Superfile.UpdateStoreDB(True))
-        Assert.Equal(21.99D, CDec(Item("0746460000241", "Price")))
+        Assert.Equal(23.99D, CDec(Item("0746460000241", "Price")))
     End Sub
 
     <Fact>
