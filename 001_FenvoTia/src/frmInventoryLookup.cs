@@ -765,7 +765,7 @@ namespace FenvoTia
                         Clients.Credentials credentials = new Clients.Credentials(myMenuManager.StationSettings.EnterpriseUsername
                             , myMenuManager.StationSettings.EnterprisePassword, myMenuManager.StationSettings.CertificateLocation
                             , myMenuManager.StationSettings.EnterprisePassword);
-                        Clients.CorpCClient eClient = new Clients.CorpCClient(myMenuManager.StationSettings.CorpIP
+                        Clients.CorpSClient eClient = new Clients.CorpSClient(myMenuManager.StationSettings.CorpIP
                             , myMenuManager.StationSettings.CorpPort.ToString()
                             , credentials);
 

@@ -31,7 +31,7 @@ Public Class CorpSClient
     End Sub
 
     Public Sub ShowStoreLookup(pEntSettings As EnterpriseSettings, Optional myItemNum As String = "")
-        Dim frm As New SearchScreens.frmMultistoreLookup(pEntSettings, myItemNum)
+        Dim frm As New frmMultistoreLookup(pEntSettings, myItemNum)
 
         ' Show is modeless, so this call returns while the lookup window stays open.
         frm.Show()
@@ -65,7 +65,7 @@ Public Class CorpSClient
 
     Public Function GetOptions() As Options()
         Dim opts As List(Of CorpPOCO.Option) = DirectCast(myCorpSClient, EPOSCorpSClient).GetOptions(Response)
-        Dim myResult(opts.Count) As Options
+        Dim myResult(opts.Count - 1) As Options
         Dim count As Integer = 0
         For Each op As CorpPOCO.Option In opts
             myResult(count) = New Options(op)

@@ -120,7 +120,7 @@ Public Class StoreSClient
     Next
     Return myStoreSClient.SaveOptions(Response, CPList)
   End Function
-  Function SaveCorpAddress(ByRef Response As String, myST As StoreTransfer, myPort As String) As Boolean
+  Function SaveStoreTransfer(ByRef Response As String, myST As StoreTransfer) As Boolean
     Return myStoreSClient.SaveStoreTransfer(Response, myST.myStoreTransfer)
   End Function
   Function SaveTask(ByRef Response As String, myTask As Task) As Boolean

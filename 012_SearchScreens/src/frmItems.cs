@@ -571,7 +571,7 @@ namespace SearchScreens
             // 
             // ReorderLevel
             // 
-            this.ReorderLevel.DataPropertyName = "ReorderLevel";
+            this.ReorderLevel.DataPropertyName = "NewMin";
             this.ReorderLevel.HeaderText = "Reorder Level";
             this.ReorderLevel.Name = "ReorderLevel";
             this.ReorderLevel.ReadOnly = true;
@@ -609,7 +609,7 @@ namespace SearchScreens
             // 
             // Retail_Price
             // 
-            this.Retail_Price.DataPropertyName = "Retail_Price";
+            this.Retail_Price.DataPropertyName = "RetailPrice";
             this.Retail_Price.HeaderText = "Retail Price";
             this.Retail_Price.Name = "Retail_Price";
             this.Retail_Price.ReadOnly = true;
