@@ -70,6 +70,11 @@ namespace SearchScreens
             this.lblCustomer = new Label();
             this.btnSelect = new Button();
             this.btnExit = new Button();
+            this.txtCustomerID.Name = "txtCustomerID";
+            this.btnFind.Name = "btnFind";
+            this.lblCustomer.Name = "lblCustomer";
+            this.btnSelect.Name = "btnSelect";
+            this.btnExit.Name = "btnExit";
             this.Controls.Add(new Label { Text = "Customer Number", Location = new System.Drawing.Point(12, 15), Size = new System.Drawing.Size(100, 20) });
             this.txtCustomerID.Location = new System.Drawing.Point(120, 12);
             this.txtCustomerID.Size = new System.Drawing.Size(150, 20);
