@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Serialization;
@@ -14,8 +15,10 @@ namespace Clients
     // cycles (Item.Category.Items ...) survive. The entities'
     // base StateTracker is a data contract, which would make
     // JSON.NET write only its members; every public member is
-    // written instead. Flat leaves the navigations out (the
-    // server's own store keeps entities without links).
+    // written instead. Decimals are written as they are (5,
+    // not 5.0), so they come back with the same digits. Flat
+    // leaves the navigations out (the server's own store keeps
+    // entities without links).
     //----------------------------------------------------------
     internal static class Wire
     {
@@ -28,7 +31,8 @@ namespace Clients
             {
                 PreserveReferencesHandling = PreserveReferencesHandling.Objects,
                 FloatParseHandling = FloatParseHandling.Decimal,
-                ContractResolver = new EntityResolver(flat)
+                ContractResolver = new EntityResolver(flat),
+                Converters = { new ExactDecimal() }
             };
         }
 
@@ -36,6 +40,17 @@ namespace Clients
         internal static T Copy<T>(T entity)
         {
             return JsonConvert.DeserializeObject<T>(JsonConvert.SerializeObject(entity, Flat), Flat);
+        }
+
+        class ExactDecimal : JsonConverter
+        {
+            public override bool CanConvert(Type type) => type == typeof(decimal) || type == typeof(decimal?);
+            public override bool CanRead => false;
+            public override object ReadJson(JsonReader reader, Type type, object existing, JsonSerializer serializer) => throw new NotSupportedException();
+            public override void WriteJson(JsonWriter writer, object value, JsonSerializer serializer)
+            {
+                writer.WriteRawValue(((decimal)value).ToString(CultureInfo.InvariantCulture));
+            }
         }
 
         class EntityResolver : DefaultContractResolver

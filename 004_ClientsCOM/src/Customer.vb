@@ -44,7 +44,7 @@ Public Class Customer
 
     Public Property DCExpDate As Date
         Get
-            Return myCustomer.DCExpDate
+            Return myCustomer.DCExpDate.GetValueOrDefault()
         End Get
         Set(value As Date)
             myCustomer.DCExpDate = value
@@ -79,7 +79,7 @@ Public Class Customer
             If myCustomer.Balance = 1D Then
                 Return 0
 
-            Else : Return myCustomer.Balance
+            Else : Return myCustomer.Balance.GetValueOrDefault()
             End If
         End Get
         Set(value As Double)
@@ -103,7 +103,7 @@ Public Class Customer
             If myCustomer.CreditLimit = 1D Then
                 Return 0
 
-            Else : Return myCustomer.CreditLimit
+            Else : Return myCustomer.CreditLimit.GetValueOrDefault()
             End If
         End Get
         Set(value As Double)

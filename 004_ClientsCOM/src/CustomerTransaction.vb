@@ -71,7 +71,7 @@ Public Class CustomerTransaction
 
     Public Property InvoiceID As Integer
         Get
-            Return myCustomerTransaction.InvoiceID
+            Return myCustomerTransaction.InvoiceID.GetValueOrDefault()
         End Get
         Set(value As Integer)
             myCustomerTransaction.InvoiceID = value

@@ -65,7 +65,7 @@ Public Class GiftCardTransaction
     End Property
     Property InvoiceID As Integer
         Get
-            Return myGiftCardTransaction.InvoiceID
+            Return myGiftCardTransaction.InvoiceID.GetValueOrDefault()
         End Get
         Set(value As Integer)
             myGiftCardTransaction.InvoiceID = value

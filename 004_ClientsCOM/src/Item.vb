@@ -193,7 +193,7 @@ Public Class Item
     End Property
     Public Property Weight() As Double
         Get
-            Return myItem.Weight
+            Return myItem.Weight.GetValueOrDefault()
         End Get
         Set(ByVal Value As Double)
             myItem.Weight = Value
@@ -277,7 +277,7 @@ Public Class Item
             If myItem.PreorderMinPayment = 1 Then
                 Return 0
             Else
-                Return myItem.PreorderMinPayment
+                Return myItem.PreorderMinPayment.GetValueOrDefault()
             End If
         End Get
         Set(ByVal Value As Double)
@@ -370,7 +370,7 @@ Public Class Item
             If myItem.VendorCost = 1 Then
                 Return 0
             Else
-                Return myItem.VendorCost
+                Return myItem.VendorCost.GetValueOrDefault()
             End If
         End Get
         Set(ByVal Value As Double)
@@ -383,7 +383,7 @@ Public Class Item
             If myItem.VendorCost2 = 1 Then
                 Return 0
             Else
-                Return myItem.VendorCost2
+                Return myItem.VendorCost2.GetValueOrDefault()
             End If
         End Get
         Set(ByVal Value As Double)
@@ -396,7 +396,7 @@ Public Class Item
             If myItem.VendorCost3 = 1 Then
                 Return 0
             Else
-                Return myItem.VendorCost3
+                Return myItem.VendorCost3.GetValueOrDefault()
             End If
         End Get
         Set(ByVal Value As Double)
@@ -568,7 +568,7 @@ Public Class Item
     End Property
     Public Property UseVendorDiscount() As Boolean
         Get
-            Return myItem.UseVendorDiscount
+            Return myItem.UseVendorDiscount.GetValueOrDefault()
         End Get
         Set(ByVal Value As Boolean)
             myItem.UseVendorDiscount = Value
@@ -595,7 +595,7 @@ Public Class Item
     End Property
     Public Property VendorDiscount() As Double
         Get
-            Return myItem.VendorDiscount
+            Return myItem.VendorDiscount.GetValueOrDefault()
         End Get
         Set(ByVal Value As Double)
             myItem.VendorDiscount = Value
@@ -603,7 +603,7 @@ Public Class Item
     End Property
     Public Property VendorDiscount2() As Double
         Get
-            Return myItem.VendorDiscount2
+            Return myItem.VendorDiscount2.GetValueOrDefault()
         End Get
         Set(ByVal Value As Double)
             myItem.VendorDiscount2 = Value
@@ -611,7 +611,7 @@ Public Class Item
     End Property
     Public Property VendorDiscount3() As Double
         Get
-            Return myItem.VendorDiscount3
+            Return myItem.VendorDiscount3.GetValueOrDefault()
         End Get
         Set(ByVal Value As Double)
             myItem.VendorDiscount3 = Value

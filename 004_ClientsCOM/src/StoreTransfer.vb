@@ -32,7 +32,7 @@ Public Class StoreTransfer
   End Sub
   Property DateReceived As Date
     Get
-      Return myStoreTransfer.DateReceived
+      Return myStoreTransfer.DateReceived.GetValueOrDefault()
     End Get
     Set(ByVal value As Date)
       myStoreTransfer.DateReceived = value

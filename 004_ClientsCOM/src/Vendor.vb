@@ -98,9 +98,7 @@ Public Class Vendor
     End Property
     Public Property Commission As Double
         Get
-            ' Commission is read through .Value, so reading throws InvalidOperationException when
-            ' Commission holds no value.
-            Return Convert.ToDouble(myVendor.Commission.Value)
+            Return Convert.ToDouble(myVendor.Commission.GetValueOrDefault())
         End Get
         Set(value As Double)
             ' CDec throws OverflowException for NaN, infinity or values outside the Decimal range.
@@ -118,7 +116,7 @@ Public Class Vendor
     End Property
     Public Property Rent As Double
         Get
-            Return Convert.ToDouble(myVendor.Rent.Value)
+            Return Convert.ToDouble(myVendor.Rent.GetValueOrDefault())
         End Get
         Set(value As Double)
             myVendor.Rent = CDec(value)

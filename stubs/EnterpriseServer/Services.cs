@@ -215,11 +215,9 @@ namespace EnterpriseServer
             return Put(data.StoreTransfers, transfer, t => t.StoreTransferID == transfer.StoreTransferID, out string m);
         }
 
-        // A task numbered 0 gets the next number; its assignments replace those saved before.
+        // A task (numbered by its source store) replaces its assignments saved before.
         public bool SaveTask(out string message, Task task)
         {
-            if (task.TaskID == 0)
-                task.TaskID = data.Tasks.Select(t => t.TaskID).DefaultIfEmpty().Max() + 1;
             data.AssignedTasks.RemoveAll(a => a.TaskID == task.TaskID && a.Source == task.Source);
             data.AssignedTasks.AddRange(task.AssignedTasks.Select(Wire.Copy));
             message = "Saved task " + task.TaskID;
