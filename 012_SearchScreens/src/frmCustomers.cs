@@ -75,7 +75,7 @@ namespace SearchScreens
             this.lblCustomer.Name = "lblCustomer";
             this.btnSelect.Name = "btnSelect";
             this.btnExit.Name = "btnExit";
-            this.Controls.Add(new Label { Text = "Customer Number", Location = new System.Drawing.Point(12, 15), Size = new System.Drawing.Size(100, 20) });
+            this.Controls.Add(new Label { Text = "Customer Number", Location = new System.Drawing.Point(12, 15), AutoSize = true });
             this.txtCustomerID.Location = new System.Drawing.Point(120, 12);
             this.txtCustomerID.Size = new System.Drawing.Size(150, 20);
             this.btnFind.Text = "Find";
