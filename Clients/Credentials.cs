@@ -2,7 +2,8 @@ namespace Clients
 {
     /// <summary>
     /// Who a client signs in as: the user name and password go with every call; SC is the path of a
-    /// client certificate file (PFX) and CertificatePassword its password, used when the file exists.
+    /// client certificate file (PFX) and CertificatePassword its password, which the plain HTTP
+    /// channel (ServiceClient) does not present.
     /// </summary>
     public class Credentials
     {

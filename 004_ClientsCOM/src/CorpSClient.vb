@@ -40,13 +40,13 @@ Public Class CorpSClient
     Public Function SearchItem() As Item
         Dim mySearch As New SearchScreens.clsSearch
         ' The search result supplies only the ID. The full item is then fetched again from the
-        ' server.
-        Return GetItem(mySearch.DoSearch(myCorpSClient).ItemID)
+        ' server; a cancelled search gives an empty Item, as a lookup that finds nothing does.
+        Return GetItem(mySearch.DoSearch(myCorpSClient)?.ItemID)
     End Function
 
     Public Function SearchCustomer() As Customer
         Dim mySearch As New SearchScreens.clsSearch
-        Return GetCustomer(mySearch.CustSearch(myCorpSClient).CustomerID)
+        Return GetCustomer(mySearch.CustSearch(myCorpSClient)?.CustomerID)
     End Function
 
     Public Function GetCustomer(CustomerID As String) As Customer

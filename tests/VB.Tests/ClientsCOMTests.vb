@@ -212,7 +212,7 @@ Public Class ClientsCOMTests
     End Function
 
     <Fact>
-    Public Sub SearchItemAndSearchCustomerReturnThePickedRecords()
+    Public Sub SearchItemAndSearchCustomerReturnThePickedRecordsOrAnEmptyOneOnExit()
         Assert.True(Corp.SaveItem(Response, NewItem("SI-1")))
         WhenShown(Of SearchScreens.frmItems)(
             Sub(f)
@@ -235,6 +235,9 @@ Public Class ClientsCOMTests
                 Find(Of Button)(f, "btnSelect").PerformClick()
             End Sub)
         Assert.Equal("Acme", Corp.SearchCustomer().Company)
+
+        WhenShown(Of SearchScreens.frmCustomers)(Sub(f) Find(Of Button)(f, "btnExit").PerformClick())
+        Assert.Null(Corp.SearchCustomer().CustomerID)
     End Sub
 
     <Fact>
