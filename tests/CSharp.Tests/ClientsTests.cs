@@ -129,6 +129,31 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void SavedGridLayoutComesBackWhenThePickerOpensAgainUntilReset()
+        {
+            int saved = -1, reset = -1;
+            Func<Form, string, ToolStripItem> menu = (f, name) => Find<MenuStrip>(f, "ItemsMenuStrip").Items.OfType<ToolStripMenuItem>()
+                .SelectMany(m => m.DropDownItems.OfType<ToolStripItem>()).Single(i => i.Name == name);
+            WhenShown<frmItems>(items =>
+            {
+                Find<DataGridView>(items, "Grid").Columns[3].Width = 222;
+                menu(items, "mnuSaveGrid").PerformClick();
+                Find<Button>(items, "btnExit").PerformClick();
+            });
+            Assert.Null(new clsSearch().DoSearch(corp));
+            WhenShown<frmItems>(items =>
+            {
+                saved = Find<DataGridView>(items, "Grid").Columns[3].Width;
+                menu(items, "mnuReset").PerformClick();
+                reset = Find<DataGridView>(items, "Grid").Columns[3].Width;
+                Find<Button>(items, "btnExit").PerformClick();
+            });
+            new clsSearch().DoSearch(corp);
+            Assert.Equal(222, saved);
+            Assert.Equal(200, reset);
+        }
+
+        [Fact]
         public void WrongPasswordIsRefusedAndRefreshRebuildsTheFaultedClient()
         {
             CorpSClient intruder = new CorpSClient("127.0.0.1", EnterpriseServerFixture.Port, new Credentials("pos", "guess", "", ""));
