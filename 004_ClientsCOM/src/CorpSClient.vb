@@ -31,7 +31,7 @@ Public Class CorpSClient
     End Sub
 
     Public Sub ShowStoreLookup(pEntSettings As EnterpriseSettings, Optional myItemNum As String = "")
-        Dim frm As New SearchScreens.frmMultistoreLookup(pEntSettings, myItemNum)
+        Dim frm As New frmMultistoreLookup(pEntSettings, myItemNum)
 
         ' Show is modeless, so this call returns while the lookup window stays open.
         frm.Show()
@@ -40,13 +40,13 @@ Public Class CorpSClient
     Public Function SearchItem() As Item
         Dim mySearch As New SearchScreens.clsSearch
         ' The search result supplies only the ID. The full item is then fetched again from the
-        ' server.
-        Return GetItem(mySearch.DoSearch(myCorpSClient).ItemID)
+        ' server; a cancelled search gives an empty Item, as a lookup that finds nothing does.
+        Return GetItem(mySearch.DoSearch(myCorpSClient)?.ItemID)
     End Function
 
     Public Function SearchCustomer() As Customer
         Dim mySearch As New SearchScreens.clsSearch
-        Return GetCustomer(mySearch.CustSearch(myCorpSClient).CustomerID)
+        Return GetCustomer(mySearch.CustSearch(myCorpSClient)?.CustomerID)
     End Function
 
     Public Function GetCustomer(CustomerID As String) As Customer
@@ -65,7 +65,7 @@ Public Class CorpSClient
 
     Public Function GetOptions() As Options()
         Dim opts As List(Of CorpPOCO.Option) = DirectCast(myCorpSClient, EPOSCorpSClient).GetOptions(Response)
-        Dim myResult(opts.Count) As Options
+        Dim myResult(opts.Count - 1) As Options
         Dim count As Integer = 0
         For Each op As CorpPOCO.Option In opts
             myResult(count) = New Options(op)
