@@ -1,4 +1,3 @@
-using CWS;
 using StoreClasses.Models;
 using StoreClasses;
 using System;

@@ -1,7 +1,6 @@
 using System;
 using System.Linq;
 using StoreClasses.Models;
-using AmazonMWS;
 
 namespace StoreClasses
 {

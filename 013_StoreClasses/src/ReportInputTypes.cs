@@ -1,7 +1,6 @@
 using System;
 using System.Data.Entity;
 using CorpPOCO;
-using DBDataContext;
 using DBClasses;
 
 namespace StoreClasses

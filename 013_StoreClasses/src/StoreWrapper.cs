@@ -3,7 +3,6 @@ using System.Data;
 using System.Data.Entity;
 using System.Data.SqlTypes;
 using System.Linq;
-using CWS;
 using StoreClasses.Models;
 
 namespace StoreClasses

@@ -1,5 +1,5 @@
 using StoreClasses.Models;
-using StoreClasses.Utilities;
+using Utilities;
 using System;
 using System.Collections.Generic;
 using System.Data.SqlClient;
@@ -183,7 +183,7 @@ namespace StoreClasses
             Filter.TotalRecords = DBClasses.DBUtility.ExecuteCount("select count(*) from aec..products " + sqlFilter, mconn);
             System.Data.DataSet ds =
                 DBClasses.DBUtility.GetDataset("select * from (select *, ROW_NUMBER() OVER (Order By " +sortfield +") as rownumber from aec..products " + sqlFilter + ") t0 " +
-                " where t0.rownumber between " + Filter.StartRecord + " and " + (Filter.StartRecord + Filter.PageSize - 1).ToString(), "Products",mconn);
+                " where t0.rownumber between " + (Filter.StartRecord + 1) + " and " + (Filter.StartRecord + Filter.PageSize).ToString(), "Products",mconn);
 
             List<AECResults> res = new List<AECResults>();
             foreach(System.Data.DataRow dr in ds.Tables[0].Rows)
@@ -207,7 +207,7 @@ namespace StoreClasses
                         Inventory i = db.Inventories.Where(z => z.ItemNum == aecr.UPC).First();
                         aecr.ExistsInInventory = true;
                         aecr.NewStock = i.In_Stock;
-                        aecr.UsedStock = i.Used_In_Stock.Value;
+                        aecr.UsedStock = i.Used_In_Stock ?? 0;
 
                     }
                     else if (db.Inventories.Where(z => z.ItemNum == aecr.SKU).Count() > 0)
@@ -215,7 +215,7 @@ namespace StoreClasses
                         Inventory i = db.Inventories.Where(z => z.ItemNum == aecr.SKU).First();
                         aecr.ExistsInInventory = true;
                         aecr.NewStock = i.In_Stock;
-                        aecr.UsedStock = i.Used_In_Stock.Value;
+                        aecr.UsedStock = i.Used_In_Stock ?? 0;
                     }
                     else
                     {
@@ -266,7 +266,7 @@ namespace StoreClasses
             Filter.TotalRecords = DBClasses.DBUtility.ExecuteCount("select count(*) from ams..products " + sqlFilter, mconn);
             System.Data.DataSet ds =
                 DBClasses.DBUtility.GetDataset("select * from (select *, ROW_NUMBER() OVER (Order By " + sortfield + ") as rownumber from ams..products " + sqlFilter + ") t0 " +
-                " where t0.rownumber between " + Filter.StartRecord + " and " + (Filter.StartRecord + Filter.PageSize - 1).ToString(), "Products", mconn);
+                " where t0.rownumber between " + (Filter.StartRecord + 1) + " and " + (Filter.StartRecord + Filter.PageSize).ToString(), "Products", mconn);
 
             List<AMSResults> res = new List<AMSResults>();
             foreach (System.Data.DataRow dr in ds.Tables[0].Rows)
@@ -280,7 +280,7 @@ namespace StoreClasses
                         Label = dr["Label"].ToString(),
                         MSRP = Decimal.Parse(dr["MSRP"].ToString()),
                         Genre = dr["Genre"].ToString(),
-                        Street = DateTime.Parse((dr["Street"] ?? DateTime.Now).ToString()),
+                        Street = dr["Street"] is DBNull ? DateTime.Now : DateTime.Parse(dr["Street"].ToString()),
                         Title= dr["Title"].ToString(),
                         UPC = dr["UPC"].ToString(),
                         Cost= Decimal.Parse(dr["Cost"].ToString())
@@ -301,7 +301,7 @@ namespace StoreClasses
                         Inventory i = db.Inventories.Where(z => z.ItemNum == amsr.UPC).First();
                         amsr.ExistsInInventory = true;
                         amsr.NewStock = i.In_Stock;
-                        amsr.UsedStock = i.Used_In_Stock.Value;
+                        amsr.UsedStock = i.Used_In_Stock ?? 0;
 
                     }
                     else
@@ -339,7 +339,7 @@ namespace StoreClasses
             string sortfield = "";
             switch (Filter.SortField)
             {
-                case BREFilter.BRESortBy.Category:
+                case BREFilter.BRESortBy.CategoryAbbreviation:
                     sortfield = "Category_Abbr";
                     break;
                 case BREFilter.BRESortBy.UPC:
@@ -354,7 +354,7 @@ namespace StoreClasses
             Filter.TotalRecords = DBClasses.DBUtility.ExecuteCount("select count(*) from bre..items " + sqlFilter, mconn);
             System.Data.DataSet ds =
                 DBClasses.DBUtility.GetDataset("select * from (select *, ROW_NUMBER() OVER (Order By " + sortfield + ") as rownumber from bre..items " + sqlFilter + ") t0 " +
-                " where t0.rownumber between " + Filter.StartRecord + " and " + (Filter.StartRecord + Filter.PageSize - 1).ToString(), "Items", mconn);
+                " where t0.rownumber between " + (Filter.StartRecord + 1) + " and " + (Filter.StartRecord + Filter.PageSize).ToString(), "Items", mconn);
 
             List<BREResults> res = new List<BREResults>();
             foreach (System.Data.DataRow dr in ds.Tables[0].Rows)
@@ -378,7 +378,7 @@ namespace StoreClasses
                         Inventory i = db.Inventories.Where(z => z.ItemNum == aecr.UPC).First();
                         aecr.ExistsInInventory = true;
                         aecr.NewStock = i.In_Stock;
-                        aecr.UsedStock = i.Used_In_Stock.Value;
+                        aecr.UsedStock = i.Used_In_Stock ?? 0;
 
                     }
                     else if (db.Inventories.Where(z => z.ItemNum == aecr.SKU).Count() > 0)
@@ -386,7 +386,7 @@ namespace StoreClasses
                         Inventory i = db.Inventories.Where(z => z.ItemNum == aecr.SKU).First();
                         aecr.ExistsInInventory = true;
                         aecr.NewStock = i.In_Stock;
-                        aecr.UsedStock = i.Used_In_Stock.Value;
+                        aecr.UsedStock = i.Used_In_Stock ?? 0;
                     }
                     else
                     {
@@ -441,7 +441,7 @@ namespace StoreClasses
             Filter.TotalRecords = DBClasses.DBUtility.ExecuteCount("select count(*) from ingent..products " + sqlFilter, mconn);
             System.Data.DataSet ds =
                 DBClasses.DBUtility.GetDataset("select * from (select *, ROW_NUMBER() OVER (Order By " + sortfield + ") as rownumber from ingent..products " + sqlFilter + ") t0 " +
-                " where t0.rownumber between " + Filter.StartRecord + " and " + (Filter.StartRecord + Filter.PageSize - 1).ToString(), "Products", mconn);
+                " where t0.rownumber between " + (Filter.StartRecord + 1) + " and " + (Filter.StartRecord + Filter.PageSize).ToString(), "Products", mconn);
 
             List<IngramEntResults> res = new List<IngramEntResults>();
             foreach (System.Data.DataRow dr in ds.Tables[0].Rows)
@@ -465,7 +465,7 @@ namespace StoreClasses
                         Inventory i = db.Inventories.Where(z => z.ItemNum == aecr.UPC).First();
                         aecr.ExistsInInventory = true;
                         aecr.NewStock = i.In_Stock;
-                        aecr.UsedStock = i.Used_In_Stock.Value;
+                        aecr.UsedStock = i.Used_In_Stock ?? 0;
 
                     }
                     else if (db.Inventories.Where(z => z.ItemNum == aecr.SKU).Count() > 0)
@@ -473,7 +473,7 @@ namespace StoreClasses
                         Inventory i = db.Inventories.Where(z => z.ItemNum == aecr.SKU).First();
                         aecr.ExistsInInventory = true;
                         aecr.NewStock = i.In_Stock;
-                        aecr.UsedStock = i.Used_In_Stock.Value;
+                        aecr.UsedStock = i.Used_In_Stock ?? 0;
                     }
                     else
                     {
@@ -528,7 +528,7 @@ namespace StoreClasses
             Filter.TotalRecords = DBClasses.DBUtility.ExecuteCount("select count(*) from superfile..items " + sqlFilter, mconn);
             System.Data.DataSet ds =
                 DBClasses.DBUtility.GetDataset("select * from (select *, ROW_NUMBER() OVER (Order By " + sortfield + ") as rownumber from superfile..items " + sqlFilter + ") t0 " +
-                " where t0.rownumber between " + Filter.StartRecord + " and " + (Filter.StartRecord + Filter.PageSize - 1).ToString(), "Items", mconn);
+                " where t0.rownumber between " + (Filter.StartRecord + 1) + " and " + (Filter.StartRecord + Filter.PageSize).ToString(), "Items", mconn);
 
             List<SuperfileResults> res = new List<SuperfileResults>();
             foreach (System.Data.DataRow dr in ds.Tables[0].Rows)
@@ -552,7 +552,7 @@ namespace StoreClasses
                         Inventory i = db.Inventories.Where(z => z.ItemNum == aecr.UPC).First();
                         aecr.ExistsInInventory = true;
                         aecr.NewStock = i.In_Stock;
-                        aecr.UsedStock = i.Used_In_Stock.Value;
+                        aecr.UsedStock = i.Used_In_Stock ?? 0;
 
                     }
                     else
@@ -590,7 +590,7 @@ namespace StoreClasses
             string sortfield = "";
             switch (Filter.SortField)
             {
-                case VGPCFilter.VGPCSortBy.Category:
+                case VGPCFilter.VGPCSortBy.CategoryAbbreviation:
                     sortfield = "Category_Abbr";
                     break;
                 case VGPCFilter.VGPCSortBy.UPC:
@@ -605,7 +605,7 @@ namespace StoreClasses
             Filter.TotalRecords = DBClasses.DBUtility.ExecuteCount("select count(*) from vgpc..itemsnew " + sqlFilter, mconn);
             System.Data.DataSet ds =
                 DBClasses.DBUtility.GetDataset("select * from (select *, ROW_NUMBER() OVER (Order By " + sortfield + ") as rownumber from vgpc..itemsnew " + sqlFilter + ") t0 " +
-                " where t0.rownumber between " + Filter.StartRecord + " and " + (Filter.StartRecord + Filter.PageSize - 1).ToString(), "ItemsNew", mconn);
+                " where t0.rownumber between " + (Filter.StartRecord + 1) + " and " + (Filter.StartRecord + Filter.PageSize).ToString(), "ItemsNew", mconn);
 
             List<VGPCResults> res = new List<VGPCResults>();
             foreach (System.Data.DataRow dr in ds.Tables[0].Rows)
@@ -629,7 +629,7 @@ namespace StoreClasses
                         Inventory i = db.Inventories.Where(z => z.ItemNum == aecr.UPC).First();
                         aecr.ExistsInInventory = true;
                         aecr.NewStock = i.In_Stock;
-                        aecr.UsedStock = i.Used_In_Stock.Value;
+                        aecr.UsedStock = i.Used_In_Stock ?? 0;
 
                     }
                     else if (db.Inventories.Where(z => z.ItemNum == aecr.SKU).Count() > 0)
@@ -637,7 +637,7 @@ namespace StoreClasses
                         Inventory i = db.Inventories.Where(z => z.ItemNum == aecr.SKU).First();
                         aecr.ExistsInInventory = true;
                         aecr.NewStock = i.In_Stock;
-                        aecr.UsedStock = i.Used_In_Stock.Value;
+                        aecr.UsedStock = i.Used_In_Stock ?? 0;
                     }
                     else
                     {

@@ -2,12 +2,22 @@
 -- StoreClasses, positional INSERTs in their column order). Runs as one batch on master or on
 -- ESC_V20, after create_escV20_database.sql.
 USE ESC_V20;
+CREATE TABLE Actions (
+  ActionID int IDENTITY(1,1) NOT NULL, Cashier_ID nvarchar(50) NULL, Station_ID nvarchar(50) NULL,
+  Date_Time datetime NULL, Description nvarchar(4000) NULL,
+  PRIMARY KEY (ActionID)
+);
 CREATE TABLE Appointments (
   AppointmentID int IDENTITY(1,1) NOT NULL,
   EmployeeID nvarchar(50) NULL, ResourceID nvarchar(255) NULL, CustomerID nvarchar(50) NULL,
   ItemID nvarchar(50) NULL, Note nvarchar(4000) NULL, StartDateTime datetime NOT NULL,
   EndDateTime datetime NOT NULL, Invoiced bit NOT NULL DEFAULT 0,
   PRIMARY KEY (AppointmentID)
+);
+CREATE TABLE AR_Transactions (
+  TransactionID int IDENTITY(1,1) NOT NULL, CustNum nvarchar(50) NULL, Invoice_Number int NULL,
+  DateTime datetime NULL, Amount money NOT NULL DEFAULT 0, Store_ID nvarchar(50) NULL,
+  PRIMARY KEY (TransactionID)
 );
 CREATE TABLE Audit (
   AuditID int IDENTITY(1,1) NOT NULL, Cashier_ID nvarchar(50) NULL, Station_ID nvarchar(50) NULL,
@@ -67,10 +77,21 @@ CREATE TABLE Customer_Expanded (
   Weight nvarchar(255) NULL, Store_ID nvarchar(50) NULL, TextMessaging bit NOT NULL DEFAULT 0,
   PRIMARY KEY (CustNum)
 );
+CREATE TABLE Customer_Identification (
+  CustNum nvarchar(50) NOT NULL, IDType nvarchar(50) NOT NULL, IDNumber nvarchar(50) NULL,
+  Store_ID nvarchar(50) NULL,
+  PRIMARY KEY (CustNum, IDType)
+);
 CREATE TABLE Customer_Notes (
   NotesID int IDENTITY(1,1) NOT NULL, CustNum nvarchar(50) NULL, Notes nvarchar(4000) NULL,
   Store_ID nvarchar(50) NULL,
   PRIMARY KEY (NotesID)
+);
+CREATE TABLE Customer_ShipTos (
+  ShipToID int IDENTITY(1,1) NOT NULL, CustNum nvarchar(50) NULL, Name nvarchar(255) NULL,
+  Address_1 nvarchar(255) NULL, Address_2 nvarchar(255) NULL, City nvarchar(255) NULL,
+  State nvarchar(255) NULL, Zip_Code nvarchar(50) NULL, Store_ID nvarchar(50) NULL,
+  PRIMARY KEY (ShipToID)
 );
 CREATE TABLE CustomerBarcodeDesigns (
   BarcodeDesignID int IDENTITY(1,1) NOT NULL, Description nvarchar(255) NULL,
@@ -161,9 +182,14 @@ CREATE TABLE GCTransactions (
 CREATE TABLE GiftCards (
   GiftCardID nvarchar(50) NOT NULL, Balance money NOT NULL DEFAULT 0,
   CreatingStore nvarchar(50) NULL, DateCreated datetime NULL, OriginalInvoiceID int NULL,
-  GiftReceiptPrinted bit NOT NULL DEFAULT 0,
+  GiftReceiptPrinted bit NOT NULL DEFAULT 0, Store_ID nvarchar(50) NULL,
   PRIMARY KEY (GiftCardID)
 );
+CREATE TABLE Ingram_Order_Types (Code nvarchar(50) NOT NULL, Description nvarchar(255) NULL, PRIMARY KEY (Code));
+CREATE TABLE Ingram_PO_Status_Codes (Code nvarchar(50) NOT NULL, Description nvarchar(255) NULL, PRIMARY KEY (Code));
+CREATE TABLE Ingram_POA_Status_Codes (Code nvarchar(50) NOT NULL, Description nvarchar(255) NULL, PRIMARY KEY (Code));
+CREATE TABLE Ingram_Shipping_Codes (Code nvarchar(50) NOT NULL, Description nvarchar(255) NULL, PRIMARY KEY (Code));
+CREATE TABLE Ingram_Warehouse_Codes (Code nvarchar(50) NOT NULL, Description nvarchar(255) NULL, PRIMARY KEY (Code));
 CREATE TABLE Ingram_PO_Items (
   PO_Number int NOT NULL, LineItem int NOT NULL, Store_ID nvarchar(50) NULL,
   ItemNum nvarchar(50) NULL, Quan_Ordered float NOT NULL DEFAULT 0, Price money NULL,
@@ -249,6 +275,11 @@ CREATE TABLE Inventory_In (
   Cashier_ID nvarchar(50) NULL, Station_ID nvarchar(50) NULL,
   PRIMARY KEY (InID)
 );
+CREATE TABLE Inventory_Rental_Info (
+  ItemNum nvarchar(50) NOT NULL, Store_ID nvarchar(50) NULL, Rental_Price money NULL,
+  Rental_Days int NULL,
+  PRIMARY KEY (ItemNum)
+);
 CREATE TABLE Invoice_Itemized (
   Invoice_Number int NOT NULL, LineNum int NOT NULL, ItemNum nvarchar(50) NULL,
   Quantity float NOT NULL DEFAULT 0, CostPer money NOT NULL DEFAULT 0,
@@ -309,6 +340,10 @@ CREATE TABLE Messaging (
   Deleted bit NOT NULL DEFAULT 0, Message nvarchar(4000) NULL, Unread bit NOT NULL DEFAULT 0,
   DateSent datetime NULL, Sender nvarchar(255) NULL,
   PRIMARY KEY (MessageID)
+);
+CREATE TABLE Modifiers (
+  ItemNum nvarchar(50) NOT NULL, Modifier_ItemNum nvarchar(50) NOT NULL, Store_ID nvarchar(50) NULL,
+  PRIMARY KEY (ItemNum, Modifier_ItemNum)
 );
 CREATE TABLE PhysicalInventoryCategories (CategoryID nvarchar(50) NOT NULL, PRIMARY KEY (CategoryID));
 CREATE TABLE PhysicalInventoryDepartments (DepartmentID nvarchar(50) NOT NULL, PRIMARY KEY (DepartmentID));

@@ -9,6 +9,7 @@ namespace StoreClasses.Models
 	/// Database context for the store tables. The model is loaded from the mapping given by the
 	/// connection, not built from these classes in code.
 	/// </summary>
+	[DbConfigurationType(typeof(POCO.EPOSEntityConfig))]
 	public class esc_v20Entities1 : DbContext
 	{
 		/// <summary>
