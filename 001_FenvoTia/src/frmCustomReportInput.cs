@@ -70,7 +70,7 @@ namespace FenvoTia
 
                 case ReportInputTypes.Category:
                     CategoryManagement cm = new CategoryManagement();
-                    cw = cm.GetAllCategorys(cmm.StationSettings.ShowDepartmentbyDescription);
+                    cw = cm.GetAllCategorys(cmm.StationSettings.ShowCategoriesbyDescription);
                     this.cboSelection.Items.Clear();
                     this.cboSelection.Items.AddRange(cw.ToArray());
                     this.numSelectValue.Visible = false;
@@ -84,7 +84,7 @@ namespace FenvoTia
                     this.cboSelection.SelectedIndex = 0;
                     break;
 
-                case ReportInputTypes.Date1:
+                case ReportInputTypes.Date:
                     this.numSelectValue.Visible = false;
                     this.dtpDate1.Visible = true;
                     this.dtpDate2.Visible = false;
@@ -104,7 +104,7 @@ namespace FenvoTia
                     this.lblInput.Text = "Select Date Range";
                     break;
 
-                case ReportInputTypes.Double:
+                case ReportInputTypes.DecimalNumber:
                     this.numSelectValue.Visible = false;
                     this.dtpDate1.Visible = false;
                     this.dtpDate2.Visible = false;
@@ -129,7 +129,7 @@ namespace FenvoTia
                     this.cboSelection.SelectedIndex = 0;
                     break;
 
-                case ReportInputTypes.Integer:
+                case ReportInputTypes.IntNumber:
                     this.numSelectValue.Visible = false;
                     this.dtpDate1.Visible = false;
                     this.dtpDate2.Visible = false;
@@ -149,7 +149,7 @@ namespace FenvoTia
                     this.lblInput.Text = "Select Value";
                     break;
 
-                case ReportInputTypes.NoInput:
+                case ReportInputTypes.NoInputNeeded:
                     this.numSelectValue.Visible = false;
                     this.dtpDate1.Visible = false;
                     this.dtpDate2.Visible = false;
@@ -186,7 +186,7 @@ namespace FenvoTia
             // open. The form has no control box, so OK is the only way out.
             switch (Mode)
             {
-                case ReportInputTypes.NoInput:
+                case ReportInputTypes.NoInputNeeded:
                     this.DialogResult = System.Windows.Forms.DialogResult.OK;
                     break;
 
@@ -203,7 +203,7 @@ namespace FenvoTia
                     this.DialogResult = System.Windows.Forms.DialogResult.OK;
                     break;
 
-                case ReportInputTypes.Date1:
+                case ReportInputTypes.Date:
                     // Culture-formatted, and includes the picker's time of day.
                     InputString = this.dtpDate1.Value.ToString();
                     this.DialogResult = System.Windows.Forms.DialogResult.OK;
@@ -214,7 +214,7 @@ namespace FenvoTia
                     this.DialogResult = System.Windows.Forms.DialogResult.OK;
                     break;
 
-                case ReportInputTypes.Double:
+                case ReportInputTypes.DecimalNumber:
                     decimal dInput;
 
                     // On failure a message is shown and the dialog stays open. A valid entry is
@@ -235,7 +235,7 @@ namespace FenvoTia
                     this.DialogResult = System.Windows.Forms.DialogResult.OK;
                     break;
 
-                case ReportInputTypes.Integer:
+                case ReportInputTypes.IntNumber:
                     int intInput;
 
                     // Re-formatted after parsing, so "007" comes back as "7".

@@ -116,7 +116,7 @@ namespace FenvoTia
             CategoryManagement cm = new CategoryManagement();
             DepartmentManagement dm = new DepartmentManagement();
             vendorlist = vm.GetAllVendors(myMenuManager.StationSettings.ShowVendorsbyDescription);
-            catlist = cm.GetAllCategorys(myMenuManager.StationSettings.ShowDepartmentbyDescription);
+            catlist = cm.GetAllCategorys(myMenuManager.StationSettings.ShowCategoriesbyDescription);
             deptlist = dm.GetAllDepartments(myMenuManager.StationSettings.ShowDepartmentbyDescription);
 
             VendorAuto = new AutoCompleteStringCollection();

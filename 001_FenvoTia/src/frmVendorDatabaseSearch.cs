@@ -836,7 +836,7 @@ namespace FenvoTia
                 // These lists supply the vendor, category and department choices in the edit
                 // dialog.
                 List<VendorWrapper> lstVends = vm.GetAllVendors(myMenuManager.StationSettings.ShowVendorsbyDescription);
-                List<CategoryWrapper> lstCategories = cm.GetAllCategorys(myMenuManager.StationSettings.ShowDepartmentbyDescription);
+                List<CategoryWrapper> lstCategories = cm.GetAllCategorys(myMenuManager.StationSettings.ShowCategoriesbyDescription);
                 List<DepartmentWrapper> lstDep = dm.GetAllDepartments(myMenuManager.StationSettings.ShowDepartmentbyDescription);
 
                 // Shown as a top-level modal dialog, because this screen itself is not top-level.

@@ -80,14 +80,12 @@ namespace StoreClasses
                 // exactly.
                 var query = from z in entities.Inventories where z.ItemNum.Equals(BundleID, StringComparison.CurrentCultureIgnoreCase) && z.IsKit == true && z.Active == true select new Bundle()
                 {
-                    // OverridePrice is filled from Price here but from Kit_Override in
-                    // GetAllBundles, so the two methods can report different values for the same
-                    // bundle.
+                    // OverridePrice is filled from Kit_Override, as in GetAllBundles.
                     BundleItemID = z.ItemNum,
                     BundleItemName = z.ItemName,
                     CategoryID = z.Cat_ID,
                     DepartmentID = z.Dept_ID,
-                    OverridePrice = z.Price,
+                    OverridePrice = z.Kit_Override ?? 0,
                     Tax1 = z.Tax_1,
                     Tax2 = z.Tax_2,
                     Tax3 = z.Tax_3,

@@ -102,7 +102,7 @@ namespace StoreClasses
             Models.Employee emp = db.Employees.First(z => z.Cashier_ID.ToUpper() == EmployeeID.ToUpper());
             var perms = db.EmployeePermissions.Where(z => z.EmployeeID.ToUpper() == EmployeeID.ToUpper()).ToList();
             this.EmployeeID = emp.Cashier_ID;
-            HourlyWage = (double)emp.Hourly_Wage.Value;
+            HourlyWage = (double?)emp.Hourly_Wage;
             Password = emp.Password;
             SwipeID = emp.Swipe_ID;
             TabletPassword = emp.TPOSPassword;
@@ -373,7 +373,7 @@ namespace StoreClasses
                         Dirty = true,
                         FailedAttempts = 0,
                         Form_Color = 0,
-                        Hourly_Wage = (decimal)HourlyWage.Value,
+                        Hourly_Wage = (decimal?)HourlyWage,
                         LockedUntil = new DateTime(1999, 1, 1, 1, 1, 1),
                         Last_DDR = new DateTime(1999, 1, 1, 1, 1, 1),
                         PasswordExpires = DateTime.Now.AddMonths(3),
@@ -553,7 +553,7 @@ namespace StoreClasses
                     Models.Employee emp = db.Employees.First(z => z.Cashier_ID.ToUpper() == EmployeeID.ToUpper());
                     emp.Admin = PermissionList.Administrator;
                     emp.Active = Active;
-                    emp.Hourly_Wage = (decimal)HourlyWage.Value;
+                    emp.Hourly_Wage = (decimal?)HourlyWage;
                     emp.TPOSPassword = TabletPassword;
                     emp.Address = Address1;
                     emp.Address2 = Address2;

@@ -132,7 +132,7 @@ namespace StoreClasses
                         HasInvoiceNotes = inv.InvoiceNotesUsed,
                         InvoiceID = inv.Invoice_Number,
                         NonTaxedSales = inv.NonTaxed_Sales ?? 0,
-                        OldBalance = inv.AcctBalanceBefore ?? 0,
+                        OldBalance = inv.Old_Balance ?? 0,
                         PaymentMethod = inv.Payment_Method,
                         PrepayAmount = inv.PP_Amount,
                         PromosApplied = inv.PromotionsApplied,
@@ -160,12 +160,12 @@ namespace StoreClasses
             }
         }
         /// <summary>
-        /// Reverse of ConvertLongTenderToAbbr. Unknown codes display as "Split", and a null code
-        /// throws.
+        /// Reverse of ConvertLongTenderToAbbr. Unknown codes, and a null code, display as
+        /// "Split".
         /// </summary>
         public static string ConvertAbbrToLongTender(string Abbr)
         {
-            switch (Abbr.ToUpper())
+            switch ((Abbr ?? "").ToUpper())
             {
                 case "CA":
                     return "Cash";
@@ -388,10 +388,10 @@ namespace StoreClasses
                 // invoice's subtotal, discount, trade-in lines, special-order lines and gift card
                 // lines, then rounded to a whole number. Only customers flagged as bonus plan
                 // members are changed.
-                SQLToRun = "update customer set Bonus_Points = Bonus_Points - (select Round(Round((Total_Price * (1 - Discount)),2) + Round((coalesce((select SUM(priceper * quantity)" +
-                           " from Invoice_Itemized where Invoice_Number = it.Invoice_Number and Trade_In = 1),0) * 1 - Discount),2) - " +
+                SQLToRun = "update customer set Bonus_Points = Bonus_Points - (select Round(Round((Total_Price * (1 - coalesce(Discount, 0))),2) + Round((coalesce((select SUM(priceper * quantity)" +
+                           " from Invoice_Itemized where Invoice_Number = it.Invoice_Number and Trade_In = 1),0) * (1 - coalesce(Discount, 0))),2) - " +
                            "Round((coalesce((select SUM(priceper * quantity) from Invoice_Itemized " +
-                           "where Invoice_Number = it.Invoice_Number and (itemnum = 'SO-PRO' or itemnum = 'GC')),0) * 1 - Discount),2),0) " +
+                           "where Invoice_Number = it.Invoice_Number and (itemnum = 'SO-PRO' or itemnum = 'GC')),0) * (1 - coalesce(Discount, 0))),2),0) " +
                            " from invoice_totals as it where invoice_number = '" + InvoiceNumber.ToString() + "') " +
                            " where custnum = @custnum and bonus_plan_member = 1";
 

@@ -27,7 +27,7 @@ namespace StoreClasses
         /// Counts items whose ID, or optionally ID2 or ID3, equals ItemID ignoring case. A return
         /// of -1 marks a failed query and is never a real count.
         /// </summary>
-        public int ScanCount(String ItemID, bool ScanID2, bool ScanID3)
+        public int ScanCount(String ItemID, bool ScanID2 = false, bool ScanID3 = false)
         {
             try
             {
@@ -944,7 +944,7 @@ namespace StoreClasses
                 {
                     ItemID = z.ItemNum,
                     NewQuantity = (int)z.In_Stock,
-                    UsedQuantity = (int)z.Used_In_Stock,
+                    UsedQuantity = (int)(z.Used_In_Stock ?? 0),
                     Category = z.Cat_ID,
                     Department = z.Dept_ID,
                     Description = z.ItemDesc1,

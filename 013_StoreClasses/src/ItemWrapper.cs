@@ -446,7 +446,7 @@ namespace StoreClasses
             {
                 if (db == null)
                 {
-                    db = EntityUtility.getEntities();
+                    db = dbconn ?? EntityUtility.getEntities();
                 }
 
                 // Comparing ToUpper on both sides makes the match case-insensitive whatever the
@@ -473,8 +473,8 @@ namespace StoreClasses
                 NewInStock = inv.In_Stock;
                 ReorderLevel = (int)inv.Reorder_Level;
                 ReorderQuantity = (int)inv.Reorder_Quantity;
-                CaseQuantity = (int)inv.CaseQuantity;
-                CaseCost = (decimal)inv.CaseCost;
+                CaseQuantity = inv.CaseQuantity ?? 0;
+                CaseCost = inv.CaseCost ?? 0;
                 Tax1 = inv.Tax_1;
                 Tax2 = inv.Tax_2;
                 Tax3 = inv.Tax_3;
@@ -585,7 +585,7 @@ namespace StoreClasses
         /// </summary>
         private void FillItem(Inventory inv, bool NewItem)
         {
-            inv.ItemNum = ItemID;
+            if (NewItem) inv.ItemNum = ItemID;
             inv.AltItemNum = ItemID2;
             inv.ISBN = ItemID3;
             inv.ItemName = ItemName;
@@ -715,8 +715,8 @@ namespace StoreClasses
                     db = EntityUtility.getEntities();
                 }
 
-                // The match ignores case, so an ItemID of "abc1" updates a stored "ABC1". FillItem
-                // then writes ItemNum back in the wrapper's casing.
+                // The match ignores case, so an ItemID of "abc1" updates a stored "ABC1", which
+                // keeps its stored casing.
                 if (db.Inventories.Count(x => x.ItemNum.ToUpper() == this.ItemID.ToUpper()) == 0)
                 {
                     // new Item

@@ -145,7 +145,7 @@ namespace StoreClasses
                                                                 Description2 = Inv.ItemDesc2,
                                                                 Name = Inv.ItemName,
                                                                NewQuantity = PODetails.Used ? 0 : (int )PODetails.Quan_Ordered,
-                                                               UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0,
+                                                               UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0,
                                                               };
                             // ToList runs the query at this point, so database errors surface here
                             // and are turned into a null result by the catch below.
@@ -165,8 +165,8 @@ namespace StoreClasses
                                 Description = Inv.ItemDesc1,
                                 Description2 = Inv.ItemDesc2,
                                 Name = Inv.ItemName,
-                                NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-                                UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0,
+                                NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+                                UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0,
                             };
                             lst.AddRange(queryItemID.ToList());
                             break;
@@ -184,8 +184,8 @@ namespace StoreClasses
                                                                   Description = Inv.ItemDesc1,
                                                                   Description2 = Inv.ItemDesc2,
                                                                   Name = Inv.ItemName,
-                                NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-                                UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0,
+                                NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+                                UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0,
                             };
                             lst.AddRange(queryName.ToList());
                             break;
@@ -205,8 +205,8 @@ namespace StoreClasses
                                                                    Description = Inv.ItemDesc1,
                                                                    Description2 = Inv.ItemDesc2,
                                                                    Name = Inv.ItemName,
-                                NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-                                UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0,
+                                NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+                                UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0,
                             };
                             lst.AddRange(queryDate.ToList());
                             break;
@@ -233,8 +233,8 @@ namespace StoreClasses
                                                             Description = Inv.ItemDesc1,
                                                             Description2 = Inv.ItemDesc2,
                                                             Name = Inv.ItemName,
-                            NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-                            UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0,
+                            NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+                            UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0,
                         };
                         lst.AddRange(queryD.ToList());
                         break;
@@ -252,8 +252,8 @@ namespace StoreClasses
                             Description = Inv.ItemDesc1,
                             Description2 = Inv.ItemDesc2,
                             Name = Inv.ItemName,
-                            NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-                            UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0,
+                            NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+                            UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0,
                         };
                         lst.AddRange(queryItemID.ToList());
                         break;
@@ -271,8 +271,8 @@ namespace StoreClasses
                             Description = Inv.ItemDesc1,
                             Description2 = Inv.ItemDesc2,
                             Name = Inv.ItemName,
-                            NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-                            UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0,
+                            NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+                            UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0,
                         };
                         lst.AddRange(queryName.ToList());
                         break;
@@ -290,8 +290,8 @@ namespace StoreClasses
                             Description = Inv.ItemDesc1,
                             Description2 = Inv.ItemDesc2,
                             Name = Inv.ItemName,
-                            NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-                            UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0,
+                            NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+                            UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0,
                         };
                         lst.AddRange(queryDate.ToList());
                         break;
@@ -336,8 +336,8 @@ namespace StoreClasses
                                                                 Description = Inv.ItemDesc1,
                                                                 Description2 = Inv.ItemDesc2,
                                                                 Name = Inv.ItemName,
-                                NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Received,
-                                UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Received : 0,
+                                NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Received ?? 0),
+                                UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Received ?? 0) : 0,
                             };
                             lst.AddRange(queryD.ToList());
                             break;
@@ -355,8 +355,8 @@ namespace StoreClasses
                                 Description = Inv.ItemDesc1,
                                 Description2 = Inv.ItemDesc2,
                                 Name = Inv.ItemName,
-                                NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Received,
-                                UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Received : 0,
+                                NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Received ?? 0),
+                                UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Received ?? 0) : 0,
                             };
                             lst.AddRange(queryItemID.ToList());
                             break;
@@ -374,8 +374,8 @@ namespace StoreClasses
                                 Description = Inv.ItemDesc1,
                                 Description2 = Inv.ItemDesc2,
                                 Name = Inv.ItemName,
-                                NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Received,
-                                UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Received : 0,
+                                NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Received ?? 0),
+                                UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Received ?? 0) : 0,
                             };
                             lst.AddRange(queryName.ToList());
                             break;
@@ -393,8 +393,8 @@ namespace StoreClasses
                                                                    Description = Inv.ItemDesc1,
                                                                    Description2 = Inv.ItemDesc2,
                                                                    Name = Inv.ItemName,
-                                NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Received,
-                                UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Received : 0,
+                                NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Received ?? 0),
+                                UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Received ?? 0) : 0,
                             };
                             lst.AddRange(queryDate.ToList());
                             break;
@@ -421,8 +421,8 @@ namespace StoreClasses
                             Description = Inv.ItemDesc1,
                             Description2 = Inv.ItemDesc2,
                             Name = Inv.ItemName,
-                            NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Received,
-                            UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Received : 0,
+                            NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Received ?? 0),
+                            UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Received ?? 0) : 0,
                         };
                         lst.AddRange(queryD.ToList());
                         break;
@@ -440,8 +440,8 @@ namespace StoreClasses
                             Description = Inv.ItemDesc1,
                             Description2 = Inv.ItemDesc2,
                             Name = Inv.ItemName,
-                            NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Received,
-                            UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Received : 0,
+                            NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Received ?? 0),
+                            UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Received ?? 0) : 0,
                         };
                         lst.AddRange(queryItemID.ToList());
                         break;
@@ -459,8 +459,8 @@ namespace StoreClasses
                             Description = Inv.ItemDesc1,
                             Description2 = Inv.ItemDesc2,
                             Name = Inv.ItemName,
-                            NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Received,
-                            UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Received : 0,
+                            NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Received ?? 0),
+                            UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Received ?? 0) : 0,
                         };
                         lst.AddRange(queryName.ToList());
                         break;
@@ -478,8 +478,8 @@ namespace StoreClasses
                             Description = Inv.ItemDesc1,
                             Description2 = Inv.ItemDesc2,
                             Name = Inv.ItemName,
-                            NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Received,
-                            UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Received : 0,
+                            NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Received ?? 0),
+                            UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Received ?? 0) : 0,
                         };
                         lst.AddRange(queryDate.ToList());
                         break;

@@ -72,10 +72,10 @@ namespace StoreClasses
 		public bool DeleteVendorReturn(int VendorReturnID)
 		{
 			// Check to make sure the return isn't being returned, if it is... it cannot be delted.
-			PurchaseOrderWrapper p = new PurchaseOrderWrapper(VendorReturnID);
-			// A return with any item received is never deleted, and nothing in the database is
+			VendorReturnWrapper p = new VendorReturnWrapper(VendorReturnID);
+			// A return with any item accepted is never deleted, and nothing in the database is
 			// touched in that case.
-			if (p.Items.Count(z => z.QuantityReceived > 0) > 0)
+			if (p.Items.Count(z => z.QuantityAccepted > 0) > 0)
 			{
 				return false;
 			}
@@ -83,10 +83,10 @@ namespace StoreClasses
 			// Go through and delete the return.
 			try
 			{
-				// ToList loads the matching PO_Details rows first, so their state is changed after
+				// ToList loads the matching Ret_Details rows first, so their state is changed after
 				// the query has finished. If no row matches, SaveChanges still runs and the method
 				// returns true.
-				foreach (var x in db.PO_Details.Where(z => z.PO_Number == VendorReturnID).ToList())
+				foreach (var x in db.Ret_Details.Where(z => z.Ret_Number == VendorReturnID).ToList())
 				{
 					db.Entry(x).State = System.Data.Entity.EntityState.Deleted;
 				}
@@ -136,8 +136,8 @@ namespace StoreClasses
 									 Name = Inv.ItemName,
 
 									 // Ordered Quantitites
-									 NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-									 UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0
+									 NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+									 UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0
 								 }).ToList());
 							break;
 						case VendorReturnSortBy.ItemID:
@@ -156,8 +156,8 @@ namespace StoreClasses
 									 Name = Inv.ItemName,
 
 									 // Ordered Quantitites
-									 NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-									 UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0
+									 NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+									 UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0
 								 }).ToList());
 							break;
 						case VendorReturnSortBy.Name:
@@ -176,8 +176,8 @@ namespace StoreClasses
 									 Name = Inv.ItemName,
 
 									 // Ordered Quantitites
-									 NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-									 UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0
+									 NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+									 UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0
 								 }).ToList());
 							break;
 						case VendorReturnSortBy.ReceivedDate:
@@ -196,8 +196,8 @@ namespace StoreClasses
 									 Name = Inv.ItemName,
 
 									 // Ordered Quantitites
-									 NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-									 UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0
+									 NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+									 UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0
 								 }).ToList());
 							break;
 					}
@@ -222,8 +222,8 @@ namespace StoreClasses
 									 Name = Inv.ItemName,
 
 									 // Ordered Quantitites
-									 NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-									 UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0
+									 NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+									 UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0
 								 }).ToList());
 							break;
 						case VendorReturnSortBy.ItemID:
@@ -242,8 +242,8 @@ namespace StoreClasses
 									 Name = Inv.ItemName,
 
 									 // Ordered Quantitites
-									 NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-									 UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0
+									 NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+									 UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0
 								 }).ToList());
 							break;
 						case VendorReturnSortBy.Name:
@@ -262,8 +262,8 @@ namespace StoreClasses
 									 Name = Inv.ItemName,
 
 									 // Ordered Quantitites
-									 NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-									 UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0
+									 NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+									 UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0
 								 }).ToList());
 							break;
 						case VendorReturnSortBy.ReceivedDate:
@@ -282,8 +282,8 @@ namespace StoreClasses
 									 Name = Inv.ItemName,
 
 									 // Ordered Quantitites
-									 NewQuantity = PODetails.Used ? 0 : (int)PODetails.Quan_Ordered,
-									 UsedQuantity = PODetails.Used ? (int)PODetails.Quan_Ordered : 0
+									 NewQuantity = PODetails.Used ? 0 : (int)(PODetails.Quan_Ordered ?? 0),
+									 UsedQuantity = PODetails.Used ? (int)(PODetails.Quan_Ordered ?? 0) : 0
 								 }).ToList());
 							break;
 					}

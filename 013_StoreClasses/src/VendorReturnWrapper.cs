@@ -78,6 +78,7 @@ namespace StoreClasses
                          VendorPartNumber = y.d.Vendor_Part_Number,
                          Used = y.d.Used,
                          QuantityReturned = (decimal)(y.d.Quan_Returned ?? 0),
+                         QuantityAccepted = (decimal)(y.d.Quan_Accepted ?? 0),
                          CostPer = y.d.CostPer
                      }).ToList();
         }
@@ -94,6 +95,10 @@ namespace StoreClasses
         public string VendorPartNumber { get; set; }
         public bool Used { get; set; }
         public decimal QuantityReturned { get; set; }
+        /// <summary>
+        /// How many the vendor has accepted; a return with any accepted line cannot be deleted.
+        /// </summary>
+        public decimal QuantityAccepted { get; set; }
         public decimal CostPer { get; set; }
     }
 }
