@@ -202,6 +202,26 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void PhysicalInventoryCountSetsStock()
+        {
+            var a = Item("PI-A", 5);
+            var b = Item("PI-B", 2);
+            a.Cat_ID = b.Cat_ID = "PIC";
+            a.Dept_ID = b.Dept_ID = "PID";
+            Add(a, b);
+            var pi = new PhysicalInventory();
+            Assert.True(pi.InitiatePhysicalInventory(new List<CategoryWrapper> { new CategoryWrapper { CategoryID = "PIC" } }, new List<DepartmentWrapper> { new DepartmentWrapper { DepartmentID = "PID" } }));
+            Assert.True(pi.CheckInProgress());
+            string errors = pi.ProcessCipherlab(new List<CipherlabItems> { new CipherlabItems { ItemID = "pi-a", Quantity = 3 }, new CipherlabItems { ItemID = "PI-X", Quantity = 1 } });
+            Assert.Contains("PI-X", errors);
+            Assert.Contains("PI-B", pi.GetDiscrepancyReport(false, new List<string> { "My Store" }));
+            Assert.True(pi.CompletePhysicalInventory());
+            Assert.False(pi.CheckInProgress());
+            Assert.Equal(3, new ItemWrapper("PI-A").NewInStock);
+            Assert.Equal(0, new ItemWrapper("PI-B").NewInStock);
+        }
+
+        [Fact]
         public void J15_StoreSettingsRoundTrip()
         {
             var s = new StoreWrapper(DatabasesFixture.Server);
