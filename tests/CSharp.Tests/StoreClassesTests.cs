@@ -222,6 +222,47 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void J14_VendorCatalogueSearchPagesAndFlagsStock()
+        {
+            // A BRE price book as 009's createBRETables.sql makes it, with three items.
+            if (Utilities.SQLServer.DBExists(DatabasesFixture.Server, "BRE") == 1) Utilities.Database.ExecuteSQL("DROP DATABASE [BRE]", DatabasesFixture.Server, "master");
+            Utilities.Database.ExecuteSQL("CREATE DATABASE [BRE]", DatabasesFixture.Server, "master");
+            try
+            {
+                Utilities.Database.ExecuteSQL("CREATE TABLE Items (UPC varchar(20) NULL, SKU varchar(20) NULL, Title varchar(100) NULL, Category_Abbr varchar(10) NULL, Category_Name varchar(50) NULL, " +
+                    "Used_Price_Complete money NOT NULL, Used_Price_Incomplete money NOT NULL, Credit_Buy_Price_Complete money NOT NULL, Credit_Buy_Price_Incomplete money NOT NULL, " +
+                    "Cash_Buy_Price_Complete money NOT NULL, Cash_Buy_Price_Incomplete money NOT NULL)", DatabasesFixture.Server, "BRE");
+                using (var conn = Utilities.Database.CreateConnection(DatabasesFixture.Server, "BRE", "", ""))
+                {
+                    conn.Open();
+                    foreach (var upc in new[] { "J14-1", "J14-2", "J14-3" })
+                    {
+                        var cmd = new System.Data.SqlClient.SqlCommand("insert into Items values (@upc, @upc, @title, 'NES', 'Nintendo', 10, 5, 4, 2, 3, 1)", conn);
+                        cmd.Parameters.AddWithValue("@upc", upc);
+                        cmd.Parameters.AddWithValue("@title", "Game " + upc);
+                        cmd.ExecuteNonQuery();
+                    }
+                }
+                Add(Item("J14-2", 4, null));
+                var vdf = new VendorDatabaseFunctions();
+                Assert.True(vdf.BREExists());
+                var f = new BREFilter { Title = "game", PageSize = 2, FillInventoryInformation = true };
+                var first = vdf.SearchBRE(ref f);
+                Assert.Equal(3, f.TotalRecords);
+                Assert.Equal(new[] { "J14-1", "J14-2" }, first.Select(z => z.UPC));
+                Assert.Equal(10, first[0].UsedPriceComplete);
+                Assert.True(first[1].ExistsInInventory);
+                Assert.Equal(4, first[1].NewStock);
+                f.StartRecord = 2;
+                Assert.Equal("J14-3", vdf.SearchBRE(ref f).Single().UPC);
+            }
+            finally
+            {
+                Utilities.Database.ExecuteSQL("DROP DATABASE [BRE]", DatabasesFixture.Server, "master");
+            }
+        }
+
+        [Fact]
         public void J15_StoreSettingsRoundTrip()
         {
             var s = new StoreWrapper(DatabasesFixture.Server);
