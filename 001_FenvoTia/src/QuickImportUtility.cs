@@ -77,7 +77,7 @@ namespace FenvoTia
                     case "VGPC":
                         return QuickImporter.GetFromVGPC(itemID, BaseItem, myMenuManager.CurrentStoreSettings.DatabaseServer, myMenuManager.StoreSettings.VGPCUseMajorRetailFeed, myMenuManager.StoreSettings.ImportBRECats);
                     case "Ingram Entertainment":
-                        return QuickImporter.GetFromIngent(itemID, BaseItem, myMenuManager.CurrentStoreSettings.DatabaseServer, myMenuManager.StoreSettings.VPDCats, myMenuManager.StoreSettings.VPDDepts);
+                        return QuickImporter.GetFromIngent(itemID, BaseItem, myMenuManager.CurrentStoreSettings.DatabaseServer, myMenuManager.StoreSettings.ImpIngramCats, myMenuManager.StoreSettings.ImpIngramDepts);
                     case "content@Ingram":
                         return QuickImporter.GetFromCWS(itemID, BaseItem, myMenuManager.CurrentStoreSettings.DatabaseServer);
                     case "STL":
@@ -85,7 +85,7 @@ namespace FenvoTia
                     case "AEC":
                         return QuickImporter.GetFromAEC(itemID, BaseItem, myMenuManager.CurrentStoreSettings.DatabaseServer, myMenuManager.StoreSettings.AECCats, myMenuManager.StoreSettings.AECDepts);
                     case "Superfile":
-                        return QuickImporter.GetFromSuperfile(itemID, BaseItem, myMenuManager.CurrentStoreSettings.DatabaseServer, false, false);
+                        return QuickImporter.GetFromSuperfile(itemID, BaseItem, myMenuManager.CurrentStoreSettings.DatabaseServer, myMenuManager.StoreSettings.SuperfileCats, myMenuManager.StoreSettings.SuperfileDepts);
                     case "Amazon":
                         return QuickImporter.GetFromAmazonMWS(itemID, myMenuManager.StoreSettings.AmazonAccessKeyID, myMenuManager.StoreSettings.AmazonSecretKeyID, myMenuManager.StoreSettings.AmazonMerchantID, myMenuManager.StoreSettings.AmazonMarketplaceID, BaseItem, myMenuManager.CurrentStoreSettings.DatabaseServer);
                 }
