@@ -708,7 +708,7 @@ namespace StoreClasses
                                     case "BonusPoints": file.Write(a.Num_Bonus_Points.ToString() + "\t"); break;
 
                                     case "IsRental": file.Write(a.IsRental.ToString() + "\t"); break;
-                                    case "Location": file.Write(a.Location.ToString() + "\t"); break;
+                                    case "Location": file.Write((a.Location ?? "").ToString() + "\t"); break;
                                     case "GraphicFile": file.Write((a.Graphicfile ?? "").ToString() + "\t"); break;
                                     case "StreetDate": file.Write(a.Streetdate.ToString() + "\t"); break;
                                     case "Internet": file.Write(a.Internet.ToString() + "\t"); break;

@@ -56,6 +56,11 @@ namespace CSharp.Tests
             var page = im.GetItemsPaged(new ItemFilter { QuickSearch = true, QuickSearchString = "J2-", PageSize = 2, StartRecord = 2 }, out count);
             Assert.Equal(3, count);
             Assert.Equal("J2-3", page.Single().ItemID);
+            string tsv = System.IO.Path.GetTempFileName();
+            Assert.True(im.WriteItemsTabDelimited(new ItemFilter { QuickSearch = true, QuickSearchString = "J2-" }, tsv, new List<string> { "ItemID", "Location" }));
+            Assert.Equal(4, System.IO.File.ReadAllLines(tsv).Length);
+            Assert.StartsWith("J2-1\t", System.IO.File.ReadAllLines(tsv)[1]);
+            System.IO.File.Delete(tsv);
             string upc = im.GenerateRandomUPC();
             Assert.Equal(12, upc.Length);
             Assert.Equal(ItemManagement.GetCheckDigit(upc.Substring(0, 11)), upc[11] - '0');
