@@ -39,7 +39,7 @@ namespace StoreClasses
         public bool DropShipFlag { get; set; }
         public bool BillToFlag { get; set; }
         public string StoreID { get; set; }
-        private List<IngramPOItem> Items { get; set; }
+        public List<IngramPOItem> Items { get; set; }
         #endregion
 
         #region CTOR
@@ -48,10 +48,7 @@ namespace StoreClasses
         /// that context's change tracking.
         /// </summary>
         private StoreClasses.Models.esc_v20Entities1 db =   EntityUtility.getEntities();
-        /// <summary>
-        /// The constructor is private, so only code inside this class can build an instance.
-        /// </summary>
-        private IngramPOSummary(int mPONumber)
+        public IngramPOSummary(int mPONumber)
         {
             // When no summary row matches, the properties keep their defaults (PONumber stays 0),
             // yet the item rows for the number are still loaded below.

@@ -158,7 +158,7 @@ namespace StoreClasses
         public DateTime PODNShipBeforeDate
         {
             get { return mdteDNShipBeforeDate; }
-            set { mdteDNShipBeforeDate = value; }
+            set { mblnDNSBD = true; mdteDNShipBeforeDate = value; }
         }
         public string POCustBillTo
         {
@@ -367,6 +367,7 @@ namespace StoreClasses
                 POItem.dblPrice = dblPrice;
                 POItem.strItemName = ItemName;
                 mPO_ItemInfo.Add(POItem);
+                mintNumLineItems++;
 
                 return true;
             }
@@ -403,11 +404,10 @@ namespace StoreClasses
                 // "1111111" with PO 42 gives "111111142" followed by six date digits.
                 POFileName = POStoreSAN + PONumber.ToString() + POCreationDate.ToString("MMddyy");
 
-                // The writer is opened before the "SC" suffix is appended, so the file on disk
-                // never carries "SC". Only the POFileName written into the ST record does.
-                objFile = new System.IO.StreamWriter(Path + POFileName);
+                // Type 3 orders carry "SC" in the file name and in the ST record.
                 if (POType == "3")
                     POFileName = POFileName + "SC";
+                objFile = new System.IO.StreamWriter(Path + POFileName);
                 //  Start building the ST segment.
                 strLine = strLine + "0000001" + POStoreSAN + "     " + PadString2(POStoreName, 13, 0);
                 strLine = strLine + POCreationDate.ToString("yyMMdd") + PadString2(POFileName, 22, 0);
@@ -459,7 +459,7 @@ namespace StoreClasses
                 {
                     lngSegmentCount = lngSegmentCount + 1;
                     lngHeaderCount = lngHeaderCount + 1;
-                    strLine = "12" + PadString2(lngSegmentCount.ToString(), 5, 1, '0') + PadString2(PONumber.ToString(), 22, 0) + PadString2(POCustCommInfo.Substring(52, 52), 51, 0);
+                    strLine = "12" + PadString2(lngSegmentCount.ToString(), 5, 1, '0') + PadString2(PONumber.ToString(), 22, 0) + PadString2(POCustCommInfo.Substring(51, Math.Min(51, POCustCommInfo.Length - 51)), 51, 0);
 
                     objFile.Write(strLine + (blnNewLine ? Environment.NewLine : ""));
                 }
@@ -493,7 +493,7 @@ namespace StoreClasses
                 lngQuantityTotal = 0;
                 lngCTPCount = 0;
 
-                for (intCount = 1; intCount <= mintNumLineItems; intCount++)
+                for (intCount = 0; intCount < mintNumLineItems; intCount++)
                 {
                     lngSegmentCount = lngSegmentCount + 1;
                     lngCTPCount = lngCTPCount + 1;
@@ -515,7 +515,7 @@ namespace StoreClasses
                         lngSegmentCount = lngSegmentCount + 1;
                         lngCTPCount = lngCTPCount + 1;
                         strLine = "41" + PadString2(lngSegmentCount.ToString(), 5, 1, '0') + PadString2(PONumber.ToString(), 22, 0);
-                        strLine = strLine + PadString2(mPO_ItemInfo[intCount].dblPrice.ToString().Substring(1), 8, 1, '0') + "      ";
+                        strLine = strLine + PadString2(mPO_ItemInfo[intCount].dblPrice.ToString(), 8, 1, '0') + "      ";
                         strLine = strLine + "                                     ";
 
                         objFile.Write(strLine + (blnNewLine == true ? Environment.NewLine : ""));
@@ -643,8 +643,12 @@ namespace StoreClasses
         /// These defaults fill the ST record's format version, receiver SAN and vendor flag. Both
         /// optional-date flags start false, so those HDR fields stay blank until set.
         /// </summary>
-        private IngramPOs()
+        public IngramPOs()
         {
+            mPO_ItemInfo = new List<POItemInfoType>();
+            mACK_ItemInfo = new List<ACKItemInfoType>();
+            mstrPromoCode = "";
+            mstrCustCommInfo = "";
             mlngPOFulfil = 0;
             mintNumLineItems = 0;
             POFormatVer = "F01";
@@ -705,7 +709,7 @@ namespace StoreClasses
 
         }
 
-        private List<IngramPOAItem> Items { get; set; }
+        public List<IngramPOAItem> Items { get; set; }
         public int PONumber { get; set; }
         public string POStatus { get; set; }
         public string VendorMessage { get; set; }
@@ -749,8 +753,8 @@ namespace StoreClasses
                 /// Remove all current items for this PO
                 db.Database.ExecuteSqlCommand("delete from ingram_poa_items where po_number = {0}", this.PONumber.ToString());
 
-                // Items is filled only by the constructor, so this writes back the rows loaded for
-                // this PO, each with its own PONumber.
+                // Writes back the rows loaded for this PO and those the caller added, each with its
+                // own PONumber.
                 foreach (IngramPOAItem X in Items)
                 {
                     Models.Ingram_POA_Items Item = new Models.Ingram_POA_Items()

@@ -227,6 +227,36 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void J11_IngramOrderFileHasOneLineRecordPerItem()
+        {
+            string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "j11-" + Guid.NewGuid().ToString("N")) + System.IO.Path.DirectorySeparatorChar;
+            System.IO.Directory.CreateDirectory(dir);
+            var po = new IngramPOs { POStoreSAN = "1234567", PONumber = 42, POCreationDate = new DateTime(2026, 3, 4), POOrderDate = new DateTime(2026, 3, 4), POStoreName = "My Store",
+                POCustBillTo = "", POBOCode = "N", POShipToAcc = "", POType = "1", POOrderType = "", POWareHouseCode = "", POBOHoldRelease = "", POConfType = "", POShipToPassword = "", POShippingInstr = "" };
+            Assert.True(po.AddItem("9780001", 2, 12.5));
+            Assert.True(po.AddItem("9780002", 3));
+            Assert.Equal(1, po.CreateOrderFile("My Store", dir));
+            var lines = System.IO.File.ReadAllLines(dir + "123456742030426");
+            Assert.Equal(new[] { "00", "10", "21", "40", "41", "40", "50", "90" }, lines.Select(l => l.Substring(0, 2)));
+            Assert.Contains("9780002", lines[5]);
+            Assert.Contains("12.5", lines[4]);
+            // Two lines, five items in all.
+            Assert.Equal("0000000002" + "0000000005", lines[6].Substring(34, 20));
+            System.IO.Directory.Delete(dir, true);
+        }
+
+        [Fact]
+        public void J12_IngramAcknowledgementIsSavedWithItems()
+        {
+            var ack = new IngramPOASummary(1201) { PONumber = 1201, POStatus = "AC", VendorMessage = "ok", StoreID = "1001" };
+            ack.Items.Add(new IngramPOAItem { PONumber = 1201, LineItem = 1, ItemNum = "9780001", POAStatus = "IA", QuanOrdered = 2 });
+            Assert.True(ack.SaveOrUpdate());
+            var back = new IngramPOASummary(1201);
+            Assert.Equal("AC", back.POStatus);
+            Assert.Equal("9780001", back.Items.Single().ItemNum);
+        }
+
+        [Fact]
         public void J14_VendorCatalogueSearchPagesAndFlagsStock()
         {
             // A BRE price book as 009's createBRETables.sql makes it, with three items.
