@@ -410,7 +410,7 @@ namespace StoreClasses
             try
             {
                 List<InvoiceItemWrapper> ToReturn = new List<InvoiceItemWrapper>();
-                ToReturn = db.Invoice_Itemized.Where(z => z.Invoice_Number == InvoiceToRetrieve)
+                ToReturn = db.Invoice_Itemized.Where(z => z.Invoice_Number == InvoiceToRetrieve).AsEnumerable()
                            .Select(z => new InvoiceItemWrapper()
                            {
                                CashTrade = z.CashTrade ?? false,
@@ -427,7 +427,7 @@ namespace StoreClasses
                                PrepayAmount = z.PrepayAmount,
                                Price = z.PricePer,
                                PromotionID = z.Promotion_ID.ToString() ?? "",
-                               Quantity = (int)z.Quantity,
+                               Quantity = (decimal)z.Quantity,
                                SerialNumber = z.Serial_Num,
                                SpecialOrderID = z.SO_Num,
                                Tax1 = z.Tax1Per,

@@ -197,10 +197,6 @@ namespace StoreClasses
             Station_ID = sWorking.Station_ID;
             Stock_Prompt = sWorking.Stock_Prompt;
             Store_ID = sWorking.Store_ID;
-            // This runs after the "Cutter" row was read, so the cutter flag always comes from
-            // Epson_Cutter_Port, never from that row. Any value other than exactly "None" gives
-            // true, and the comparison is case-sensitive.
-            UseReceiptCutter = sWorking.Epson_Cutter_Port == "None" ? false : true;
         }
         /// <summary>
         /// Builds a default label design name from the store-wide LABELPRINTER and LABELSTYLE

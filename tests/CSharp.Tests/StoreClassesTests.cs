@@ -135,15 +135,15 @@ namespace CSharp.Tests
             Add(item,
                 new Customer { CustNum = "J7C", Since = DateTime.Now, Acct_Balance = 50, Bonus_Points = 100, Bonus_Plan_Member = true },
                 new Invoice_Totals { Invoice_Number = 7001, CustNum = "J7C", DateTime = DateTime.Now, Status = "C", Payment_Method = "CA", Total_Price = 20, Grand_Total = 20, OA_Amount = 10, CA_Amount = 10 },
-                new Invoice_Itemized { Invoice_Number = 7001, LineNum = 1, ItemNum = "J7-I", Quantity = 2, PricePer = 5 },
+                new Invoice_Itemized { Invoice_Number = 7001, LineNum = 1, ItemNum = "J7-I", Quantity = 2.5, PricePer = 4 },
                 new Invoice_Itemized { Invoice_Number = 7001, LineNum = 2, ItemNum = "J7-I", Quantity = 1, PricePer = 10, Used_Item = true });
-            Assert.Equal(2, new InvoiceManagement().GetItems(7001).Count);
+            Assert.Equal(new[] { 2.5M, 1M }, new InvoiceManagement().GetItems(7001).OrderBy(z => z.LineNumber).Select(z => z.Quantity));
             string msg;
             Assert.True(InvoiceManagement.CheckBeforeVoidInvoice(7001, out msg), msg);
             Assert.True(InvoiceManagement.VoidInvoice(7001, false, false));
             var db = EntityUtility.getEntities();
             var inv = db.Inventories.Single(z => z.ItemNum == "J7-I");
-            Assert.Equal(5, inv.In_Stock);
+            Assert.Equal(5.5, inv.In_Stock);
             Assert.Equal(2, inv.Used_In_Stock);
             var cust = db.Customers.Single(z => z.CustNum == "J7C");
             Assert.Equal(40, cust.Acct_Balance);
@@ -159,6 +159,20 @@ namespace CSharp.Tests
             string msg;
             Assert.False(InvoiceManagement.CheckBeforeVoidInvoice(7002, out msg));
             Assert.Contains("older", msg);
+        }
+
+        [Fact]
+        public void J7_VoidIsRefusedWhenAGiftCardWouldGoNegative()
+        {
+            Add(new Invoice_Totals { Invoice_Number = 7003, DateTime = DateTime.Now, Status = "C" });
+            var card = new StoreClasses.GiftCard("J7-GC") { Balance = 5, DateCreated = DateTime.Now, OriginalInvoiceID = 7003 };
+            Assert.True(card.SaveOrUpdate());
+            Assert.True(new GiftTransaction { GiftCardID = "J7-GC", InvoiceID = 7003, TransType = "SL", Amount = 25, EndBalance = 25, TransactionDate = DateTime.Now }.SaveOrUpdate());
+            Assert.Equal("J7-GC", new GiftCardManagement().GiftCardSearch(new GiftCardFilter { OriginalInvoice = 7003 }).Single().GiftCardID);
+            Assert.Single(GiftTransactionManagement.GetGiftTransactionsForGiftCardID("J7-GC"));
+            string msg;
+            Assert.False(InvoiceManagement.CheckBeforeVoidInvoice(7003, out msg));
+            Assert.Contains("gift card", msg);
         }
 
         [Fact]
@@ -318,8 +332,10 @@ namespace CSharp.Tests
             var s = new StationWrapper(DatabasesFixture.Server, "1");
             s.ReceiptPrinter = "Receipt1";
             s.StoreIP = "127.0.0.1";
+            s.UseReceiptCutter = false;
             Assert.True(s.SaveOrUpdate());
             var back = new StationWrapper(DatabasesFixture.Server, "1");
+            Assert.False(back.UseReceiptCutter);
             Assert.Equal("Receipt1", back.ReceiptPrinter);
             Assert.Equal("127.0.0.1", back.StoreIP);
         }
