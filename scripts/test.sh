@@ -22,7 +22,10 @@ dotnet build Enterprise.sln -c Debug -nologo -v q -clp:NoSummary
 pkill -f "SqlServer.dll $ROOT/.data/test" 2>/dev/null && sleep 1 || true
 rm -rf "$ROOT/.data/test"
 bash stubs/SqlServer/start.sh "$ROOT/.data/test"
-trap 'pkill -f "SqlServer.dll $ROOT/.data/test" || true' EXIT
+# The host stand-ins of the web services, each on its own data folder that the tests fill.
+export INGRAM_CWS_DATA=$ROOT/.data/test/ingram
+bash stubs/IngramCWS/start.sh "$INGRAM_CWS_DATA" 8731
+trap 'pkill -f "SqlServer.dll $ROOT/.data/test" || true; pkill -f "IngramCWS.dll $INGRAM_CWS_DATA" || true' EXIT
 
 NUGET_PACKAGES=${NUGET_PACKAGES:-$HOME/.nuget/packages}
 RUNNER=$NUGET_PACKAGES/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe

@@ -519,8 +519,8 @@ End Class
 <System.Diagnostics.DebuggerStepThroughAttribute(),  _
  System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")>  _
 Public Class companionSoapClient
-    Inherits System.ServiceModel.ClientBase(Of CWS.CWSReference.companionSoap)
-    Implements CWS.CWSReference.companionSoap
+    Inherits System.ServiceModel.ClientBase(Of Global.CWS.CWSReference.companionSoap)
+    Implements Global.CWS.CWSReference.companionSoap
     
     ''' <summary>
     ''' Reads the endpoint for this contract from configuration. ClientBase throws if the
