@@ -20,12 +20,15 @@ id -nG | grep -qw Administrators || usermod -aG Administrators "$(id -un)"
 dotnet build Enterprise.sln -c Debug -nologo -v q -clp:NoSummary
 # The SQL Server stand-in, on a fresh data folder.
 pkill -f "SqlServer.dll $ROOT/.data/test" 2>/dev/null && sleep 1 || true
+pkill -f "(IngramCWS|AmazonMWS).dll $ROOT/.data/test" 2>/dev/null && sleep 1 || true
 rm -rf "$ROOT/.data/test"
 bash stubs/SqlServer/start.sh "$ROOT/.data/test"
 # The host stand-ins of the web services, each on its own data folder that the tests fill.
 export INGRAM_CWS_DATA=$ROOT/.data/test/ingram
+export AMAZON_MWS_DATA=$ROOT/.data/test/amazon
+trap 'pkill -f "SqlServer.dll $ROOT/.data/test" || true; pkill -f "IngramCWS.dll $INGRAM_CWS_DATA" || true; pkill -f "AmazonMWS.dll $AMAZON_MWS_DATA" || true' EXIT
 bash stubs/IngramCWS/start.sh "$INGRAM_CWS_DATA" 8731
-trap 'pkill -f "SqlServer.dll $ROOT/.data/test" || true; pkill -f "IngramCWS.dll $INGRAM_CWS_DATA" || true' EXIT
+bash stubs/AmazonMWS/start.sh "$AMAZON_MWS_DATA" 8732
 
 NUGET_PACKAGES=${NUGET_PACKAGES:-$HOME/.nuget/packages}
 RUNNER=$NUGET_PACKAGES/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe
