@@ -4,7 +4,8 @@ Imports Xunit
 
 ''' <summary>
 ''' CWS.CWS against the Ingram companion stand-in (started by the test command; its data folder is
-''' INGRAM_CWS_DATA), with the store's Ingram account in ESC_V20 as the quick import reads it.
+''' INGRAM_CWS_DATA), with the store's Ingram account in ESC_V20. The lookup itself is tested through
+''' QuickImporter.GetFromCWS (CSharp.Tests QuickImporterTests).
 ''' </summary>
 Public Class CWSTests
 
@@ -14,10 +15,6 @@ Public Class CWSTests
         Assert.True(Utilities.SQLServer.CheckDB(Server))
         Dim data As String = Environment.GetEnvironmentVariable("INGRAM_CWS_DATA")
         File.WriteAllLines(Path.Combine(data, "accounts.tsv"), {"20123" & vbTab & "s3cret"})
-        File.WriteAllLines(Path.Combine(data, "products.tsv"), {
-            "EAN	ISBN	UPC	Title	Contributor	Category	Format	Publisher	PubDate	Status	ListPrice",
-            "9780306406157	0306406152		The Quiet Garden	Ann Lee	GAR0001	Paperback	Hill Press	2019-04-02	Active	14.95",
-            "9781234567897	1234567897	012345678905	Garden Birds	Tom Ray	NAT0002	Hardcover	Vale Books	2020-09-15	Active	24.00"})
     End Sub
 
     Private Shared Sub SetAccount(ByVal user As String, ByVal password As String)
@@ -31,33 +28,11 @@ Public Class CWSTests
         End Using
     End Sub
 
-    ''' <summary>As QuickImporter.GetFromCWS: query types 1 to 4 in turn until one finds the item.</summary>
-    Private Shared Function Lookup(ByVal cwsobj As CWS.CWS, ByVal itemid As String) As String
-        Dim strRet As String = ""
-        Dim i As Integer = 1
-        While i < 5 AndAlso strRet = ""
-            strRet = cwsobj.QuickSearch(itemid, i)
-            i += 1
-        End While
-        Return strRet
-    End Function
-
     <Fact>
-    Public Sub QuickSearchFindsTheItemByEanIsbnOrUpcWithTheStoresAccount()
+    Public Sub InitializeWithTestLoginTellsWhetherTheServiceTakesTheStoresAccount()
         SetAccount("20123", "s3cret")
-        Dim cwsobj As New CWS.CWS()
-        cwsobj.Initialize(Server, "ESC_V20", True, "sa", "YOUR_DB_PASSWORD", False, False)
-
-        Assert.Equal("9780306406157|0306406152||The Quiet Garden|Ann Lee|GAR0001|Paperback|Hill Press|2019-04-02|Active|14.95", Lookup(cwsobj, "0306406152"))
-        Assert.Equal("9781234567897", Lookup(cwsobj, "012345678905").Split("|"c)(0))
-        Assert.Equal("", Lookup(cwsobj, "9999999999999"))
-    End Sub
-
-    <Fact>
-    Public Sub AnAccountTheServiceRefusesFailsTheLoginAndTheSearch()
+        Assert.True(New CWS.CWS().Initialize(Server, "ESC_V20", True, "sa", "YOUR_DB_PASSWORD", False, True))
         SetAccount("20123", "wrong")
-        Dim cwsobj As New CWS.CWS()
-        Assert.False(cwsobj.Initialize(Server, "ESC_V20", True, "sa", "YOUR_DB_PASSWORD", False, True))
-        Assert.ThrowsAny(Of Exception)(Function() cwsobj.QuickSearch("0306406152", 2))
+        Assert.False(New CWS.CWS().Initialize(Server, "ESC_V20", True, "sa", "YOUR_DB_PASSWORD", False, True))
     End Sub
 End Class
