@@ -486,7 +486,7 @@ namespace StoreClasses
         {
             try
             {
-                DataSet ds = Utilities.Database.GetDataSet("select * from products where upc = '" + SqlText(itemid) + "'", ServerName, "STL", "sa", "YOUR_DB_PASSWORD");
+                DataSet ds = Utilities.Database.GetDataSet("select * from products where ean = '" + SqlText(itemid) + "' or [ISBN/UPC] = '" + SqlText(itemid) + "'", ServerName, "STL", "sa", "YOUR_DB_PASSWORD");
                 if (ds.Tables[0].Rows.Count == 0)
                 {
                     return null;

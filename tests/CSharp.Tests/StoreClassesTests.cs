@@ -273,25 +273,11 @@ namespace CSharp.Tests
         [Fact]
         public void J14_VendorCatalogueSearchPagesAndFlagsStock()
         {
-            // A BRE price book as 009's createBRETables.sql makes it, with three items.
-            if (Utilities.SQLServer.DBExists(DatabasesFixture.Server, "BRE") == 1) Utilities.Database.ExecuteSQL("DROP DATABASE [BRE]", DatabasesFixture.Server, "master");
-            Utilities.Database.ExecuteSQL("CREATE DATABASE [BRE]", DatabasesFixture.Server, "master");
+            // A BRE price book made by 009's scripts, with three items.
+            QuickImporterTests.CreateCatalogue("BRE", "createBRETables.sql", string.Concat(new[] { "J14-1", "J14-2", "J14-3" }.Select(upc =>
+                "insert into Items values ('" + upc + "', '" + upc + "', 'Game " + upc + "', 'NES', 'Nintendo', 10, 5, 4, 2, 3, 1); ")));
             try
             {
-                Utilities.Database.ExecuteSQL("CREATE TABLE Items (UPC varchar(20) NULL, SKU varchar(20) NULL, Title varchar(100) NULL, Category_Abbr varchar(10) NULL, Category_Name varchar(50) NULL, " +
-                    "Used_Price_Complete money NOT NULL, Used_Price_Incomplete money NOT NULL, Credit_Buy_Price_Complete money NOT NULL, Credit_Buy_Price_Incomplete money NOT NULL, " +
-                    "Cash_Buy_Price_Complete money NOT NULL, Cash_Buy_Price_Incomplete money NOT NULL)", DatabasesFixture.Server, "BRE");
-                using (var conn = Utilities.Database.CreateConnection(DatabasesFixture.Server, "BRE", "", ""))
-                {
-                    conn.Open();
-                    foreach (var upc in new[] { "J14-1", "J14-2", "J14-3" })
-                    {
-                        var cmd = new System.Data.SqlClient.SqlCommand("insert into Items values (@upc, @upc, @title, 'NES', 'Nintendo', 10, 5, 4, 2, 3, 1)", conn);
-                        cmd.Parameters.AddWithValue("@upc", upc);
-                        cmd.Parameters.AddWithValue("@title", "Game " + upc);
-                        cmd.ExecuteNonQuery();
-                    }
-                }
                 Add(Item("J14-2", 4, null));
                 var vdf = new VendorDatabaseFunctions();
                 Assert.True(vdf.BREExists());
@@ -307,7 +293,7 @@ namespace CSharp.Tests
             }
             finally
             {
-                Utilities.Database.ExecuteSQL("DROP DATABASE [BRE]", DatabasesFixture.Server, "master");
+                QuickImporterTests.DropCatalogues("BRE");
             }
         }
 
