@@ -85,11 +85,11 @@ Public Class frmDailySchedule
                 ' new start, so shifts that only touch (one ends at 12:00, the next starts at
                 ' 12:00) are allowed. The row being edited is excluded by its ScheduleID so it
                 ' cannot clash with itself.
-                If DBUtility.ExecuteCount("select * from schedule where type = 'L' and cashier_id = '" & cboCashiers.Text.Replace("'", "''") & "' and startdatetime < '" & lblDateToView.Text & " " & dtpEndTime.Value.ToString("HH:mm:ss") & "' and enddatetime > '" & lblDateToView.Text & " " & dtpStartTime.Value.ToString("HH:mm:ss") & "' and scheduleid <> " & FirstGrid.SelectedRows(0).Cells("ScheduleID").Value.ToString, myConn) > 0 Then
+                If DBUtility.ExecuteCount("select count(*) from schedule where type = 'L' and cashier_id = '" & cboCashiers.Text.Replace("'", "''") & "' and startdatetime < '" & lblDateToView.Text & " " & dtpEndTime.Value.ToString("HH:mm:ss") & "' and enddatetime > '" & lblDateToView.Text & " " & dtpStartTime.Value.ToString("HH:mm:ss") & "' and scheduleid <> " & FirstGrid.SelectedRows(0).Cells("ScheduleID").Value.ToString, myConn) > 0 Then
                     MsgBox("This shift would overlap with another shift for the same cashier.", MsgBoxStyle.Exclamation, "Error")
                     Exit Sub
                 End If
-            ElseIf DBUtility.ExecuteCount("select * from schedule where type = 'L' and cashier_id = '" & cboCashiers.Text.Replace("'", "''") & "' and startdatetime < '" & lblDateToView.Text & " " & dtpEndTime.Value.ToString("HH:mm:ss") & "' and enddatetime > '" & lblDateToView.Text & " " & dtpStartTime.Value.ToString("HH:mm:ss") & "'", myConn) > 0 Then
+            ElseIf DBUtility.ExecuteCount("select count(*) from schedule where type = 'L' and cashier_id = '" & cboCashiers.Text.Replace("'", "''") & "' and startdatetime < '" & lblDateToView.Text & " " & dtpEndTime.Value.ToString("HH:mm:ss") & "' and enddatetime > '" & lblDateToView.Text & " " & dtpStartTime.Value.ToString("HH:mm:ss") & "'", myConn) > 0 Then
                 MsgBox("This shift would overlap with another shift for the same cashier.", MsgBoxStyle.Exclamation, "Error")
                 Exit Sub
             End If

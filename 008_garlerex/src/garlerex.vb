@@ -53,14 +53,15 @@ Public Class garlerex
                 Return False
             Else
                 Dim strEntireFileImport As New IO.StreamReader(fd.OpenFile())
-                Dim Config As CsvConfiguration = New CsvConfiguration
+                Dim Config As CsvHelper.Configuration.Configuration = New CsvHelper.Configuration.Configuration
                 Config.Delimiter = ","
                 Config.HasHeaderRecord = True
-                Config.SkipEmptyRecords = True
+                Config.ShouldSkipRecord = Function(Fields) Fields.All(Function(f) f = "")
                 Dim Conn As New SqlConnection("Persist Security Info=False;Integrated Security=true;Server=" & ServerName & ";Database=" & DatabaseName)
                 DBUtility.ExecuteNonQuery("truncate table spreadsheetimport", Conn)
                 Dim Table As New DataClassSQL("Select * from SpreadsheetImport where 0 = 1", "SpreadsheetImport", Conn, True)
                 Dim Reader As New CsvReader(strEntireFileImport, Config)
+                Reader.Read() : Reader.ReadHeader()
                 Dim NewLine As DataRow
                 While Reader.Read
                     NewLine = Table.Table.NewRow
@@ -133,7 +134,7 @@ Public Class garlerex
     Private Function SendLeadsOnline(InvoiceNumber As String, StoreNumber As Integer, UserName As String, Password As String, ServerName As String, DatabaseName As String) As Boolean
         Dim bind As New BasicHttpBinding(BasicHttpSecurityMode.Transport)
         bind.Name = "ticketWSSoap"
-        Dim ep As New EndpointAddress("https://www.leadsonline.com/leads/ws/pawn/ticketWS.asmx")
+        Dim ep As New EndpointAddress(My.Settings.LeadsOnlineAddress)
         Dim WS As New ticketWS.ticketWSSoapClient(bind, ep)
         Try
             Dim Login As New ticketWS.LoginInfo
@@ -223,10 +224,10 @@ Public Class garlerex
     End Function
 
     Private Function CSVFileToDB(CSVFileName As String, DestinationTable As String, Database As String, Servername As String) As Boolean
-        Dim Config As CsvConfiguration = New CsvConfiguration
+        Dim Config As CsvHelper.Configuration.Configuration = New CsvHelper.Configuration.Configuration
         Config.Delimiter = ","
         Config.HasHeaderRecord = True
-        Config.SkipEmptyRecords = True
+        Config.ShouldSkipRecord = Function(Fields) Fields.All(Function(f) f = "")
         Dim strEntireFileImport As New IO.StreamReader(CSVFileName)
         Dim Reader As New CsvReader(strEntireFileImport, Config)
         Return False
@@ -350,7 +351,7 @@ Public Class garlerex
             End If
             Cashiers.Add(ci)
         Next
-        DS = DBClasses.DBUtility.GetDataset("select * from schedule where type = 'C' and startdatetime > '" & StartDate & "' and enddatetime < '" & EndDate & "' and numminutes is not null order by cashier_id asc", "Schedule", Conn)
+        DS = DBClasses.DBUtility.GetDataset("select * from schedule where type = 'C' and startdatetime >= '" & StartDate & "' and enddatetime <= '" & EndDate & "' and numminutes is not null order by cashier_id asc", "Schedule", Conn)
         For Each dr As DataRow In DS.Tables(0).Rows
             If MinuteTotals.Exists(Function(x) (x.CashierID.ToUpper = dr("cashier_id").ToString.ToUpper)) Then
                 MinuteTotals.First(Function(x) x.CashierID.ToUpper = dr("cashier_id").ToString.ToUpper).Minutes += CInt(dr("numminutes"))
@@ -563,11 +564,11 @@ Public Class garlerex
             Dim Commandstr As String
             Dim File As String
             If Suspect Then
-                File = Directory + "\Suspect_ESC_V20_" & Format(Now, "yyyy-MM-dd_hh-mm-ss.bak")
+                File = Directory + "\Suspect_" & DatabaseName & "_" & Format(Now, "yyyy-MM-dd_HH-mm-ss.bak")
             Else
-                File = Directory + "\ESC_V20_" & Format(Now, "yyyy-MM-dd_hh-mm-ss.bak")
+                File = Directory + "\" & DatabaseName & "_" & Format(Now, "yyyy-MM-dd_HH-mm-ss.bak")
             End If
-            Commandstr = "backup database ESC_V20 to DISK = '" & File.Replace("'", "''") & "' with init"
+            Commandstr = "backup database [" & DatabaseName.Replace("]", "]]") & "] to DISK = '" & File.Replace("'", "''") & "' with init"
             Dim Conn As New SqlConnection("Persist Security Info=False;Integrated Security=false;user id=sa;Password=YOUR_SA_PASSWORD;Database=" & DatabaseName & ";Server=" & ServerName)
             DBUtility.ExecuteNonQuery(Commandstr, Conn)
         Catch ex As Exception
