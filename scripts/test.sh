@@ -6,7 +6,7 @@ cd "$(dirname "$0")/.."
 ROOT=$PWD
 
 need=()
-for p in mono-complete xvfb xauth gss-ntlmssp; do dpkg -s "$p" >/dev/null 2>&1 || need+=("$p"); done
+for p in mono-complete xvfb xauth gss-ntlmssp python3-pyftpdlib python3-aiosmtpd openssl ca-certificates gcc libc6-dev; do dpkg -s "$p" >/dev/null 2>&1 || need+=("$p"); done
 if [ ${#need[@]} -gt 0 ]; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null
@@ -18,6 +18,11 @@ export NTLM_USER_FILE=$ROOT/stubs/ntlm_users
 getent group Administrators >/dev/null || groupadd Administrators
 id -nG | grep -qw Administrators || usermod -aG Administrators "$(id -un)"
 dotnet build Enterprise.sln -c Debug -nologo -v q -clp:NoSummary
+# Hosts of 008_garlerex: the printer stand-in (winspool for RawPrinterHelper) and a local event log.
+bash stubs/Printer/build.sh
+export LD_LIBRARY_PATH=$ROOT/stubs/Printer${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}
+rm -rf "$ROOT/.data/eventlog"
+export MONO_EVENTLOG_TYPE=local:$ROOT/.data/eventlog
 # The SQL Server stand-in, on a fresh data folder.
 pkill -f "SqlServer.dll $ROOT/.data/test" 2>/dev/null && sleep 1 || true
 rm -rf "$ROOT/.data/test"

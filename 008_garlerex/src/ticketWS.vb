@@ -8,9 +8,9 @@ Imports System.Xml.Serialization
 'that SendLeadsOnline fills, with only the members it uses.
 Namespace ticketWS
 
-    <ServiceContract([Namespace]:="http://www.leadsonline.com/", ConfigurationName:="ticketWS.ticketWSSoap"), XmlSerializerFormat>
+    <ServiceContract([Namespace]:="http://www.leadsonline.com/", ConfigurationName:="ticketWS.ticketWSSoap")>
     Public Interface ticketWSSoap
-        <OperationContract(Action:="http://www.leadsonline.com/SubmitTransaction", ReplyAction:="*")>
+        <OperationContract(Action:="http://www.leadsonline.com/SubmitTransaction", ReplyAction:="*"), XmlSerializerFormat>
         Sub SubmitTransaction(login As LoginInfo, ticket As Ticket)
     End Interface
 

@@ -26,7 +26,10 @@ sealed partial class Session
         {
             var name = t[i + 1].S;
             if (Server.Canonical(name) != null) throw new SqlError(1801, $"Database '{name}' already exists. Choose a different database name.");
-            Server.CreateDb(name); DoneCount(0, 0, false); return;
+            // FOR ATTACH takes the first file given (a database file this server wrote, e.g. a backup) as the database.
+            if (Find(t, "ATTACH") > 0) Server.RestoreDb(name, Server.MapPath(PathArg(t, t.FindIndex(k => k.Is("FILENAME")))));
+            else Server.CreateDb(name);
+            DoneCount(0, 0, false); return;
         }
         colTypes = null;
         if (what == "TABLE") { CreateTable(t, i + 1); DoneCount(0, 0, false); return; }

@@ -129,12 +129,11 @@ static class Server
         }
     }
 
-    /// <summary>A Windows path as the server's folder layout sees it: C:\x\y -> {data}/drives/c/x/y; Unix paths stay.</summary>
+    /// <summary>A Windows path as the server's folder layout sees it: C:\x\y -> {data}/drives/c/x/y; Unix paths stay (with \ read as /).</summary>
     public static string MapPath(string p)
     {
-        p = (p ?? "").Trim();
-        if (p.StartsWith("/")) return p;
-        p = p.Replace('\\', '/');
+        p = (p ?? "").Trim().Replace('\\', '/');
+        if (p.StartsWith("/") && !p.StartsWith("//")) return p;
         var m = Regex.Match(p, "^([A-Za-z]):/?(.*)$");
         if (m.Success) return Path.Combine(DataDir, "drives", m.Groups[1].Value.ToLowerInvariant(), m.Groups[2].Value);
         if (p.StartsWith("//")) return Path.Combine(DataDir, "unc", p.TrimStart('/'));
