@@ -22,22 +22,22 @@ Partial Class frmLaborScheduler
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.calSchedule = New System.Windows.Forms.MonthCalendar()
+        Me.dtpDay = New System.Windows.Forms.DateTimePicker()
         Me.btnViewDay = New System.Windows.Forms.Button()
         Me.btnOptions = New System.Windows.Forms.Button()
         Me.btnClose = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
-        'calSchedule
+        'dtpDay
         '
-        Me.calSchedule.Location = New System.Drawing.Point(12, 12)
-        Me.calSchedule.MaxSelectionCount = 1
-        Me.calSchedule.Name = "calSchedule"
-        Me.calSchedule.TabIndex = 0
+        Me.dtpDay.Location = New System.Drawing.Point(12, 12)
+        Me.dtpDay.Name = "dtpDay"
+        Me.dtpDay.Size = New System.Drawing.Size(237, 20)
+        Me.dtpDay.TabIndex = 0
         '
         'btnViewDay
         '
-        Me.btnViewDay.Location = New System.Drawing.Point(12, 186)
+        Me.btnViewDay.Location = New System.Drawing.Point(12, 44)
         Me.btnViewDay.Name = "btnViewDay"
         Me.btnViewDay.Size = New System.Drawing.Size(75, 23)
         Me.btnViewDay.TabIndex = 1
@@ -46,7 +46,7 @@ Partial Class frmLaborScheduler
         '
         'btnOptions
         '
-        Me.btnOptions.Location = New System.Drawing.Point(93, 186)
+        Me.btnOptions.Location = New System.Drawing.Point(93, 44)
         Me.btnOptions.Name = "btnOptions"
         Me.btnOptions.Size = New System.Drawing.Size(75, 23)
         Me.btnOptions.TabIndex = 2
@@ -55,7 +55,7 @@ Partial Class frmLaborScheduler
         '
         'btnClose
         '
-        Me.btnClose.Location = New System.Drawing.Point(174, 186)
+        Me.btnClose.Location = New System.Drawing.Point(174, 44)
         Me.btnClose.Name = "btnClose"
         Me.btnClose.Size = New System.Drawing.Size(75, 23)
         Me.btnClose.TabIndex = 3
@@ -66,11 +66,11 @@ Partial Class frmLaborScheduler
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(262, 221)
+        Me.ClientSize = New System.Drawing.Size(262, 79)
         Me.Controls.Add(Me.btnClose)
         Me.Controls.Add(Me.btnOptions)
         Me.Controls.Add(Me.btnViewDay)
-        Me.Controls.Add(Me.calSchedule)
+        Me.Controls.Add(Me.dtpDay)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.Name = "frmLaborScheduler"
@@ -79,7 +79,7 @@ Partial Class frmLaborScheduler
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents calSchedule As System.Windows.Forms.MonthCalendar
+    Friend WithEvents dtpDay As System.Windows.Forms.DateTimePicker
     Friend WithEvents btnViewDay As System.Windows.Forms.Button
     Friend WithEvents btnOptions As System.Windows.Forms.Button
     Friend WithEvents btnClose As System.Windows.Forms.Button

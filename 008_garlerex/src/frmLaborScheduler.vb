@@ -4,9 +4,9 @@ Imports DBClasses
 Public Class frmLaborScheduler
 
     '
-    '   The labor scheduler: pick a day on the calendar to plan its shifts (frmDailySchedule, shown
-    '   over that day's opening hours), or set the week start and opening hours (frmSchedulerOptions).
-    '   Both read their settings from setup_expanded.
+    '   The labor scheduler: pick a day to plan its shifts (frmDailySchedule, shown over that day's
+    '   opening hours), or set the week start and opening hours (frmSchedulerOptions). Both read
+    '   their settings from setup_expanded.
     '
 
     Dim myConn As SqlConnection
@@ -38,11 +38,9 @@ Public Class frmLaborScheduler
         End Try
     End Function
 
-    ' Reads setup_expanded and starts the calendar's weeks on the WeekStartsOn day.
+    ' Reads the options (opening hours) from setup_expanded.
     Private Sub LoadOptions()
         Options = DBUtility.GetDataset("select * from setup_expanded", "setup_expanded", myConn, 60000)
-        Dim WeekStart As String = GetOption("WeekStartsOn", "Sunday")
-        calSchedule.FirstDayOfWeek = [Enum].Parse(GetType(Day), WeekStart)
     End Sub
 
     ' The value of a setup_expanded parameter, or the default when it has no row.
@@ -56,7 +54,7 @@ Public Class frmLaborScheduler
     Private Sub btnViewDay_Click(sender As Object, e As EventArgs) Handles btnViewDay.Click
         ' The day's opening hours bound the chart: HoursStartMon / HoursCloseMon for a Monday, with
         ' the scheduler options' defaults when they were never saved.
-        Dim DayToView As Date = calSchedule.SelectionStart.Date
+        Dim DayToView As Date = dtpDay.Value.Date
         Dim DayName As String = DayToView.DayOfWeek.ToString.Substring(0, 3)
         Dim frmDay As New frmDailySchedule(DayToView, Server, Database, IntegratedSecurity, UserName, Password, GetOption("HoursStart" & DayName, "12:00 AM"), GetOption("HoursClose" & DayName, "11:59 PM"))
         frmDay.ShowDialog(Me)

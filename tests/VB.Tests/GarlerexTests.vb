@@ -201,26 +201,23 @@ Public Class GarlerexTests
 
     <Fact>
     Public Sub G10_ShowLaborSchedulerOpensTheDayOverItsOpeningHours()
-        Sql("delete from Setup_Expanded where Parameter in ('WeekStartsOn', 'HoursStartWed', 'HoursCloseWed')")
-        Sql("insert into Setup_Expanded values ('1001', 'WeekStartsOn', 'Monday'), ('1001', 'HoursStartWed', '9:00 AM'), ('1001', 'HoursCloseWed', '6:00 PM')")
-        Dim FirstDay As Day = Day.Default
+        Sql("delete from Setup_Expanded where Parameter in ('HoursStartWed', 'HoursCloseWed')")
+        Sql("insert into Setup_Expanded values ('1001', 'HoursStartWed', '9:00 AM'), ('1001', 'HoursCloseWed', '6:00 PM')")
         Dim AxisFrom As Double = 0
         GarlerexFixture.WithWindows(Sub() g.ShowLaborScheduler(Server, "esc_v20", True, "", ""),
             Sub(f)
                 If TypeOf f Is garlerex.frmDailySchedule Then
                     AxisFrom = GarlerexFixture.Find(Of Chart)(f, "Schedule").ChartAreas("Default").AxisY.Minimum
                     f.Close()
-                ElseIf AxisFrom = 0 AndAlso FirstDay = Day.Default Then
-                    Dim Calendar = GarlerexFixture.Find(Of MonthCalendar)(f, "calSchedule")
-                    FirstDay = Calendar.FirstDayOfWeek
-                    Calendar.SetDate(#7/1/2026#)
-                    ' Clicked after this tick returns, so the timer goes on answering the day's window.
-                    f.BeginInvoke(New Action(AddressOf GarlerexFixture.Find(Of Button)(f, "btnViewDay").PerformClick))
                 ElseIf AxisFrom <> 0 Then
                     f.Close()
+                ElseIf f.Tag Is Nothing Then
+                    f.Tag = "asked"
+                    GarlerexFixture.Find(Of DateTimePicker)(f, "dtpDay").Value = #7/1/2026#
+                    ' Clicked after this tick returns, so the timer goes on answering the day's window.
+                    f.BeginInvoke(New Action(AddressOf GarlerexFixture.Find(Of Button)(f, "btnViewDay").PerformClick))
                 End If
             End Sub)
-        Assert.Equal(Day.Monday, FirstDay)
         Assert.Equal(#9:00:00 AM#.ToOADate(), AxisFrom)
     End Sub
 
