@@ -79,7 +79,7 @@ Public Class AppFunctions
 
         If Not File.Exists(SQLExpPath & SQLExpressInstaller) Then
             Try
-                My.Computer.Network.DownloadFile("https://downloads.vendor.example/redist/" & SQLExpressInstaller, SQLExpPath & SQLExpressInstaller, "", "", True, 600000, False)
+                My.Computer.Network.DownloadFile(My.Settings.RedistUrl & SQLExpressInstaller, SQLExpPath & SQLExpressInstaller, "", "", True, 600000, False)
             Catch ex As Exception
                 MsgBox(My.Resources.ClassResources.rsCouldNotDownloadSQLEXP)
                 Return False
@@ -241,7 +241,7 @@ Public Class AppFunctions
         If Not File.Exists(CrystalPath) Then
             Try
 
-                My.Computer.Network.DownloadFile("https://downloads.vendor.example/redist/CRRuntime_32bit_13_0.msi", CrystalPath,
+                My.Computer.Network.DownloadFile(My.Settings.RedistUrl & "CRRuntime_32bit_13_0.msi", CrystalPath,
                 "", "", True, 600000, False)
 
             Catch ex As Exception

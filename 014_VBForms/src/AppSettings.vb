@@ -272,7 +272,7 @@ Public Class AppSettings
     If File.Exists(sVB6Zip) = False Then
 
       Try
-        My.Computer.Network.DownloadFile("http://downloads.example/pos/EPOSCoreInstall.zip", _
+        My.Computer.Network.DownloadFile(My.Settings.EPOSCoreInstallUrl, _
           sVB6Zip, "", "", True, 10 * 60000, False)
       Catch ex As Exception
         MsgBox( My.Resources.ClassResources.rsCouldNotDownloadEPOSCore)
