@@ -214,6 +214,7 @@ Public Class AppSettings
         Case Windows.Forms.DialogResult.Retry
           Dim iResult2 As DialogResult = frmServerSelector.ShowDialog
           If iResult2 = Windows.Forms.DialogResult.OK Then
+            SaveServerSettings()
             Return True
           End If
           MsgBox( My.Resources.ClassResources.rsServerSetupError)

@@ -143,7 +143,7 @@ Public Class frmLookup
         End If
         If cboCat.Text <> "All" Then
             ' Same offset as departments: the category at index 2 reads row 1 of the Cats table.
-            sWhere &= " And Category = " & "'" & SqlText(dsCats.Tables("Cats").Rows(Me.cboCat.SelectedIndex - 1)("Cat_ID").ToString) & "'"
+            sWhere &= " And Cat_ID = " & "'" & SqlText(dsCats.Tables("Cats").Rows(Me.cboCat.SelectedIndex - 1)("Cat_ID").ToString) & "'"
         End If
 
         If Me.chkActive.Checked Then
