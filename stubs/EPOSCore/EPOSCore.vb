@@ -1,9 +1,10 @@
 ' Stand-in for EPOSCore, the point-of-sale program the launcher starts (a host, not part of this
 ' project). It takes the launch request the launcher gives it on its command line
-' ("<launcher folder>|<encrypted request>"), reads it with the launcher's own AppFunctions.AESDecrypt,
-' writes what it read to LaunchRequest.txt beside itself and shows it in a window. Then it does the
-' POS's part for the COM add-ins in a few calls: garlerex.garlerex.DBExists on the store database and,
-' when the request names a store server, ClientsCOM's StoreSClient.GetServer with the client settings.
+' ("<launcher folder>|<encrypted request>") and reads it with the launcher's own
+' AppFunctions.AESDecrypt. It does the POS's part for the COM add-ins in a few calls:
+' garlerex.garlerex.DBExists on the store database and, when the request names a store server,
+' ClientsCOM's StoreSClient.GetServer with the client settings. It writes what it read and got to
+' LaunchRequest.txt (and its process id to EPOSCore.pid) beside itself and shows it in a window.
 Imports System.IO
 Imports System.Xml.Linq
 
@@ -25,6 +26,7 @@ Module EPOSCore
         End If
 
         Dim Folder As String = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location)
+        File.WriteAllText(Path.Combine(Folder, "EPOSCore.pid"), Process.GetCurrentProcess().Id.ToString)
         File.WriteAllLines(Path.Combine(Folder, "LaunchRequest.txt"), Lines)
 
         Dim Screen As New Form With {.Text = "EPOSCore (stand-in)", .ClientSize = New Size(640, 420), .StartPosition = FormStartPosition.CenterScreen}

@@ -129,11 +129,12 @@ static class Server
         }
     }
 
-    /// <summary>A Windows path as the server's folder layout sees it: C:\x\y -> {data}/drives/c/x/y; Unix paths stay.</summary>
+    /// <summary>A Windows path as the server's folder layout sees it: C:\x\y -> {data}/drives/c/x/y; Unix paths stay,
+    /// with backslashes as separators (as Windows takes them, e.g. a folder joined with "\file.bak").</summary>
     public static string MapPath(string p)
     {
         p = (p ?? "").Trim();
-        if (p.StartsWith("/")) return p;
+        if (p.StartsWith("/")) return p.Replace('\\', '/');
         p = p.Replace('\\', '/');
         var m = Regex.Match(p, "^([A-Za-z]):/?(.*)$");
         if (m.Success) return Path.Combine(DataDir, "drives", m.Groups[1].Value.ToLowerInvariant(), m.Groups[2].Value);

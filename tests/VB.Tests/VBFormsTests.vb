@@ -1,0 +1,249 @@
+Imports System.Data.SqlClient
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+Imports VBForms
+
+''' <summary>
+''' Answers what a screen opens while a test drives it: each message box's text is kept and the box is
+''' closed with the given answer; while none is open, every other open form is handed to OnForm
+''' (which returns True once it has dealt with it; clicks that open a dialog go through BeginInvoke).
+''' </summary>
+Friend Class Answerer
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly Answer As DialogResult
+    Private ReadOnly OnForm As Func(Of Form, Boolean)
+    Private ReadOnly Handled As New List(Of Form)
+    Private ReadOnly Seen As New List(Of Form)
+    Private WithEvents Tick As New Timer With {.Interval = 150}
+
+    Public Sub New(Answer As DialogResult, Optional OnForm As Func(Of Form, Boolean) = Nothing)
+        Me.Answer = Answer
+        Me.OnForm = OnForm
+        Tick.Start()
+    End Sub
+
+    Private Sub Tick_Tick(sender As Object, e As EventArgs) Handles Tick.Tick
+        Dim Open As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
+        Dim Boxes As List(Of Form) = Open.Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+        For Each f As Form In Boxes
+            Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+            f.DialogResult = Answer
+        Next
+        If Boxes.Count > 0 OrElse OnForm Is Nothing Then Return
+        For Each f As Form In Open
+            If Not Seen.Contains(f) Then Seen.Add(f)
+            If Not Handled.Contains(f) AndAlso f.Visible AndAlso OnForm(f) Then Handled.Add(f)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Stops answering and disposes the dialogs that were shown and closed (the code leaves them to
+    ''' the finalizer, which under Mono may find their fonts already gone).
+    ''' </summary>
+    Public Sub [Stop]()
+        Tick.Stop()
+        For Each f As Form In Seen
+            If Not f.Visible AndAlso Not f.IsDisposed Then f.Dispose()
+        Next
+    End Sub
+End Class
+
+''' <summary>
+''' The launcher's files and databases on the test server: ESC_V20 and FenvotiaL made by the
+''' launcher's own DatabaseServer from the shipped scripts, Server.dat and VB6.dat (the EPOSCore
+''' stand-in) beside the program, a backup folder, and one inventory item for the tool screens.
+''' </summary>
+Public Class LauncherFixture
+    Public Const Server As String = "localhost"
+    Public Const ItemNum As String = "VB14-ITEM"
+    Public ReadOnly Folder As String = Application.StartupPath
+    Public ReadOnly BackupFolder As String = Path.Combine(Application.StartupPath, "backup")
+
+    Public Sub New()
+        ' This process holds the display from here on, so the display stays up while the launcher
+        ' and the EPOSCore stand-in come and go.
+        Using Screen As New Form
+        End Using
+        If Directory.Exists(BackupFolder) Then Directory.Delete(BackupFolder, True)
+        Directory.CreateDirectory(BackupFolder)
+        [Global].Settings = New AppSettings With {.DatabaseServerName = Server, .SQLUserName = "sa", .SQLPassword = "YOUR_SA_PASSWORD"}
+        If Not DatabaseServer.DatabaseExists(Server, "ESC_V20") Then Assert.True(DatabaseServer.CreateDatabase(Server))
+        If Not DatabaseServer.DatabaseExists(Server, "FenvotiaL") Then Assert.True(DatabaseServer.CheckLicenseTables(Server))
+        WriteLauncherFiles()
+        Exec("delete from inventory where itemnum = @P0", ItemNum)
+        Exec("insert into inventory (itemnum, itemname, store_id, dept_id, cat_id, in_stock, used_in_stock, cost, used_cost, active) values (@P0, 'Test item', '1001', 'D1', 'C1', 10, 2, 5, 3, 1)", ItemNum)
+    End Sub
+
+    Public Sub WriteLauncherFiles()
+        File.WriteAllText(Path.Combine(Folder, "Server.dat"), "<FenvoTiaServerSettings><ServerName>" & Server & "</ServerName><Integrated>False</Integrated><BackupDirectory>" & BackupFolder & "</BackupDirectory></FenvoTiaServerSettings>")
+        File.WriteAllText(Path.Combine(Folder, "VB6.dat"), Path.Combine(Folder, "EPOSCore.exe"))
+    End Sub
+
+    Public Shared Function Connection() As SqlConnection
+        Return New SqlConnection("Server=" & Server & ";Database=ESC_V20;Integrated Security=True")
+    End Function
+
+    Public Shared Function Scalar(SQL As String, ParamArray Values() As Object) As Object
+        Using Conn As SqlConnection = Connection(), Cmd As New SqlCommand(SQL, Conn)
+            For i As Integer = 0 To Values.Length - 1
+                Cmd.Parameters.AddWithValue("@P" & i, Values(i))
+            Next
+            Conn.Open()
+            Return Cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    Public Shared Sub Exec(SQL As String, ParamArray Values() As Object)
+        Scalar(SQL, Values)
+    End Sub
+
+    Public Shared Sub SetLicence(CustomerID As String)
+        Dim db As New eposldb.LicenseDatabase(Server, "FenvotiaL")
+        Dim Message As String = ""
+        Assert.True(db.SaveSetting("CustomerID", CustomerID, Message))
+        Assert.True(db.SaveSetting("Product", "Enterprise", Message))
+    End Sub
+End Class
+
+<CollectionDefinition("Launcher")>
+Public Class LauncherCollection
+    Implements ICollectionFixture(Of LauncherFixture)
+    Implements ICollectionFixture(Of EnterpriseServerFixture)
+End Class
+
+''' <summary>
+''' The launcher and its tool screens as a user runs them, against the SQL Server and enterprise
+''' server stand-ins (head office 127.0.0.1:7598, store server 7599, as EPOSClientSettings.dat says).
+''' </summary>
+<Collection("Launcher")>
+Public Class VBFormsTests
+    Private ReadOnly Fixture As LauncherFixture
+
+    Public Sub New(fixture As LauncherFixture)
+        Me.Fixture = fixture
+        fixture.WriteLauncherFiles()
+        File.Delete(Path.Combine(fixture.Folder, "LaunchRequest.txt"))
+    End Sub
+
+    Private Shared Function Run(Action As Action, Answer As DialogResult, Optional OnForm As Func(Of Form, Boolean) = Nothing) As List(Of String)
+        Dim a As New Answerer(Answer, OnForm)
+        Try
+            Action()
+        Finally
+            a.Stop()
+        End Try
+        Return a.Messages
+    End Function
+
+    ''' <summary>
+    ''' The launcher's settings as its start loads them (Settings, GConn), with no message on the way.
+    ''' </summary>
+    Private Shared Sub LoadSettings()
+        [Global].Settings = New AppSettings
+        Dim Loaded As Boolean
+        Assert.Empty(Run(Sub() Loaded = [Global].Settings.Load(), DialogResult.No))
+        Assert.True(Loaded)
+    End Sub
+
+    <Fact>
+    Public Sub StartWithoutLicenceSaysSoAndStopsBeforeEPOSCore()
+        LauncherFixture.SetLicence("VB14-NONE")
+        Dim Messages = Run(AddressOf Launcher.Main, DialogResult.OK)
+        Assert.Contains(Messages, Function(m) m.StartsWith("No valid licence was found on localhost (Not Found)"))
+        Assert.Equal("ESC_V20", [Global].GConn.Database)
+        Assert.False(File.Exists(Path.Combine(Fixture.Folder, "LaunchRequest.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub StartWithLicenceLaunchesEPOSCoreWithTheRequest()
+        LauncherFixture.SetLicence("VB14")
+        Dim Message As String = ""
+        Assert.True(New eposldb.LicenseDatabase(LauncherFixture.Server, "FenvotiaL").SaveL("VB14", "Enterprise", "SN14", "2099-12-31", Message))
+
+        Dim Launch As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Fixture.Folder, "VBForms.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = Fixture.Folder})
+        If Not Launch.WaitForExit(120000) Then Launch.Kill()
+        Dim RequestFile As String = Path.Combine(Fixture.Folder, "LaunchRequest.txt")
+        For i As Integer = 1 To 100
+            If File.Exists(RequestFile) Then Exit For
+            Threading.Thread.Sleep(200)
+        Next
+        Threading.Thread.Sleep(500)
+        Process.GetProcessById(CInt(File.ReadAllText(Path.Combine(Fixture.Folder, "EPOSCore.pid")))).Kill()
+
+        Dim Request As String() = File.ReadAllLines(RequestFile)
+        Assert.Contains("ESCLicenseValidationStatus = Valid", Request)
+        Assert.Contains("ProductName = Enterprise", Request)
+        Assert.Contains("CustomerID = VB14", Request)
+        Assert.Contains("ServerName = localhost", Request)
+        Assert.Contains("BackupDirectory = " & Fixture.BackupFolder, Request)
+        Assert.Contains("CorpServerIP = 127.0.0.1", Request)
+        Assert.Contains("StorePort = 7599", Request)
+        Assert.Contains("garlerex.DBExists(ESC_V20) = 1", Request)
+    End Sub
+
+    <Fact>
+    Public Sub ServerSettingsSavedAreLoadedAgain()
+        [Global].Settings = New AppSettings With {.DatabaseServerName = LauncherFixture.Server, .BackupDirectory = Fixture.BackupFolder, .SQLUserName = "sa", .SQLPassword = "secret"}
+        [Global].Settings.SaveServerSettings()
+        Assert.DoesNotContain("secret", File.ReadAllText(Path.Combine(Fixture.Folder, "Server.dat")))
+
+        LoadSettings()
+        Assert.Equal(LauncherFixture.Server, [Global].Settings.DatabaseServerName)
+        Assert.Equal(Fixture.BackupFolder, [Global].Settings.BackupDirectory)
+        Assert.Equal(Path.Combine(Fixture.Folder, "EPOSCore.exe"), [Global].Settings.VB6Path)
+    End Sub
+
+    <Fact>
+    Public Sub ServerSelectTakesTheFenvoTiaServerItLists()
+        [Global].Settings = New AppSettings With {.SQLUserName = "sa", .SQLPassword = "YOUR_SA_PASSWORD"}
+        Dim Dialog As New frmServerSelect
+        Dim Listed As New List(Of String)
+        Dim Result As DialogResult
+        Run(Sub() Result = Dialog.ShowDialog(), DialogResult.OK,
+            Function(f)
+                If f IsNot Dialog Then Return False
+                Listed.AddRange(Dialog.cboServer.Items.Cast(Of String))
+                Dialog.BeginInvoke(New Action(AddressOf Dialog.btnOK.PerformClick))
+                Return True
+            End Function)
+        Assert.Equal(DialogResult.OK, Result)
+        Assert.True(Dialog.rdoEPServer.Checked)
+        Assert.EndsWith("\FENVOTIA", [Global].Settings.DatabaseServerName.ToUpper)
+        Assert.Contains([Global].Settings.DatabaseServerName, Listed)
+    End Sub
+
+    <Fact>
+    Public Sub BackupAndRestoreBringTheStoreDatabaseBack()
+        LoadSettings()
+        Assert.Equal(1001, AppFunctions.StoreID())
+        Assert.True(DatabaseServer.BackupDatabase(Fixture.BackupFolder, False))
+        Dim Backup As String = Directory.GetFiles(Fixture.BackupFolder, "ESC_V20_*.bak").Single()
+
+        LauncherFixture.Exec("update setup set company_info_1 = 'Changed'")
+        Assert.True(DatabaseServer.RestoreDatabase(Backup))
+        Assert.Equal("My Store", LauncherFixture.Scalar("select company_info_1 from setup"))
+        Assert.Null([Global].myLicense)
+    End Sub
+
+    <Fact>
+    Public Sub NumPadRefusesAnEntryAboveTheRangeAndReturnsTheNext()
+        Dim Result As String = ""
+        Dim Keys As New Queue(Of String)({"1", "5", "0", "ENTER", "BACK", "ENTER"})
+        Dim Messages = Run(Sub() Result = AppFunctions.GetNumPadInput(False, True, 100, 0, 2), DialogResult.OK,
+            Function(f)
+                If Not TypeOf f Is NumPad OrElse Keys.Count = 0 Then Return False
+                Dim Caption As String = Keys.Dequeue()
+                Dim Key As Button = f.Controls.OfType(Of Button)().First(Function(b) b.Text = Caption)
+                f.BeginInvoke(New Action(AddressOf Key.PerformClick))
+                Return False
+            End Function)
+        Assert.Equal("15", Result)
+        Assert.Contains(Messages, Function(m) m.EndsWith("highest allowed value is 100"))
+    End Sub
+
+    <Fact>
+    Public Sub CrystalCheckLoadsTheEmbeddedTestReport()
+        Assert.True(AppFunctions.TestCrystal())
+    End Sub
+End Class
