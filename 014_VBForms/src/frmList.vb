@@ -17,24 +17,24 @@ Public Class frmList
             ' Each named column must exist in the Items table, or its lookup returns nothing and
             ' the property set fails.
             .DataSource = dsItems.Tables("Items")
-            .Columns("itemnum").HeaderText = "Barcode"
-            .Columns("itemnum").Width = 100
-            .Columns("itemname").HeaderText = "Title"
-            .Columns("itemname").Width = 100
-            .Columns("in_stock").HeaderText = "New in stock"
-            .Columns("in_stock").Width = 75
-            .Columns("used_in_stock").HeaderText = "Used in stock"
-            .Columns("used_in_stock").Width = 75
-            .Columns("cost").HeaderText = "New Cost"
-            .Columns("cost").Width = 75
-            .Columns("used_cost").HeaderText = "Used Cost"
-            .Columns("used_cost").Width = 75
-            .Columns("itemdesc1").HeaderText = "Description"
-            .Columns("itemdesc1").Width = 100
-            .Columns("dept_id").HeaderText = "Dept"
-            .Columns("dept_id").Width = 75
-            .Columns("cat_id").HeaderText = "Category"
-            .Columns("cat_id").Width = 75
+            .Columns("ItemNum").HeaderText = "Barcode"
+            .Columns("ItemNum").Width = 100
+            .Columns("Itemname").HeaderText = "Title"
+            .Columns("Itemname").Width = 100
+            .Columns("In_Stock").HeaderText = "New in stock"
+            .Columns("In_Stock").Width = 75
+            .Columns("Used_In_Stock").HeaderText = "Used in stock"
+            .Columns("Used_In_Stock").Width = 75
+            .Columns("Cost").HeaderText = "New Cost"
+            .Columns("Cost").Width = 75
+            .Columns("Used_Cost").HeaderText = "Used Cost"
+            .Columns("Used_Cost").Width = 75
+            .Columns("ItemDesc1").HeaderText = "Description"
+            .Columns("ItemDesc1").Width = 100
+            .Columns("Dept_ID").HeaderText = "Dept"
+            .Columns("Dept_ID").Width = 75
+            .Columns("Cat_ID").HeaderText = "Category"
+            .Columns("Cat_ID").Width = 75
         End With
 
         ' With StartRow 20, 15 rows loaded and RecordCount 100, this shows "Items 21 to 35  of
@@ -107,17 +107,17 @@ Public Class frmList
         Dim drv As DataGridViewRow
 
         drv = grdItems.CurrentRow
-        If dlg.InitializeData(drv.Cells("itemnum").Value.ToString) Then
+        If dlg.InitializeData(drv.Cells("ItemNum").Value.ToString) Then
             Dim sti As CorpPOCO.StoreTransferItem = Nothing
             ' If the same ItemID appears more than once, the last match is the one updated.
             For Each sti1 As CorpPOCO.StoreTransferItem In myST.StoreTransferItems
-                If sti1.ItemID = drv.Cells("itemnum").Value.ToString Then
+                If sti1.ItemID = drv.Cells("ItemNum").Value.ToString Then
                     sti = sti1
                 End If
             Next
             If IsNothing(sti) Then
                 sti = New CorpPOCO.StoreTransferItem
-                sti.ItemID = drv.Cells("itemnum").Value.ToString
+                sti.ItemID = drv.Cells("ItemNum").Value.ToString
                 sti.NewQuantityReceived = 0
                 sti.NewQuantity = 0
                 sti.UsedQuantity = 0

@@ -41,9 +41,13 @@ sealed partial class Session
         var cols = new List<Col>();
         DataTable schema = null; try { schema = r.GetSchemaTable(); } catch { }
         var hints = Hints(toks);
+        // SQL Server names an unaliased column as the select list spells it; SQLite gives the declared spelling.
+        var spelled = topItems != null && !topItems.Any(x => x.star) && topItems.Count == n ? topItems : null;
         for (int i = 0; i < n; i++)
         {
             var c = new Col { Name = r.GetName(i) };
+            var spelling = spelled?[i].alias ?? (spelled?[i].expr.Count > 0 && spelled[i].expr[^1].IsName ? spelled[i].expr[^1].S : null);
+            if (string.Equals(spelling, c.Name, StringComparison.OrdinalIgnoreCase)) c.Name = spelling;
             var row = schema?.Rows[i];
             var bc = row?["BaseColumnName"] as string;
             if (!string.IsNullOrEmpty(bc))
@@ -108,6 +112,8 @@ sealed partial class Session
     List<(string alias, int depth, List<Tok> expr)> defs = new();
 
     /// <summary>Type hints for the items of the outermost select list, or null when it has a *; names of derived tables resolve to their items.</summary>
+    List<(string alias, List<Tok> expr, bool star)> topItems;
+
     List<SqlT> Hints(List<Tok> t)
     {
         defs = new(); List<(string alias, List<Tok> expr, bool star)> top = null; int d = 0;
@@ -121,6 +127,7 @@ sealed partial class Session
                 if (top == null && d == 0) top = items;
             }
         }
+        topItems = top;
         if (top == null || top.Any(x => x.star)) return null;
         return top.Select(x => Hint(x.expr, 0, 0)).ToList();
     }

@@ -15,6 +15,7 @@ Friend Class Answerer
     Private ReadOnly OnForm As Func(Of Form, Boolean)
     Private ReadOnly Handled As New List(Of Form)
     Private ReadOnly Seen As New List(Of Form)
+    Private ReadOnly Before As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
     Private WithEvents Tick As New Timer With {.Interval = 150}
 
     Public Sub New(Answer As DialogResult, Optional OnForm As Func(Of Form, Boolean) = Nothing)
@@ -38,12 +39,12 @@ Friend Class Answerer
     End Sub
 
     ''' <summary>
-    ''' Stops answering and disposes the dialogs that were shown and closed (the code leaves them to
+    ''' Stops answering and disposes the dialogs that were opened and closed meanwhile (the code leaves them to
     ''' the finalizer, which under Mono may find their fonts already gone).
     ''' </summary>
     Public Sub [Stop]()
         Tick.Stop()
-        For Each f As Form In Seen
+        For Each f As Form In Seen.Except(Before)
             If Not f.Visible AndAlso Not f.IsDisposed Then f.Dispose()
         Next
     End Sub
@@ -106,18 +107,13 @@ Public Class LauncherFixture
     End Sub
 End Class
 
-<CollectionDefinition("Launcher")>
-Public Class LauncherCollection
-    Implements ICollectionFixture(Of LauncherFixture)
-    Implements ICollectionFixture(Of EnterpriseServerFixture)
-End Class
-
 ''' <summary>
 ''' The launcher and its tool screens as a user runs them, against the SQL Server and enterprise
 ''' server stand-ins (head office 127.0.0.1:7598, store server 7599, as EPOSClientSettings.dat says).
 ''' </summary>
-<Collection("Launcher")>
+<Collection("EnterpriseServer")>
 Public Class VBFormsTests
+    Implements IClassFixture(Of LauncherFixture)
     Private ReadOnly Fixture As LauncherFixture
 
     Public Sub New(fixture As LauncherFixture)
@@ -200,7 +196,7 @@ Public Class VBFormsTests
         Dim Dialog As New frmServerSelect
         Dim Listed As New List(Of String)
         Dim Result As DialogResult
-        Run(Sub() Result = Dialog.ShowDialog(), DialogResult.OK,
+        Dim Messages = Run(Sub() Result = Dialog.ShowDialog(), DialogResult.OK,
             Function(f)
                 If f IsNot Dialog Then Return False
                 Listed.AddRange(Dialog.cboServer.Items.Cast(Of String))
@@ -235,7 +231,8 @@ Public Class VBFormsTests
                 If Not TypeOf f Is NumPad OrElse Keys.Count = 0 Then Return False
                 Dim Caption As String = Keys.Dequeue()
                 Dim Key As Button = f.Controls.OfType(Of Button)().First(Function(b) b.Text = Caption)
-                f.BeginInvoke(New Action(AddressOf Key.PerformClick))
+                ' Raised as the button's click; PerformClick skips a button not yet selectable.
+                f.BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Key, {EventArgs.Empty})))
                 Return False
             End Function)
         Assert.Equal("15", Result)
@@ -245,5 +242,120 @@ Public Class VBFormsTests
     <Fact>
     Public Sub CrystalCheckLoadsTheEmbeddedTestReport()
         Assert.True(AppFunctions.TestCrystal())
+    End Sub
+    ''' <summary>
+    ''' A hosted menu as the back office shows it: inside a window, on the enterprise stand-ins.
+    ''' </summary>
+    Private Shared Function Host(Menu As Form) As Form
+        Dim Window As New Form
+        Window.Controls.Add(Menu)
+        Menu.Show()
+        Window.Show()
+        Return Window
+    End Function
+
+    Private Shared Function OpenForm(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().Single()
+    End Function
+
+    Private Shared Function StoreTransfers() As Form
+        Return Host(New frmStoreTransfers("127.0.0.1", "7598", "127.0.0.1", "7599", "", "pos", "secret", LauncherFixture.Server))
+    End Function
+
+    Private Shared Function Stock(Column As String) As Decimal
+        Return CDec(LauncherFixture.Scalar("select " & Column & " from inventory where itemnum = @P0", LauncherFixture.ItemNum))
+    End Function
+
+    <Fact>
+    Public Sub OrderReportsListTheStoreServersOrders()
+        Dim Window As Form = Host(New frmEcommerceMenu("127.0.0.1", "7598", "127.0.0.1", "7599", "", "pos", "secret", LauncherFixture.Server))
+        CType(Window.Controls(0), frmEcommerceMenu).btnOrderReports.PerformClick()
+        Dim Reports As frmOrderReports = OpenForm(Of frmOrderReports)()
+        Dim Orders As List(Of String) = Reports.cboOrderToDisplay.Items.Cast(Of String).ToList()
+        Reports.Close()
+        Window.Close()
+        Assert.Equal(2, Orders.Count)
+        Assert.StartsWith("1: ", Orders(0))
+    End Sub
+
+    <Fact>
+    Public Sub SendStoreTransferBuiltWithTheItemSearch()
+        Dim Window As Form = StoreTransfers()
+        Dim InStock As Decimal = Stock("in_stock")
+        CType(Window.Controls(0), frmStoreTransfers).btnGenerate.PerformClick()
+        Dim Generate As frmGenerate = OpenForm(Of frmGenerate)()
+        Generate.btnAddItems.PerformClick()
+        [Global].FLookup.txtBarcode.Text = LauncherFixture.ItemNum
+        [Global].FLookup.btnOK.PerformClick()
+        Dim List As frmList = OpenForm(Of frmList)()
+        Assert.Equal(1, List.grdItems.Rows.Count)
+        Run(AddressOf List.btnSelect.PerformClick, DialogResult.OK,
+            Function(f)
+                If Not TypeOf f Is frmAddChange Then Return False
+                CType(f, frmAddChange).txtQuan.Text = "3"
+                f.BeginInvoke(New Action(AddressOf CType(f, frmAddChange).btnOK.PerformClick))
+                Return True
+            End Function)
+        List.btnCancel.PerformClick()
+        Assert.Equal(1, Generate.grdItems.Rows.Count)
+
+        Generate.txtTo.Text = "1002"
+        Dim Messages = Run(AddressOf Generate.btnSend.PerformClick, DialogResult.OK)
+        Window.Close()
+        Assert.Contains(Messages, Function(m) m.EndsWith("was sent to store 1002."))
+        Assert.Equal(InStock - 3, Stock("in_stock"))
+        Assert.Equal(3.0, CDbl(LauncherFixture.Scalar("select new_quan from storetransferitems where itemnum = @P0 and from_storeid = '1001'", LauncherFixture.ItemNum)))
+    End Sub
+
+    <Fact>
+    Public Sub ReceiveStoreTransferAddsItsItemsToStockAndViewPrintShowsIt()
+        LauncherFixture.Exec("delete from storetransferitems where storetransferid = 900")
+        LauncherFixture.Exec("delete from storetransfers where storetransferid = 900")
+        LauncherFixture.Exec("insert into storetransfers (storetransferid, from_storeid, to_storeid, date_created) values (900, '1002', '1001', @P0)", Now)
+        LauncherFixture.Exec("insert into storetransferitems (storetransferid, from_storeid, itemnum, new_quan, used_quan, new_cost, used_cost) values (900, '1002', @P0, 2, 1, 5, 3)", LauncherFixture.ItemNum)
+        Dim InStock As Decimal = Stock("in_stock"), UsedInStock As Decimal = Stock("used_in_stock")
+        Dim Window As Form = StoreTransfers()
+
+        CType(Window.Controls(0), frmStoreTransfers).btnReceive.PerformClick()
+        Dim Receive As frmReceive = OpenForm(Of frmReceive)()
+        Receive.cboTransfers.SelectedIndex = Receive.cboTransfers.Items.Cast(Of String).ToList().FindIndex(Function(t) t.StartsWith("ID: 900,"))
+        Dim Messages = Run(AddressOf Receive.btnReceive.PerformClick, DialogResult.OK)
+        Receive.Close()
+        Assert.Contains(Messages, Function(m) m.EndsWith("was received into stock."))
+        Assert.Equal(InStock + 2, Stock("in_stock"))
+        Assert.Equal(UsedInStock + 1, Stock("used_in_stock"))
+
+        CType(Window.Controls(0), frmStoreTransfers).btnViewTransfers.PerformClick()
+        Dim View As frmViewPrintTransfers = OpenForm(Of frmViewPrintTransfers)()
+        View.cboDateCreated.SelectedIndex = View.cboDateCreated.Items.Cast(Of String).ToList().FindIndex(Function(t) t.StartsWith("ID: 900,"))
+        View.btnOpen.PerformClick()
+        Dim Viewer As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.GetType().Name = "frmReportViewer")
+        Viewer.Close()
+        View.Close()
+        Window.Close()
+        Assert.Equal("1002", LauncherFixture.Scalar("select from_storeid from TransferToShow where storetransferid = 900"))
+        Assert.Equal(1, CInt(LauncherFixture.Scalar("select count(*) from TransferToShowItems")))
+    End Sub
+
+    <Fact>
+    Public Sub EnterpriseImporterUpdatesTheStoresItemAndAddsItsCategory()
+        [Global].GConn = LauncherFixture.Connection()
+        [Global].myEnterpriseSettings = New ClientsCOM.EnterpriseSettings
+        LauncherFixture.Exec("delete from inventory where itemnum = 'VB14-HO'")
+        LauncherFixture.Exec("insert into inventory (itemnum, itemname, store_id, price, in_stock, used_price, used_in_stock) values ('VB14-HO', 'Old name', '1001', 10, 1, 5, 0)")
+        LauncherFixture.Exec("delete from categories where cat_id = 'VB14-CAT'")
+        Dim Item As New CorpPOCO.Item With {.ItemID = "VB14-HO", .ItemID2 = "", .ItemID3 = "", .Name = "Head office item", .Description = "", .Description2 = "",
+            .Manufacturer = "", .Manufacturer2 = "", .Location = "", .Note = "", .VendorPartNum = "", .VendorPartNum2 = "", .VendorPartNum3 = "",
+            .VendorCost = 0, .VendorCost2 = 0, .VendorCost3 = 0, .VendorDiscount = 0, .VendorDiscount2 = 0, .VendorDiscount3 = 0, .UseVendorDiscount = False,
+            .StreetDate = Today, .CutOutDate = Today, .PreorderDate = Today, .PreorderMinPayment = 0, .Weight = 0, .CustomerDisplay1 = "", .CustomerDisplay2 = "",
+            .Price = 12D, .UsedPrice = 5D, .Active = True, .DateCreated = Today,
+            .Category = New CorpPOCO.Category With {.CategoryID = "VB14-CAT", .Name = "Imported category"},
+            .Department = New CorpPOCO.Department With {.DepartmentID = "D1", .Name = "Dept"}}
+        Dim Imported As Boolean
+        Assert.Empty(Run(Sub() Imported = New EnterpriseImporter().ImportToInventory(Item), DialogResult.OK))
+        Assert.True(Imported)
+        Assert.Equal("Head office item", LauncherFixture.Scalar("select itemname from inventory where itemnum = 'VB14-HO'"))
+        Assert.Equal(12D, CDec(LauncherFixture.Scalar("select price from inventory where itemnum = 'VB14-HO'")))
+        Assert.Equal("Imported category", LauncherFixture.Scalar("select description from categories where cat_id = 'VB14-CAT'"))
     End Sub
 End Class
