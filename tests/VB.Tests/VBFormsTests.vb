@@ -358,4 +358,26 @@ Public Class VBFormsTests
         Assert.Equal(12D, CDec(LauncherFixture.Scalar("select price from inventory where itemnum = 'VB14-HO'")))
         Assert.Equal("Imported category", LauncherFixture.Scalar("select description from categories where cat_id = 'VB14-CAT'"))
     End Sub
+
+    <Fact>
+    Public Sub LeadsOnlineExportWritesTheDaysTradeIns()
+        LauncherFixture.Exec("delete from invoice_itemized where invoice_number = 9014")
+        LauncherFixture.Exec("delete from invoice_totals where invoice_number = 9014")
+        LauncherFixture.Exec("delete from customer where custnum = 'VB14-C'")
+        LauncherFixture.Exec("insert into customer (custnum, first_name, last_name, since, misc1, misc2) values ('VB14-C', 'Ann', 'Lee', @P0, 'D1234', 'Licence')", Today)
+        LauncherFixture.Exec("insert into invoice_totals (invoice_number, custnum, status, datetime, cashier_id) values (9014, 'VB14-C', 'c', @P0, 'ADMIN')", Today.AddHours(10))
+        LauncherFixture.Exec("insert into invoice_itemized (invoice_number, linenum, itemnum, trade_in, diffitemname, priceper) values (9014, 1, @P0, 1, 'Traded game', 12.5)", LauncherFixture.ItemNum)
+        Dim Export As New frmExportLeadsOnline(LauncherFixture.Server)
+        Dim Window As Form = Host(Export)
+        Dim Messages = Run(Sub()
+                               Try
+                                   Export.btnExport.PerformClick()
+                               Catch ex As System.ComponentModel.Win32Exception
+                                   ' No program here opens a .csv file.
+                               End Try
+                           End Sub, DialogResult.OK)
+        Window.Close()
+        Dim Lines As String() = File.ReadAllLines(Messages.Single().Substring("Report was saved as ".Length))
+        Assert.Contains(Lines, Function(l) l.StartsWith("""1"",""9014"",") AndAlso l.Contains("""Ann"",""Lee""") AndAlso l.EndsWith(",""Licence"",""D1234"""))
+    End Sub
 End Class
