@@ -74,6 +74,9 @@ Public Class LauncherFixture
         WriteLauncherFiles()
         Exec("delete from inventory where itemnum = @P0", ItemNum)
         Exec("insert into inventory (itemnum, itemname, store_id, dept_id, cat_id, in_stock, used_in_stock, cost, used_cost, active) values (@P0, 'Test item', '1001', 'D1', 'C1', 10, 2, 5, 3, 1)", ItemNum)
+        Exec("delete from categories where cat_id = 'VB14-C'")
+        Exec("insert into categories (cat_id, store_id, description) values ('VB14-C', '1001', 'VB14 games')")
+        Exec("update inventory set cat_id = 'VB14-C' where itemnum = @P0", ItemNum)
     End Sub
 
     Public Sub WriteLauncherFiles()
@@ -286,6 +289,7 @@ Public Class VBFormsTests
         Dim Generate As frmGenerate = OpenForm(Of frmGenerate)()
         Generate.btnAddItems.PerformClick()
         [Global].FLookup.txtBarcode.Text = LauncherFixture.ItemNum
+        [Global].FLookup.cboCat.SelectedIndex = [Global].FLookup.cboCat.Items.IndexOf("VB14 games")
         [Global].FLookup.btnOK.PerformClick()
         Dim List As frmList = OpenForm(Of frmList)()
         Assert.Equal(1, List.grdItems.Rows.Count)
