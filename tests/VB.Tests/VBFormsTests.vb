@@ -282,6 +282,20 @@ Public Class VBFormsTests
     End Sub
 
     <Fact>
+    Public Sub FulfillOrdersListsTheOrdersAndKnowsAStockedItem()
+        Dim Window As Form = Host(New frmEcommerceMenu("127.0.0.1", "7598", "127.0.0.1", "7599", "", "pos", "secret", LauncherFixture.Server))
+        CType(Window.Controls(0), frmEcommerceMenu).btnFulfillOrders.PerformClick()
+        Dim Fulfill As frmFulfillOrder = OpenForm(Of frmFulfillOrder)()
+        Dim Orders As Integer = Fulfill.cboOrders.Items.Count
+        Fulfill.txtItemNum.Text = LauncherFixture.ItemNum
+        Dim Messages = Run(AddressOf Fulfill.btnImport.PerformClick, DialogResult.OK)
+        Fulfill.Close()
+        Window.Close()
+        Assert.Equal(2, Orders)
+        Assert.Equal({"Item " & LauncherFixture.ItemNum & " is already in inventory."}, Messages)
+    End Sub
+
+    <Fact>
     Public Sub SendStoreTransferBuiltWithTheItemSearch()
         Dim Window As Form = StoreTransfers()
         Dim InStock As Decimal = Stock("in_stock")
