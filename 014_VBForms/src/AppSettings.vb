@@ -214,6 +214,7 @@ Public Class AppSettings
         Case Windows.Forms.DialogResult.Retry
           Dim iResult2 As DialogResult = frmServerSelector.ShowDialog
           If iResult2 = Windows.Forms.DialogResult.OK Then
+            SaveServerSettings()
             Return True
           End If
           MsgBox( My.Resources.ClassResources.rsServerSetupError)
@@ -272,7 +273,7 @@ Public Class AppSettings
     If File.Exists(sVB6Zip) = False Then
 
       Try
-        My.Computer.Network.DownloadFile("http://downloads.example/pos/EPOSCoreInstall.zip", _
+        My.Computer.Network.DownloadFile(My.Settings.EPOSCoreInstallUrl, _
           sVB6Zip, "", "", True, 10 * 60000, False)
       Catch ex As Exception
         MsgBox( My.Resources.ClassResources.rsCouldNotDownloadEPOSCore)
