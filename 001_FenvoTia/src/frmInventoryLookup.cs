@@ -716,7 +716,7 @@ namespace FenvoTia
                         }
                     }
 
-                    fadd = new frmAddons(ref myMenuManager);
+                    fadd = new frmAddons(ref myMenuManager, thisItemFilter);
                     Hide();
                     fadd.Parent = Parent;
                     fadd.AddOnFinished += new frmAddons.AddOnFinishedHandler(Fadd_AddOnFinished);

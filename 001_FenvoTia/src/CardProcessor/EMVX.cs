@@ -68,7 +68,8 @@ namespace CardProcessor
                 Balance = r.Balance,
                 TextResponse = r.TextResponse,
                 SequenceNumber = r.SequenceNumber,
-                PrintData = r.PrintData
+                PrintData = r.PrintData,
+                RecordNo = r.Token
             };
         }
 
@@ -92,6 +93,15 @@ namespace CardProcessor
         {
             DSIPDCXWrapper.PDCXResponse r = dsiemv.EMVSale(Settings.MerchantID, Settings.LaneID, Request.InvoiceID, Request.PartialAuth, Request.Amount, false, Request.OperatorID, Request.SequenceNumber);
             return CreateResponse(r, "Credit");
+        }
+
+        /// <summary>
+        /// A debit refund goes through the EMV return call, never keyed, like DebitSale.
+        /// </summary>
+        public ProcessorResponse DebitReturn(ProcessorRequest Request)
+        {
+            DSIPDCXWrapper.PDCXResponse r = dsiemv.EMVReturn(Settings.MerchantID, Settings.LaneID, Request.InvoiceID, "False", Request.Amount, false, Request.OperatorID, Request.SequenceNumber);
+            return CreateResponse(r, "Return");
         }
 
         public ProcessorResponse GiftBalance(ProcessorRequest Request)

@@ -158,7 +158,7 @@ namespace CardProcessor
                         break;
                     case TransactionTypesNoVoid.DebitReturn:
                         Transaction = new ProcessorTransaction((TransactionTypes)TransactionType, GetCreditTransactionTypeString((TransactionTypes)TransactionType), InvoiceID, Amount, Manual, PartialAuth, EmployeeID, CustomerID);
-                        Transaction.response = p.DebitSale(Transaction.request);
+                        Transaction.response = p.DebitReturn(Transaction.request);
                         break;
                     case TransactionTypesNoVoid.GiftSale:
                         Transaction = new ProcessorTransaction((TransactionTypes)TransactionType, GetGiftTransactionTypeString((TransactionTypes)TransactionType), InvoiceID, Amount, Manual, PartialAuth, EmployeeID, CustomerID);
