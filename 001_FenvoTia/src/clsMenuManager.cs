@@ -147,6 +147,8 @@ namespace FenvoTia
                     return new frmVendorDatabaseSearch(ref cmm, false);
                 case "frmVendorReturnList":
                     return new frmVendorReturnList(ref cmm);
+                case "frmPhysicalManagement":
+                    return new frmPhysicalManagement(ref cmm);
                 case "frmGiftCards":
                     return new frmGiftCards(ref cmm, false);
                 case "frmBundleEdit":

@@ -261,13 +261,13 @@ namespace FenvoTia
             bool used = MessageBox.Show("Default items to used?", "Used or New", MessageBoxButtons.YesNo) == DialogResult.Yes;
 
             cis = cipher.ImportFromCipherlab(used, myMenuManager);
-            cipher.StripLeadingZeros(ref cis, myMenuManager);
             // A null result from the device import is treated as a connection failure.
             if (cis == null)
             {
                 MessageBox.Show("Error connecting to device", "FenvoTia");
                 return;
             }
+            cipher.StripLeadingZeros(ref cis, myMenuManager);
             // An empty string means every record was processed. Any other text is written to an
             // InvError file for the day and opened.
             string errorReport = pi.ProcessCipherlab(cis);
