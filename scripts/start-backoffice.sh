@@ -1,0 +1,28 @@
+#!/bin/bash
+# Starts the back office (001_FenvoTia) for a cashier, as EPOSCore does: the stand-ins it needs (SQL
+# Server, the head-office server, the printers' spool folders, the Cipherlab terminal), then
+# FenvoTia.exe under the display ($DISPLAY, or a virtual one through xvfb-run).
+# Usage: scripts/start-backoffice.sh <cashierID> [datadir]   (default datadir: .data/backoffice)
+# The databases and the licence record must already be in the SQL stand-in's data (<datadir>/sql);
+# the launcher (014) makes them. FenvoTiaSettings.dat beside the program names the server
+# (written with "localhost" when missing).
+set -e
+ROOT="$(cd "$(dirname "$0")/.." && pwd)"
+cashier="${1:?usage: scripts/start-backoffice.sh <cashierID> [datadir]}"
+data="$(realpath -m "${2:-$ROOT/.data/backoffice}")"
+BIN="$ROOT/001_FenvoTia/src/bin/Debug/net48"
+[ -f "$BIN/FenvoTia.exe" ] || dotnet build "$ROOT/001_FenvoTia/src/FenvoTia.csproj" -nologo -v quiet -clp:ErrorsOnly >/dev/null
+export MONO_IOMAP=all NTLM_USER_FILE="$ROOT/stubs/ntlm_users"
+mkdir -p "$data"
+bash "$ROOT/stubs/SqlServer/start.sh" "$data/sql"
+bash "$ROOT/stubs/EnterpriseServer/start.sh" "$data/enterprise" "${CORP_PORT:-7597}"
+# Labels and receipts: each printer the station names is a folder of print jobs here.
+export PRINTER_SPOOL="${PRINTER_SPOOL:-$data/printers}"
+mkdir -p "$PRINTER_SPOOL"
+# The Cipherlab terminal in its cradle on the station's serial port (COM<CL8000ComPort> in the
+# program's folder); its records are the lines of <datadir>/cipherlab.txt.
+python3 "$ROOT/stubs/Cipherlab/cipherlab.py" "$data/cipherlab.txt" "$BIN/COM${CIPHERLAB_PORT:-1}" &
+trap "kill $! 2>/dev/null || true" EXIT
+[ -f "$BIN/FenvoTiaSettings.dat" ] || echo "<Settings><DatabaseServer>localhost</DatabaseServer><VB6Location>7597</VB6Location></Settings>" > "$BIN/FenvoTiaSettings.dat"
+cd "$BIN"
+if [ -n "$DISPLAY" ]; then mono FenvoTia.exe "$cashier"; else xvfb-run -a mono FenvoTia.exe "$cashier"; fi
