@@ -74,10 +74,6 @@ namespace FenvoTia
                 numOverridePrice.Value = t.KitOverride ?? 0;
                 numOverrideUsed.Value = t.UsedPrice ?? 0;
                 chkOverride.Checked = (t.KitOverride ?? 0) > 0;
-                if (t.KitOverride == 0 || t.KitOverride == null)
-                {
-                    chkOverride.Checked = true;
-                }
                 numOverridePrice.Enabled = chkOverride.Checked;
                 numOverrideUsed.Enabled = chkOverride.Checked;
                 // Save uses this Enabled state to decide whether to run the duplicate-ID check, so

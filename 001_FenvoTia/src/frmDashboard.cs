@@ -222,6 +222,7 @@ namespace FenvoTia
         {
             // Navigation goes through the menu manager: it is told the next form, then the switch
             // is completed.
+            myMenuManager.ClearSwitch();
             myMenuManager.PendingForm = "frmDashboardLayout";
             myMenuManager.CompleteSwitch(true);
         }

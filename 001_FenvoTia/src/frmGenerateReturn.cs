@@ -196,16 +196,19 @@ namespace FenvoTia
 				if (iiw[dgvInvoiceItems.SelectedRows[i].Index].ItemID.Equals("GC", StringComparison.CurrentCultureIgnoreCase))
 				{
 					MessageBox.Show("You cannot return gift cards through this interface.", "FenvoTia");
+					ReturnList = "";
 					return;
 				}
 			    if (iiw[dgvInvoiceItems.SelectedRows[i].Index].TradeIn)
 			    {
 			        MessageBox.Show("You cannot return tradeins", "FenvoTia");
+			        ReturnList = "";
 			        return;
 			    }
 				if (iiw[dgvInvoiceItems.SelectedRows[i].Index].ItemID.Equals("SO-PRO", StringComparison.CurrentCultureIgnoreCase))
 				{
 					MessageBox.Show("You cannot return special order deposits through this interface.  Cancel the special order through the special orders menu instead", "FenvoTia");
+					ReturnList = "";
 					return;
 				}
 				// The customer comes from the invoice and is repeated in every record.

@@ -47,6 +47,7 @@ namespace FenvoTia
 				rdoDeduct.Enabled = false;
 			}
 			rdoAdd.Checked = true;
+			numAmount.Maximum = 1000;
 		}
 
 		#region Windows Form Designer generated code

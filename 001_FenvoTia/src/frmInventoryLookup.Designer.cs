@@ -133,6 +133,7 @@ namespace FenvoTia
             this.toolStripMenuItem3,
             this.stockCheckEnterpriseToolStripMenuItem});
             this.cmsMenu.Name = "cmsChangeGrid";
+            this.dgvInventory.ContextMenuStrip = this.cmsMenu;
             this.cmsMenu.Size = new System.Drawing.Size(203, 180);
             this.cmsMenu.ItemClicked += new System.Windows.Forms.ToolStripItemClickedEventHandler(this.cmsMenu_ItemClicked);
             // 

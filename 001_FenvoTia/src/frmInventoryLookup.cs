@@ -200,6 +200,7 @@ namespace FenvoTia
         {
             if (fe != null && this.Visible == false && MessageBox.Show("You have unsaved changes. Do you want to discard?", "Items", MessageBoxButtons.YesNo) != DialogResult.Yes)
             {
+                myMenuManager.CompleteSwitch(false);
             }
             else
             {
@@ -299,10 +300,9 @@ namespace FenvoTia
             foreach (string s in gridlist)
             {
                 DispIX--;
-                dgvInventory.ReadOnly = true;
-                dgvInventory.Columns[s].DisplayIndex = DispIX;
                 if (dgvInventory.Columns[s] != null)
                 {
+                    dgvInventory.Columns[s].DisplayIndex = DispIX;
                     switch (s)
                     {
                         case "ItemID":
