@@ -31,6 +31,7 @@ namespace FenvoTia
             FormFields.AddButton(this, "btnRemove", "Remove", 400, lstAddons.Top, (s, e) => { if (lstAddons.SelectedItem != null) lstAddons.Items.Remove(lstAddons.SelectedItem); });
             FormFields.AddButton(this, "btnSave", "Save", 170, y + 8, btnSave_Click);
             FormFields.AddButton(this, "btnCancel", "Cancel", 290, y + 8, (s, e) => Finish());
+            FormBorderStyle = FormBorderStyle.None;
             Name = "frmAddons";
             Text = "Add-on Items";
         }

@@ -38,6 +38,7 @@ namespace FenvoTia
             txtInstructions = FormFields.Add(this, "Instructions", new TextBox() { Name = "txtInstructions" }, ref y);
             FormFields.AddButton(this, "btnCreate", "Create PO", 170, y + 8, btnCreate_Click);
             FormFields.AddButton(this, "btnCancel", "Cancel", 290, y + 8, (s, e) => Finish());
+            FormBorderStyle = FormBorderStyle.None;
             Name = "frmInstantPO";
             Text = "Instant Purchase Order";
         }

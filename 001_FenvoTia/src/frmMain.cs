@@ -18,7 +18,7 @@ namespace FenvoTia
         {
             myMenuManager = cmm;
             Text = "FenvoTia - Store " + cmm.StationSettings.Store_ID + ", Station " + cmm.StationSettings.Station_ID + ", Cashier " + cmm.LoggedInCashier;
-            Size = new Size(1100, 760);
+            Size = new Size(1250, 760);
             StartPosition = FormStartPosition.CenterScreen;
 
             pnlScreen = new Panel() { Dock = DockStyle.Fill, Name = "pnlScreen" };
@@ -30,6 +30,8 @@ namespace FenvoTia
             AddScreen("&Physical Inventory", "frmPhysicalManagement");
             AddScreen("&Gift Cards", "frmGiftCards");
             AddScreen("New &Bundle", "frmBundleEdit");
+            AddScreen("Item Grid &Layout", "frmItemGridLayout");
+            AddScreen("Dashboard La&yout", "frmDashboardLayout");
             Controls.Add(pnlScreen);
             Controls.Add(mnuMain);
             MainMenuStrip = mnuMain;

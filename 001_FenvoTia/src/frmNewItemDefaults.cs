@@ -41,6 +41,7 @@ namespace FenvoTia
             numRetail = FormFields.Add(this, "Retail price", FormFields.Number(100000, 2, (decimal)s.DefRetail_Price), ref y);
             FormFields.AddButton(this, "btnSave", "Save", 170, y + 8, btnSave_Click);
             FormFields.AddButton(this, "btnCancel", "Cancel", 290, y + 8, (o, e) => Finish());
+            FormBorderStyle = FormBorderStyle.None;
             Name = "frmNewItemDefaults";
             Text = "New Item Defaults";
         }

@@ -33,6 +33,7 @@ namespace FenvoTia
             y += 40;
             lstCounted = FormFields.Add(this, "Counted", new ListBox() { Name = "lstCounted", Height = 240 }, ref y);
             FormFields.AddButton(this, "btnDone", "Done", 170, y + 8, (s, e) => { if (CountFinished != null) CountFinished(null, new EventArgs()); });
+            FormBorderStyle = FormBorderStyle.None;
             Name = "frmPhysicalCount";
             Text = "Physical Count";
         }

@@ -46,6 +46,7 @@ namespace FenvoTia
             y += 230;
             FormFields.AddButton(this, "btnSave", "Save", 170, y, btnSave_Click);
             FormFields.AddButton(this, "btnCancel", "Cancel", 290, y, (s, e) => Finish());
+            FormBorderStyle = FormBorderStyle.None;
             Name = "frmVendorReturnEdit";
             Text = "Vendor Return";
         }
