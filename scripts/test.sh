@@ -6,7 +6,7 @@ cd "$(dirname "$0")/.."
 ROOT=$PWD
 
 need=()
-for p in mono-complete xvfb xauth gss-ntlmssp; do dpkg -s "$p" >/dev/null 2>&1 || need+=("$p"); done
+for p in mono-complete xvfb xauth gss-ntlmssp gcc python3; do dpkg -s "$p" >/dev/null 2>&1 || need+=("$p"); done
 if [ ${#need[@]} -gt 0 ]; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null
@@ -30,6 +30,8 @@ trap 'pkill -f "SqlServer.dll $ROOT/.data/test" || true; pkill -f "IngramCWS.dll
 bash stubs/IngramCWS/start.sh "$INGRAM_CWS_DATA" 8731
 bash stubs/AmazonMWS/start.sh "$AMAZON_MWS_DATA" 8732
 
+# The Cipherlab terminal stand-in's modem lines, preloaded into the test runs (001's device import).
+bash stubs/Cipherlab/build.sh
 NUGET_PACKAGES=${NUGET_PACKAGES:-$HOME/.nuget/packages}
 RUNNER=$NUGET_PACKAGES/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe
 mkdir -p TestResults
@@ -38,7 +40,7 @@ for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   name=$(basename "$dll" .dll)
   # The runner sits beside the tests, so Application.StartupPath is the folder of the shipped scripts.
   cp "$(dirname "$RUNNER")"/* "$(dirname "$dll")/"
-  xvfb-run -a mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -xml "TestResults/$name.xml" || status=1
+  LD_PRELOAD=$ROOT/stubs/Cipherlab/libmodemlines.so xvfb-run -a mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -xml "TestResults/$name.xml" || status=1
   p=$(grep -o 'passed="[0-9]*"' "TestResults/$name.xml" | head -1 | tr -dc 0-9)
   f=$(grep -o 'failed="[0-9]*"' "TestResults/$name.xml" | head -1 | tr -dc 0-9)
   passed=$((passed + ${p:-0})); failed=$((failed + ${f:-0}))

@@ -5,7 +5,7 @@ using StoreClasses;
 
 namespace FenvoTia
 {
-    static class Program
+    public static class Program
     {
         /// <summary>
         /// Starts the back office: reads the server from FenvoTiaSettings.dat, checks the licence,
