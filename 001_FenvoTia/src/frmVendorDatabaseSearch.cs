@@ -898,11 +898,14 @@ namespace FenvoTia
                     break;
             }
 
-            // The station setting is saved only when the checkbox differs from it, so repeat
-            // searches write nothing. It is saved even if the parameters dialog was cancelled.
-            if (chkInventoryInfo.Checked != myMenuManager.StationSettings.DefaultVendorSearchInventoryInfo)
+            // The station settings are saved only when the checkbox or the catalog differs from
+            // them, so repeat searches write nothing. They are saved even if the parameters dialog
+            // was cancelled.
+            if (chkInventoryInfo.Checked != myMenuManager.StationSettings.DefaultVendorSearchInventoryInfo
+                || dupDatabase.Text != myMenuManager.StationSettings.LastDatabaseSearched)
             {
                 myMenuManager.StationSettings.DefaultVendorSearchInventoryInfo = chkInventoryInfo.Checked;
+                myMenuManager.StationSettings.LastDatabaseSearched = dupDatabase.Text;
                 myMenuManager.StationSettings.SaveOrUpdate();
             }
         }

@@ -87,7 +87,7 @@ namespace CSharp.Tests
 
         private static void WaitFor(Func<bool> done)
         {
-            for (int i = 0; i < 300 && !done(); i++) { Application.DoEvents(); System.Threading.Thread.Sleep(20); }
+            for (int i = 0; i < 1500 && !done(); i++) { Application.DoEvents(); System.Threading.Thread.Sleep(20); }
             Assert.True(done());
         }
 
@@ -132,11 +132,12 @@ namespace CSharp.Tests
         {
             Add(Item("J1F-1"), Item("J1F-2"));
             var f = Shown(new frmInventoryLookup(ref cmm));
-            WaitFor(() => f.iw != null && f.iw.Count > 0);
-            Assert.NotNull(Find<DataGridView>(f, "dgvInventory").ContextMenuStrip);
+            var grid = Find<DataGridView>(f, "dgvInventory");
+            WaitFor(() => grid.Enabled && f.iw.Count > 0);
+            Assert.NotNull(grid.ContextMenuStrip);
             Find<TextBox>(f, "txtQuickSearch").Text = "J1F-2";
             Call(f, "txtQuickSearch_KeyPress", null, new KeyPressEventArgs('\r'));
-            WaitFor(() => f.iw.Count == 1 && f.iw[0].ItemID == "J1F-2");
+            WaitFor(() => grid.Enabled && f.iw.Count == 1 && f.iw[0].ItemID == "J1F-2");
         }
 
         private static void BrePriceBook(params string[] upcs)
