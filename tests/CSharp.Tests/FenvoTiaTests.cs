@@ -131,6 +131,9 @@ namespace CSharp.Tests
         public void J1_LookupListsSearchesAndOffersItsMenu()
         {
             Add(Item("J1F-1"), Item("J1F-2"));
+            // The screen's background loads report back through the UI thread's context, as
+            // under Application.Run, not through the test runner's.
+            System.Threading.SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
             var f = Shown(new frmInventoryLookup(ref cmm));
             var grid = Find<DataGridView>(f, "dgvInventory");
             WaitFor(() => grid.Enabled && f.iw.Count > 0);
