@@ -13,11 +13,15 @@ using Xunit;
 
 namespace CSharp.Tests
 {
+    [CollectionDefinition("BackOffice", DisableParallelization = true)]
+    public class BackOfficeCollection : ICollectionFixture<DatabasesFixture> { }
+
     /// <summary>
     /// The back office (001) as its start makes it: a licence in FenvotiaL, the cashier ADMIN and
-    /// this machine's station from the starter data; screens under Xvfb.
+    /// this machine's station from the starter data; screens under Xvfb, alone (Mono's forms do
+    /// not share the display with other tests' forms on other threads).
     /// </summary>
-    [Collection("Database")]
+    [Collection("BackOffice")]
     public class FenvoTiaTests
     {
         private clsMenuManager cmm;
