@@ -89,9 +89,24 @@ namespace CSharp.Tests
             Application.DoEvents();
         }
 
-        private static void WaitFor(Func<bool> done)
+        /// <summary>Runs what is posted to it when the test waits, on the test's thread.</summary>
+        private class UiContext : System.Threading.SynchronizationContext
         {
-            for (int i = 0; i < 1500 && !done(); i++) { Application.DoEvents(); System.Threading.Thread.Sleep(20); }
+            public readonly System.Collections.Concurrent.ConcurrentQueue<System.Action> Posted = new System.Collections.Concurrent.ConcurrentQueue<System.Action>();
+            public override void Post(System.Threading.SendOrPostCallback d, object state) { Posted.Enqueue(() => d(state)); }
+        }
+
+        private readonly UiContext ui = new UiContext();
+
+        private void WaitFor(Func<bool> done)
+        {
+            for (int i = 0; i < 1500 && !done(); i++)
+            {
+                System.Action a;
+                while (ui.Posted.TryDequeue(out a)) a();
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(20);
+            }
             Assert.True(done());
         }
 
@@ -135,9 +150,10 @@ namespace CSharp.Tests
         public void J1_LookupListsSearchesAndOffersItsMenu()
         {
             Add(Item("J1F-1"), Item("J1F-2"));
-            // The screen's background loads report back through the UI thread's context, as
-            // under Application.Run, not through the test runner's.
-            System.Threading.SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+            // The screen's background loads report back on this thread, as on the program's UI
+            // thread (Mono's WinForms context would send them to the thread that made it first).
+            WindowsFormsSynchronizationContext.AutoInstall = false;
+            System.Threading.SynchronizationContext.SetSynchronizationContext(ui);
             var f = Shown(new frmInventoryLookup(ref cmm));
             var grid = Find<DataGridView>(f, "dgvInventory");
             WaitFor(() => grid.Enabled && f.iw.Count > 0);
@@ -145,6 +161,7 @@ namespace CSharp.Tests
             Find<TextBox>(f, "txtQuickSearch").Text = "J1F-2";
             Call(f, "txtQuickSearch_KeyPress", null, new KeyPressEventArgs('\r'));
             WaitFor(() => grid.Enabled && f.iw.Count == 1 && f.iw[0].ItemID == "J1F-2");
+            WindowsFormsSynchronizationContext.AutoInstall = true;
         }
 
         private static void BrePriceBook(params string[] upcs)
