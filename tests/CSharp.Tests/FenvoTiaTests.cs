@@ -395,6 +395,11 @@ namespace CSharp.Tests
             Assert.True(p.ProcessTransaction(TransactionTypesNoVoid.CreditSale, 17001, 25M, false, false, "ADMIN", "101"));
             Assert.Equal(p.Transaction.response.Token, p.Transaction.response.RecordNo);
             Assert.True(p.VoidCreditTransaction(p.Transaction));
+            // A stored sale is voided from its record.
+            Sale(17004, "J17F", 1);
+            Assert.True(p.ProcessTransaction(TransactionTypesNoVoid.CreditSale, 17004, 10M, false, false, "ADMIN", "101"));
+            Assert.True(p.SaveCreditTransaction());
+            Assert.True(p.VoidCreditTransaction(EntityUtility.getEntities().CC_Trans.Single(c => c.InvoiceID == 17004).ID));
             // More than the card's open-to-buy: only a refund is approved.
             Assert.True(p.ProcessTransaction(TransactionTypesNoVoid.DebitReturn, 17002, 1500M, false, false, "ADMIN", "101"));
             Assert.Equal(TransactionTypes.DebitReturn, (TransactionTypes)TransactionTypesNoVoid.DebitReturn);
