@@ -58,8 +58,8 @@ namespace System.Windows.Forms.DataVisualization.Charting
 
     public class DataPoint
     {
-        public string XLabel;
-        public double Y;
+        public string AxisLabel { get; set; } = "";
+        public double[] YValues { get; set; } = new double[1];
     }
 
     public class Series : INamed
@@ -134,8 +134,8 @@ namespace System.Windows.Forms.DataVisualization.Charting
                     object x = r[s.XValueMember];
                     s.Points.Add(new DataPoint()
                     {
-                        XLabel = x is DateTime ? ((DateTime)x).ToShortDateString() : Convert.ToString(x),
-                        Y = r[s.YValueMembers] == DBNull.Value ? 0 : Convert.ToDouble(r[s.YValueMembers])
+                        AxisLabel = x is DateTime ? ((DateTime)x).ToShortDateString() : Convert.ToString(x),
+                        YValues = new[] { r[s.YValueMembers] == DBNull.Value ? 0 : Convert.ToDouble(r[s.YValueMembers]) }
                     });
                 }
             }
@@ -160,7 +160,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
             Series[] series = Series.Where(s => s.Points.Count > 0).ToArray();
             if (series.Length == 0 || area.Width < 60 || area.Height < 60)
                 return;
-            double max = Math.Max(series.Max(s => s.Points.Max(p => p.Y)), 0.01);
+            double max = Math.Max(series.Max(s => s.Points.Max(p => p.YValues[0])), 0.01);
             int bottomLabels = ca.AxisX.LabelStyle.Angle == 90 ? 70 : 20;
             Rectangle plot = new Rectangle(area.Left + 60, area.Top, area.Width - 64, area.Height - bottomLabels);
             if (plot.Height < 20)
@@ -179,7 +179,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
                 Series s = series[si];
                 int n = s.Points.Count;
                 float step = plot.Width / (float)n;
-                PointF[] pts = s.Points.Select((p, i) => new PointF(plot.Left + step * (i + 0.5f), plot.Bottom - (float)(plot.Height * p.Y / max))).ToArray();
+                PointF[] pts = s.Points.Select((p, i) => new PointF(plot.Left + step * (i + 0.5f), plot.Bottom - (float)(plot.Height * p.YValues[0] / max))).ToArray();
                 using (Brush b = new SolidBrush(colors[si % colors.Length]))
                 using (Pen pen = new Pen(colors[si % colors.Length], Math.Max(1, s.BorderWidth)))
                 {
@@ -202,7 +202,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
                     var state = g.Save();
                     g.TranslateTransform(pts[i].X, plot.Bottom + 2);
                     g.RotateTransform(ca.AxisX.LabelStyle.Angle);
-                    g.DrawString(s.Points[i].XLabel, Font, Brushes.Black, ca.AxisX.LabelStyle.Angle == 0 ? -step / 2 : 0, 0);
+                    g.DrawString(s.Points[i].AxisLabel, Font, Brushes.Black, ca.AxisX.LabelStyle.Angle == 0 ? -step / 2 : 0, 0);
                     g.Restore(state);
                 }
             }

@@ -342,8 +342,9 @@ namespace CSharp.Tests
             Add(Item("J12F-1"));
             Sale(12001, "J12F-1", 3);
             var chart = Find<System.Windows.Forms.DataVisualization.Charting.Chart>(new BarGraphPanel(cmm, WidgetTypes.SalesReport), "chtBasicChart");
-            var today = chart.Series[0].Points.Single(p => p.XLabel == DateTime.Today.ToShortDateString());
-            Assert.True(today.Y >= 30);
+            chart.DataBind();
+            var today = chart.Series[0].Points.Single(p => p.AxisLabel == DateTime.Today.ToShortDateString());
+            Assert.True(today.YValues[0] >= 30);
         }
 
         [Fact]
