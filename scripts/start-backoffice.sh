@@ -16,7 +16,10 @@ export MONO_IOMAP=all NTLM_USER_FILE="$ROOT/stubs/ntlm_users"
 mkdir -p "$data"
 bash "$ROOT/stubs/SqlServer/start.sh" "$data/sql"
 bash "$ROOT/stubs/EnterpriseServer/start.sh" "$data/enterprise" "${CORP_PORT:-7597}"
-# Labels and receipts: each printer the station names is a folder of print jobs here.
+# Labels and receipts: each printer the station names is a folder of print jobs here (008's
+# printer stand-in, found through LD_LIBRARY_PATH).
+bash "$ROOT/stubs/Printer/build.sh"
+export LD_LIBRARY_PATH="$ROOT/stubs/Printer${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 export PRINTER_SPOOL="${PRINTER_SPOOL:-$data/printers}"
 mkdir -p "$PRINTER_SPOOL"
 # The Cipherlab terminal in its cradle on the station's serial port (COM<CL8000ComPort> in the
