@@ -28,6 +28,8 @@ namespace CSharp.Tests
 
         public FenvoTiaTests()
         {
+            // A store's culture: prices print as "$1.00" on labels and receipts.
+            System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("en-US");
             new FenvoTia.StoreSettings().CreateFile(DatabasesFixture.Server, "7597");
             string m;
             var ldb = new eposldb.LicenseDatabase(DatabasesFixture.Server, "FenvotiaL");
@@ -162,6 +164,24 @@ namespace CSharp.Tests
             Call(f, "txtQuickSearch_KeyPress", null, new KeyPressEventArgs('\r'));
             WaitFor(() => grid.Enabled && f.iw.Count == 1 && f.iw[0].ItemID == "J1F-2");
             WindowsFormsSynchronizationContext.AutoInstall = true;
+
+            // Labels of the found items go to the station's label printer: two new, one used.
+            string printer = Printer("Labels");
+            cmm.StationSettings.BarcodePrinter = "Labels";
+            cmm.StationSettings.LabelFields = new List<string> { "NAME", "BARCODE", "PRICE" };
+            Assert.True(LabelPrinterUtility.PrintLabelsWithDefaultValuesFromQueue(cmm, new List<BarcodeQueue> { new BarcodeQueue { ItemID = "J1F-2", NewQuantity = 2, UsedQuantity = 1 } }));
+            string[] labels = File.ReadAllText(Path.Combine(printer, "job1.prn")).Split('\f');
+            Assert.Equal(4, labels.Length);
+            Assert.Contains("*J1F-2*", labels[0]);
+        }
+
+        /// <summary>An empty printer of the printer stand-in (a spool folder).</summary>
+        private static string Printer(string name)
+        {
+            string dir = Path.Combine(Environment.GetEnvironmentVariable("PRINTER_SPOOL") ?? "/tmp/printers", name);
+            if (Directory.Exists(dir)) Directory.Delete(dir, true);
+            Directory.CreateDirectory(dir);
+            return dir;
         }
 
         private static void BrePriceBook(params string[] upcs)
@@ -273,6 +293,12 @@ namespace CSharp.Tests
             Assert.Equal("SL", data.Rows[0].Cells["TransType"].Value);
             Assert.Equal(30M, Convert.ToDecimal(data.Rows[0].Cells["Amount"].Value));
             report.Close();
+
+            string printer = Printer("Receipts");
+            cmm.StationSettings.ReceiptPrinter = "Receipts";
+            Click(cards, "btnReprintGiftReceipt");
+            Assert.Contains("Card J6F-1", File.ReadAllText(Path.Combine(printer, "job1.prn")));
+            Assert.True(new StoreClasses.GiftCard("J6F-1").GiftReceiptPrinted);
         }
 
         [Fact]
