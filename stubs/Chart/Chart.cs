@@ -1,7 +1,8 @@
 // Chart control stand-in (System.Windows.Forms.DataVisualization.Charting) for Mono, whose own build
 // of it is not implemented. It keeps series of data points, binds them from a DataTable/DataView/
 // DataSet (XValueMember, YValueMembers) and draws line, column, stacked column and range-bar series
-// on one chart area with plain GDI+.
+// on one chart area with plain GDI+, under the chart's titles. A data source set without a DataBind
+// call is bound when the chart is drawn, as the control does.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -16,6 +17,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
     public enum SeriesChartType { Point, Line, Column, StackedColumn, RangeBar }
     public enum MarkerStyle { None, Square, Circle }
     public enum ChartValueType { Auto, Double, String, DateTime, Date, Time }
+    public enum ChartColorPalette { None, Bright, Grayscale, Excel, Light, Pastel, EarthTones, SemiTransparent, Berry, Chocolate, Fire, SeaGreen, BrightPastel }
 
     public class NamedCollection<T> : Collection<T>
     {
@@ -36,7 +38,11 @@ namespace System.Windows.Forms.DataVisualization.Charting
         public NamedCollection<ChartArea> ChartAreas { get; } = new NamedCollection<ChartArea>(a => a.Name);
         public NamedCollection<Legend> Legends { get; } = new NamedCollection<Legend>(l => l.Name);
         public SeriesCollection Series { get; }
-        public object DataSource { get; set; }
+        public NamedCollection<Title> Titles { get; } = new NamedCollection<Title>(t => t.Name);
+        public ChartColorPalette Palette { get; set; }
+        object dataSource;
+        bool bound;
+        public object DataSource { get => dataSource; set { dataSource = value; bound = false; Invalidate(); } }
 
         public void BeginInit() { }
         public void EndInit() { Invalidate(); }
@@ -44,6 +50,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
         // Fills each series from the data source's rows: the X member and one Y member per value.
         public void DataBind()
         {
+            bound = true;
             var source = DataSource is DataSet ds ? ds.Tables[0].DefaultView : DataSource is DataTable dt ? dt.DefaultView : (IEnumerable)DataSource;
             foreach (var s in Series.Where(s => !string.IsNullOrEmpty(s.YValueMembers)))
             {
@@ -60,9 +67,17 @@ namespace System.Windows.Forms.DataVisualization.Charting
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
+            if (!bound && DataSource != null) DataBind();
             var g = e.Graphics;
             var area = ChartAreas.Count > 0 ? ChartAreas[0] : new ChartArea();
-            var plot = new Rectangle(70, 20, Math.Max(10, Width - 100), Math.Max(10, Height - 70));
+            int top = 20;
+            foreach (var t in Titles.Where(t => t.Text != ""))
+            {
+                using (var b = new SolidBrush(t.ForeColor)) g.DrawString(t.Text, t.Font, b, new RectangleF(0, top - 16, Width, t.Font.Height + 4), new StringFormat { Alignment = StringAlignment.Center });
+                top += t.Font.Height + 4;
+            }
+            int under = area.AxisX.LabelStyle.Angle != 0 ? 110 : 70;
+            var plot = new Rectangle(70, top, Math.Max(10, Width - 100), Math.Max(10, Height - top - under + 20));
             var shown = Series.Where(s => s.Points.Count > 0).ToList();
             bool bars = shown.Any(s => s.ChartType == SeriesChartType.RangeBar);
             int n = shown.Count == 0 ? 1 : shown.Max(s => s.Points.Count);
@@ -92,7 +107,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
                         var p = s.Points[i];
                         float Y(double v) => plot.Bottom - (float)((v - min) / (max - min) * plot.Height);
                         float X(double v) => plot.Left + (float)((v - min) / (max - min) * plot.Width);
-                        if (i < n) (bars ? (Action)(() => g.DrawString(p.AxisLabel, Font, Brushes.Black, 2, plot.Top + slot * i + slot / 2 - 6)) : () => g.DrawString(p.AxisLabel, Font, Brushes.Black, plot.Left + slot * i, plot.Bottom + 4))();
+                        if (i < n) (bars ? (Action)(() => g.DrawString(p.AxisLabel, Font, Brushes.Black, 2, plot.Top + slot * i + slot / 2 - 6)) : () => Label(g, p.AxisLabel, plot.Left + slot * i, plot.Bottom + 4, area.AxisX.LabelStyle.Angle))();
                         switch (s.ChartType)
                         {
                             case SeriesChartType.RangeBar:
@@ -114,8 +129,18 @@ namespace System.Windows.Forms.DataVisualization.Charting
                     }
                     if (line.Count > 1) g.DrawLines(pen, line.ToArray());
                 }
-                if (Legends.Count > 0) g.DrawString(s.Name, Font, new SolidBrush(colors[si % colors.Length]), plot.Right - 120, plot.Top + 4 + 14 * si);
+                if (Legends.Any(l => l.Enabled)) g.DrawString(s.Name, Font, new SolidBrush(colors[si % colors.Length]), plot.Right - 120, plot.Top + 4 + 14 * si);
             }
+        }
+
+        // An X label, turned by the axis's label angle (90 reads downwards).
+        void Label(Graphics g, string text, float x, float y, int angle)
+        {
+            var state = g.Save();
+            g.TranslateTransform(x, y);
+            g.RotateTransform(angle);
+            g.DrawString(text, Font, Brushes.Black, 0, angle == 0 ? 0 : -Font.Height);
+            g.Restore(state);
         }
 
         static double Stack(List<Series> series, int i) =>
@@ -181,6 +206,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
     public class ChartArea
     {
         public string Name { get; set; } = "";
+        public Axis AxisX { get; } = new Axis();
         public Axis AxisY { get; } = new Axis();
         public ChartArea3DStyle Area3DStyle { get; } = new ChartArea3DStyle();
     }
@@ -190,12 +216,29 @@ namespace System.Windows.Forms.DataVisualization.Charting
         public double Minimum { get; set; } = double.NaN;
         public double Maximum { get; set; } = double.NaN;
         public double Interval { get; set; } = double.NaN;
-        public LabelStyle LabelStyle { get; } = new LabelStyle();
+        public LabelStyle LabelStyle { get; set; } = new LabelStyle();
     }
 
-    public class LabelStyle { public string Format { get; set; } = ""; }
+    public class LabelStyle
+    {
+        public string Format { get; set; } = "";
+        public int Angle { get; set; }
+    }
 
     public class ChartArea3DStyle { public bool Enable3D { get; set; } }
 
-    public class Legend { public string Name { get; set; } = ""; }
+    public class Legend
+    {
+        public string Name { get; set; } = "";
+        public bool Enabled { get; set; } = true;
+    }
+
+    public class Title
+    {
+        public string Name { get; set; } = "";
+        public string Text { get; set; } = "";
+        public Font Font { get; set; } = new Font(FontFamily.GenericSansSerif, 10F, FontStyle.Bold);
+        public Color ForeColor { get; set; } = Color.Black;
+        public int BorderWidth { get; set; }
+    }
 }
