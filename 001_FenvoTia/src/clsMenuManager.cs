@@ -159,6 +159,18 @@ namespace FenvoTia
                     return new frmItemGridLayout(ref cmm);
                 case "frmDashboardLayout":
                     return new frmDashboardLayout(ref cmm);
+                case "frmBRE":
+                    return new VBForms.frmBRE(CurrentStoreSettings.DatabaseServer, mLicense);
+                case "frmSTL":
+                    return new VBForms.frmSTL(CurrentStoreSettings.DatabaseServer, mLicense);
+                case "frmVGPC":
+                    return new VBForms.frmVGPC(CurrentStoreSettings.DatabaseServer, mLicense);
+                case "frmEcommerceMenu":
+                    return new VBForms.frmEcommerceMenu(StationSettings.CorpIP, StationSettings.CorpPort.ToString(), StationSettings.StoreIP, StationSettings.StorePort.ToString(), StationSettings.CertificateLocation, StationSettings.EnterpriseUsername, StationSettings.EnterprisePassword, CurrentStoreSettings.DatabaseServer);
+                case "frmStoreTransfers":
+                    return new VBForms.frmStoreTransfers(StationSettings.CorpIP, StationSettings.CorpPort.ToString(), StationSettings.StoreIP, StationSettings.StorePort.ToString(), StationSettings.CertificateLocation, StationSettings.EnterpriseUsername, StationSettings.EnterprisePassword, CurrentStoreSettings.DatabaseServer);
+                case "frmExportLeadsOnline":
+                    return new VBForms.frmExportLeadsOnline(CurrentStoreSettings.DatabaseServer);
                 default:
                     return null;
             }

@@ -22,7 +22,7 @@ namespace FenvoTia
             StartPosition = FormStartPosition.CenterScreen;
 
             pnlScreen = new Panel() { Dock = DockStyle.Fill, Name = "pnlScreen" };
-            mnuMain = new MenuStrip() { Name = "mnuMain" };
+            mnuMain = new MenuStrip() { Name = "mnuMain", LayoutStyle = ToolStripLayoutStyle.Flow };
             AddScreen("&Dashboard", "frmDashboard");
             AddScreen("&Inventory Lookup", "frmInventoryLookup");
             AddScreen("&Vendor Catalogs", "frmVendorDatabaseSearch");
@@ -32,6 +32,14 @@ namespace FenvoTia
             AddScreen("New &Bundle", "frmBundleEdit");
             AddScreen("Item Grid &Layout", "frmItemGridLayout");
             AddScreen("Dashboard La&yout", "frmDashboardLayout");
+            ToolStripMenuItem tools = new ToolStripMenuItem("&Tools") { Name = "mnuTools" };
+            mnuMain.Items.Add(tools);
+            AddScreen("&BRE Price Guide", "frmBRE", tools);
+            AddScreen("&STL Catalog", "frmSTL", tools);
+            AddScreen("&VGPC Price Guide", "frmVGPC", tools);
+            AddScreen("&E-Commerce Orders", "frmEcommerceMenu", tools);
+            AddScreen("Store &Transfers", "frmStoreTransfers", tools);
+            AddScreen("&LeadsOnline Export", "frmExportLeadsOnline", tools);
             Controls.Add(pnlScreen);
             Controls.Add(mnuMain);
             MainMenuStrip = mnuMain;
@@ -39,11 +47,11 @@ namespace FenvoTia
             Shown += (s, e) => myMenuManager.StartSwitch("frmDashboard");
         }
 
-        private void AddScreen(string Caption, string FormName)
+        private void AddScreen(string Caption, string FormName, ToolStripMenuItem Parent = null)
         {
             ToolStripMenuItem item = new ToolStripMenuItem(Caption) { Name = "mnu" + FormName };
             item.Click += (s, e) => myMenuManager.StartSwitch(FormName);
-            mnuMain.Items.Add(item);
+            (Parent == null ? mnuMain.Items : Parent.DropDownItems).Add(item);
         }
     }
 }
