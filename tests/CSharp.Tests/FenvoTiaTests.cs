@@ -442,6 +442,18 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void ToolsMenuHostsTheLaunchersScreens()
+        {
+            using (var main = new frmMain(cmm))
+                foreach (ToolStripMenuItem item in ((ToolStripMenuItem)main.MainMenuStrip.Items["mnuTools"]).DropDownItems)
+                {
+                    item.PerformClick();
+                    Assert.Equal(item.Name, "mnu" + cmm.CurrentForm.GetType().Name);
+                    Assert.Same(cmm.Host, cmm.CurrentForm.Parent);
+                }
+        }
+
+        [Fact]
         public void J19_HelpersCentreTextAndTabulateLists()
         {
             Assert.Equal("  abc   ", "abc".PadBoth(8));
