@@ -39,7 +39,7 @@ bash stubs/AmazonMWS/start.sh "$AMAZON_MWS_DATA" 8732
 bash stubs/Cipherlab/build.sh
 NUGET_PACKAGES=${NUGET_PACKAGES:-$HOME/.nuget/packages}
 RUNNER=$NUGET_PACKAGES/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe
-mkdir -p TestResults
+rm -rf TestResults; mkdir -p TestResults
 passed=0; failed=0; status=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   name=$(basename "$dll" .dll)
