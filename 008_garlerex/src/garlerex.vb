@@ -493,7 +493,7 @@ Public Class garlerex
         Dim tw As New System.IO.StreamWriter(CurrentInventoryFile, False)
         tw.WriteLine("Itemnum" & vbTab & "Itemname" & vbTab & "In Stock" & vbTab & "Cost" & vbTab & "Price" & vbTab & "Used In Stock" & vbTab & "Used Cost" & vbTab & "Used Price" & vbTab & "Used Price 2" & vbTab & "Tradein Price" & vbTab & "Tradein Price 2" & vbTab & "Tradein Price Cash" & vbTab & "Tradein Price Cash 2")
         For Each dr As DataRow In DS.Tables(0).Rows
-            tw.WriteLine(dr(0).ToString & vbTab & dr(1).ToString & vbTab & dr(2).ToString & vbTab & Format(dr(3), "C") & vbTab & Format(dr(4), "C") & vbTab & dr(5).ToString & vbTab & Format(dr(6), "C") & vbTab & Format(dr(7), "C") & vbTab & Format(dr(8), "C") & vbTab & Format(dr(9), "C") & vbTab & Format(dr(10), "C") & vbTab & Format(dr(11), "C") & vbTab & Format(dr(12), "C"))
+            tw.WriteLine(dr(0).ToString & vbTab & dr(1).ToString & vbTab & dr(2).ToString & vbTab & Format(dr(3), "C") & vbTab & Format(dr(4), "C") & vbTab & dr(5).ToString & vbTab & Format(If(dr.IsNull(6), 0, dr(6)), "C") & vbTab & Format(If(dr.IsNull(7), 0, dr(7)), "C") & vbTab & Format(dr(8), "C") & vbTab & Format(dr(9), "C") & vbTab & Format(dr(10), "C") & vbTab & Format(dr(11), "C") & vbTab & Format(dr(12), "C"))
         Next
         tw.Close()
         SendEmailWithAttachment(mUsername, mPassword, mPort, mHost, mFrom, mTo, mSubject, mBody, CurrentInventoryFile)

@@ -57,8 +57,9 @@ Public Class GarlerexTests
         File.WriteAllText(Csv, "ItemID,NewQuantityActual,UsedQuantityActual" & vbCrLf & "SKU-1,4,1" & vbCrLf & ",," & vbCrLf & "SKU-2,0,2.5" & vbCrLf)
         Sql("insert into SpreadsheetImport (ItemID, NewQuantityActual) values ('OLD', 9)")
         Dim Result As Boolean
-        GarlerexFixture.WithWindows(Sub() Result = g.ImportInventorySpreadsheet(Server, "esc_v20"),
-                                    Sub(f) ChooseFile(f, Csv))
+        ' Its error message boxes are answered (the file dialog's answer leaves them open).
+        Assert.Empty(VBFormsTests.Run(Sub() GarlerexFixture.WithWindows(Sub() Result = g.ImportInventorySpreadsheet(Server, "esc_v20"),
+                                                                        Sub(f) ChooseFile(f, Csv)), DialogResult.OK))
         Assert.True(Result)
         Dim Rows = Sql("select ItemID, NewQuantityActual, UsedQuantityActual from SpreadsheetImport order by ItemID").Rows
         Assert.Equal(2, Rows.Count)
@@ -79,15 +80,15 @@ Public Class GarlerexTests
         Sql("insert into Customer (CustNum, First_Name, Last_Name, City, Since) values ('C-LO', 'Ann', 'Lee', 'Austin', '2020-01-01')")
         Sql("insert into Customer_Expanded (CustNum, IDNumber, Birthdate, HairColor) values ('C-LO', 'DL123', '1980-02-03', 'Brown')")
         Sql("insert into Inventory (ItemNum, ItemName, Cat_ID, Used_Cost, Used_Price) values ('CONSOLE', 'Game console', 'GAMES', 20, 60)")
-        Sql("insert into Invoice_Totals (Invoice_Number, CustNum, DateTime, Status, Cashier_ID) values (7001, 'C-LO', '2026-03-04 10:20:00', 'C', 'JD')")
-        Sql("insert into Invoice_Itemized (Invoice_Number, LineNum, ItemNum, Quantity, PricePer, DiffItemName, Trade_In) values (7001, 1, 'CONSOLE', 1, 45.5, 'Console, boxed', 1)")
-        Sql("insert into Invoice_Serial_Sales (Invoice_Number, LineNum, SerialNum) values (7001, 1, 'SN-998')")
+        Sql("insert into Invoice_Totals (Invoice_Number, CustNum, DateTime, Status, Cashier_ID) values (7201, 'C-LO', '2026-03-04 10:20:00', 'C', 'JD')")
+        Sql("insert into Invoice_Itemized (Invoice_Number, LineNum, ItemNum, Quantity, PricePer, DiffItemName, Trade_In) values (7201, 1, 'CONSOLE', 1, 45.5, 'Console, boxed', 1)")
+        Sql("insert into Invoice_Serial_Sales (Invoice_Number, LineNum, SerialNum) values (7201, 1, 'SN-998')")
 
-        Assert.True(g.LeadsOnlineReportSale("7001", 42, "storeuser", "secret", Server, "esc_v20"))
+        Assert.True(g.LeadsOnlineReportSale("7201", 42, "storeuser", "secret", Server, "esc_v20"))
         Dim Ticket = XDocument.Load(GarlerexFixture.WaitFor(Path.Combine(fx.Work, "leadsonline", "ticket1.xml")))
         Dim Text = Function(Name As String) Ticket.Descendants(XName.Get(Name, "http://www.leadsonline.com/")).First().Value
         Assert.Equal("42", Text("storeId"))
-        Assert.Equal("7001", Text("ticketNumber"))
+        Assert.Equal("7201", Text("ticketNumber"))
         Assert.Equal("Lee", Text("lname"))
         Assert.Equal("DL123", Text("idNumber"))
         Assert.Equal("Brown", Text("hairColor"))
@@ -96,14 +97,14 @@ Public Class GarlerexTests
         Assert.Equal("GAMES", Text("make"))
 
         ' An invoice whose customer is gone cannot be reported and is queued for a retry.
-        Sql("insert into Invoice_Totals (Invoice_Number, CustNum, DateTime, Status) values (7002, 'C-GONE', '2026-03-04 11:00:00', 'C')")
-        Sql("insert into Invoice_Itemized (Invoice_Number, LineNum, ItemNum, PricePer, Trade_In) values (7002, 1, 'CONSOLE', 10, 1)")
-        Assert.True(g.LeadsOnlineReportSale("7002", 42, "storeuser", "secret", Server, "esc_v20"))
+        Sql("insert into Invoice_Totals (Invoice_Number, CustNum, DateTime, Status) values (7202, 'C-GONE', '2026-03-04 11:00:00', 'C')")
+        Sql("insert into Invoice_Itemized (Invoice_Number, LineNum, ItemNum, PricePer, Trade_In) values (7202, 1, 'CONSOLE', 10, 1)")
+        Assert.True(g.LeadsOnlineReportSale("7202", 42, "storeuser", "secret", Server, "esc_v20"))
         For i As Integer = 1 To 50
-            If Sql("select count(*) from LeadsOnlineQueue where Invoice_Number = 7002").Rows(0)(0) = 1 Then Exit For
+            If Sql("select count(*) from LeadsOnlineQueue where Invoice_Number = 7202").Rows(0)(0) = 1 Then Exit For
             Threading.Thread.Sleep(100)
         Next
-        Assert.Equal(1, Sql("select count(*) from LeadsOnlineQueue where Invoice_Number = 7002").Rows(0)(0))
+        Assert.Equal(1, Sql("select count(*) from LeadsOnlineQueue where Invoice_Number = 7202").Rows(0)(0))
         Assert.False(File.Exists(Path.Combine(fx.Work, "leadsonline", "ticket2.xml")))
     End Sub
 
@@ -153,12 +154,17 @@ Public Class GarlerexTests
         Dim Mail As String = Path.Combine(fx.Work, "mail")
         Dim Note As String = Path.Combine(fx.Work, "note.txt")
         File.WriteAllText(Note, "end of day")
-        Assert.True(g.SendEmail("store", "pw", GarlerexFixture.MailPort, "localhost", "store@example.com", "a@example.com;b@example.com", "Hello", "Body text"))
+        ' A failed send shows a message box: answered, so the test fails instead of waiting for a click.
+        Dim Sent As Boolean
+        Assert.Empty(VBFormsTests.Run(Sub() Sent = g.SendEmail("store", "pw", GarlerexFixture.MailPort, "localhost", "store@example.com", "a@example.com;b@example.com", "Hello", "Body text"), DialogResult.OK))
+        Assert.True(Sent)
         Assert.Contains("Subject: Hello", File.ReadAllText(GarlerexFixture.WaitFor(Path.Combine(Mail, "mail1", "message.eml"))))
-        Assert.True(g.SendEmailWithAttachment("store", "pw", GarlerexFixture.MailPort, "localhost", "store@example.com", "a@example.com", "Files", "See attached", Note))
+        Assert.Empty(VBFormsTests.Run(Sub() Sent = g.SendEmailWithAttachment("store", "pw", GarlerexFixture.MailPort, "localhost", "store@example.com", "a@example.com", "Files", "See attached", Note), DialogResult.OK))
+        Assert.True(Sent)
         Assert.Equal("end of day", File.ReadAllText(GarlerexFixture.WaitFor(Path.Combine(Mail, "mail2", "note.txt"))))
 
-        Sql("insert into Inventory (ItemNum, ItemName, In_Stock, Price, Used_Cost, Used_Price) values ('EXP-1', 'Exported item', 3, 12.5, 0, 0)")
+        ' Used_Cost and Used_Price are nullable and left NULL here.
+        Sql("insert into Inventory (ItemNum, ItemName, In_Stock, Price) values ('EXP-1', 'Exported item', 3, 12.5)")
         ' The export goes to C:\epos_export\, which Mono maps to C:/epos_export in the current folder
         ' for files but not for the folder the code creates; make it as Windows would have it.
         Directory.CreateDirectory("C:/epos_export")

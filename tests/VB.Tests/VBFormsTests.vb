@@ -125,7 +125,7 @@ Public Class VBFormsTests
         File.Delete(Path.Combine(fixture.Folder, "LaunchRequest.txt"))
     End Sub
 
-    Private Shared Function Run(Action As Action, Answer As DialogResult, Optional OnForm As Func(Of Form, Boolean) = Nothing) As List(Of String)
+    Friend Shared Function Run(Action As Action, Answer As DialogResult, Optional OnForm As Func(Of Form, Boolean) = Nothing) As List(Of String)
         Dim a As New Answerer(Answer, OnForm)
         Try
             Action()
