@@ -276,6 +276,10 @@ Public Class EnterpriseImporter
                 Else
                     CurrInvItem("UsedMin") = CurrItem.UsedMin
                 End If
+                CurrInvItem("Amazon") = False
+                CurrInvItem("AgeRestricted") = False
+                CurrInvItem("MinAge") = 0
+                CurrInvItem("Schedule") = False
 
                 DAInv.Table.Rows.Add(CurrInvItem)
             End If

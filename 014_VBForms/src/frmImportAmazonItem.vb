@@ -165,6 +165,9 @@ Public Class frmImportAmazonItem
         nRow("NewMax") = 0
         nRow("UsedMin") = 0
         nRow("Amazon") = True
+        nRow("AgeRestricted") = False
+        nRow("MinAge") = 0
+        nRow("Schedule") = False
 
 
         cmd.Table.Rows.Add(nRow)

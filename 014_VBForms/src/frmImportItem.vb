@@ -144,6 +144,9 @@ Public Class frmImportItem
         row.Item("NewMax") = 0
         row.Item("UsedMin") = 0
         row.Item("Amazon") = False
+        row.Item("AgeRestricted") = False
+        row.Item("MinAge") = 0
+        row.Item("Schedule") = False
 
         data.Table.Rows.Add(row)
         data.Update()

@@ -378,6 +378,26 @@ Public Class VBFormsTests
     End Sub
 
     <Fact>
+    Public Sub ImportItemAddsTheCatalogueItemAsANewInventoryRow()
+        [Global].GConn = LauncherFixture.Connection()
+        LauncherFixture.Exec("delete from inventory where itemnum = 'VB14-NEW'")
+        Dim Import As New frmImportItem(New CommercePOCO.Item With {.ItemID = "VB14-NEW", .Name = "Catalogue item", .CategoryID = "VB14-C", .Price = 20D, .UsedPrice = 12D})
+        Import.Show()
+        Import.txtNewCost.Text = "7"
+        Import.txtNewInStock.Text = "4"
+        Import.cboDeptID.Text = "D1"
+        Assert.Empty(Run(AddressOf Import.btnSave.PerformClick, DialogResult.OK))
+        Assert.Equal(DialogResult.OK, Import.DialogResult)
+        Import.Close()
+        Dim Saved = Function(Column As String) LauncherFixture.Scalar("select " & Column & " from inventory where itemnum = 'VB14-NEW'")
+        Assert.Equal("Catalogue item", Saved("itemname"))
+        Assert.Equal("D1", Saved("dept_id"))
+        Assert.Equal(7D, CDec(Saved("cost")))
+        Assert.Equal(4.0, CDbl(Saved("in_stock")))
+        Assert.False(CBool(Saved("agerestricted")))
+    End Sub
+
+    <Fact>
     Public Sub LeadsOnlineExportWritesTheDaysTradeIns()
         LauncherFixture.Exec("delete from invoice_itemized where invoice_number = 9014")
         LauncherFixture.Exec("delete from invoice_totals where invoice_number = 9014")
