@@ -1,5 +1,7 @@
+Imports System.Configuration
 Imports System.Data.SqlClient
 Imports System.IO
+Imports System.Reflection
 Imports Xunit
 
 ''' <summary>
@@ -12,6 +14,14 @@ Public Class CWSTests
     Private Const Server As String = "localhost"
 
     Public Sub New()
+        ' Under Mono, once System.Web is loaded in the process (Microsoft.VisualBasic's CreateObject, which
+        ' the Datacap tests reach, loads it) its configuration may take over ConfigurationManager, whose
+        ' AppSettings then come from an empty web configuration; CWS.CWS reads its service address from
+        ' this assembly's configuration file, so the test puts the client configuration back.
+        Dim ConfigSystem As FieldInfo = GetType(ConfigurationManager).GetField("configSystem", BindingFlags.NonPublic Or BindingFlags.Static)
+        If ConfigSystem.GetValue(Nothing).GetType().Name <> "ClientConfigurationSystem" Then
+            ConfigSystem.SetValue(Nothing, Activator.CreateInstance(ConfigSystem.FieldType.Assembly.GetType("System.Configuration.ClientConfigurationSystem"), True))
+        End If
         Assert.True(Utilities.SQLServer.CheckDB(Server))
         Dim data As String = Environment.GetEnvironmentVariable("INGRAM_CWS_DATA")
         File.WriteAllLines(Path.Combine(data, "accounts.tsv"), {"20123" & vbTab & "s3cret"})

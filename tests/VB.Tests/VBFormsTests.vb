@@ -220,7 +220,10 @@ Public Class VBFormsTests
         Dim Backup As String = Directory.GetFiles(Fixture.BackupFolder, "ESC_V20_*.bak").Single()
 
         LauncherFixture.Exec("update setup set company_info_1 = 'Changed'")
-        Assert.True(DatabaseServer.RestoreDatabase(Backup))
+        ' A failed restore shows its error in a message box, answered here so the test fails instead of waiting.
+        Dim Restored As Boolean
+        Assert.Empty(Run(Sub() Restored = DatabaseServer.RestoreDatabase(Backup), DialogResult.OK))
+        Assert.True(Restored)
         Assert.Equal("My Store", LauncherFixture.Scalar("select company_info_1 from setup"))
         Assert.Null([Global].myLicense)
     End Sub
