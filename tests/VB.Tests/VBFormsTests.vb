@@ -125,7 +125,7 @@ Public Class VBFormsTests
         File.Delete(Path.Combine(fixture.Folder, "LaunchRequest.txt"))
     End Sub
 
-    Private Shared Function Run(Action As Action, Answer As DialogResult, Optional OnForm As Func(Of Form, Boolean) = Nothing) As List(Of String)
+    Friend Shared Function Run(Action As Action, Answer As DialogResult, Optional OnForm As Func(Of Form, Boolean) = Nothing) As List(Of String)
         Dim a As New Answerer(Answer, OnForm)
         Try
             Action()
@@ -220,7 +220,10 @@ Public Class VBFormsTests
         Dim Backup As String = Directory.GetFiles(Fixture.BackupFolder, "ESC_V20_*.bak").Single()
 
         LauncherFixture.Exec("update setup set company_info_1 = 'Changed'")
-        Assert.True(DatabaseServer.RestoreDatabase(Backup))
+        ' A failed restore shows its error in a message box, answered here so the test fails instead of waiting.
+        Dim Restored As Boolean
+        Assert.Empty(Run(Sub() Restored = DatabaseServer.RestoreDatabase(Backup), DialogResult.OK))
+        Assert.True(Restored)
         Assert.Equal("My Store", LauncherFixture.Scalar("select company_info_1 from setup"))
         Assert.Null([Global].myLicense)
     End Sub
@@ -375,6 +378,26 @@ Public Class VBFormsTests
         Assert.Equal("Head office item", LauncherFixture.Scalar("select itemname from inventory where itemnum = 'VB14-HO'"))
         Assert.Equal(12D, CDec(LauncherFixture.Scalar("select price from inventory where itemnum = 'VB14-HO'")))
         Assert.Equal("Imported category", LauncherFixture.Scalar("select description from categories where cat_id = 'VB14-CAT'"))
+    End Sub
+
+    <Fact>
+    Public Sub ImportItemAddsTheCatalogueItemAsANewInventoryRow()
+        [Global].GConn = LauncherFixture.Connection()
+        LauncherFixture.Exec("delete from inventory where itemnum = 'VB14-NEW'")
+        Dim Import As New frmImportItem(New CommercePOCO.Item With {.ItemID = "VB14-NEW", .Name = "Catalogue item", .CategoryID = "VB14-C", .Price = 20D, .UsedPrice = 12D})
+        Import.Show()
+        Import.txtNewCost.Text = "7"
+        Import.txtNewInStock.Text = "4"
+        Import.cboDeptID.Text = "D1"
+        Assert.Empty(Run(AddressOf Import.btnSave.PerformClick, DialogResult.OK))
+        Assert.Equal(DialogResult.OK, Import.DialogResult)
+        Import.Close()
+        Dim Saved = Function(Column As String) LauncherFixture.Scalar("select " & Column & " from inventory where itemnum = 'VB14-NEW'")
+        Assert.Equal("Catalogue item", Saved("itemname"))
+        Assert.Equal("D1", Saved("dept_id"))
+        Assert.Equal(7D, CDec(Saved("cost")))
+        Assert.Equal(4.0, CDbl(Saved("in_stock")))
+        Assert.False(CBool(Saved("agerestricted")))
     End Sub
 
     <Fact>
