@@ -44,8 +44,11 @@ passed=0; failed=0; status=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   name=$(basename "$dll" .dll)
   # The runner sits beside the tests, so Application.StartupPath is the folder of the shipped scripts.
+  # The tests run in the runner's own AppDomain (Mono can abort its timer thread while unloading a
+  # test AppDomain), so the runner takes the test assembly's config.
   cp "$(dirname "$RUNNER")"/* "$(dirname "$dll")/"
-  LD_PRELOAD=$ROOT/stubs/Cipherlab/libmodemlines.so xvfb-run -a mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -xml "TestResults/$name.xml" || status=1
+  cp "$dll.config" "$(dirname "$dll")/xunit.console.exe.config"
+  LD_PRELOAD=$ROOT/stubs/Cipherlab/libmodemlines.so xvfb-run -a mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -noappdomain -xml "TestResults/$name.xml" || status=1
   p=$(grep -o 'passed="[0-9]*"' "TestResults/$name.xml" | head -1 | tr -dc 0-9)
   f=$(grep -o 'failed="[0-9]*"' "TestResults/$name.xml" | head -1 | tr -dc 0-9)
   passed=$((passed + ${p:-0})); failed=$((failed + ${f:-0}))
