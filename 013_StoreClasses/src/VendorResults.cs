@@ -3,18 +3,10 @@ using System;
 namespace StoreClasses
 {
     /// <summary>
-    /// One row of a AEC catalogue search, shown in the vendor search grid.
+    /// What every vendor catalogue search row has besides its own fields.
     /// </summary>
-    public class AECResults
+    public abstract class VendorSearchResults
     {
-        public string Artist { get; set; }
-        public string Configuration { get; set; }
-        public string Label { get; set; }
-        public string MusicCat3 { get; set; }
-        public string SKU { get; set; }
-        public string Title { get; set; }
-        public string UPC { get; set; }
-        public decimal ListPrice { get; set; }
         /// <summary>
         /// Filled when the filter asks for inventory information.
         /// </summary>
@@ -24,9 +16,24 @@ namespace StoreClasses
     }
 
     /// <summary>
+    /// One row of a AEC catalogue search, shown in the vendor search grid.
+    /// </summary>
+    public class AECResults : VendorSearchResults
+    {
+        public string Artist { get; set; }
+        public string Configuration { get; set; }
+        public string Label { get; set; }
+        public string MusicCat3 { get; set; }
+        public string SKU { get; set; }
+        public string Title { get; set; }
+        public string UPC { get; set; }
+        public decimal ListPrice { get; set; }
+    }
+
+    /// <summary>
     /// One row of a AMS catalogue search, shown in the vendor search grid.
     /// </summary>
-    public class AMSResults
+    public class AMSResults : VendorSearchResults
     {
         public string Artist { get; set; }
         public string Format { get; set; }
@@ -37,18 +44,12 @@ namespace StoreClasses
         public decimal MSRP { get; set; }
         public decimal Cost { get; set; }
         public DateTime Street { get; set; }
-        /// <summary>
-        /// Filled when the filter asks for inventory information.
-        /// </summary>
-        public bool ExistsInInventory { get; set; }
-        public double NewStock { get; set; }
-        public double UsedStock { get; set; }
     }
 
     /// <summary>
     /// One row of a BRE catalogue search, shown in the vendor search grid.
     /// </summary>
-    public class BREResults
+    public class BREResults : VendorSearchResults
     {
         public string SKU { get; set; }
         public string Title { get; set; }
@@ -61,18 +62,12 @@ namespace StoreClasses
         public decimal CreditBuyPriceIncomplete { get; set; }
         public decimal UsedPriceComplete { get; set; }
         public decimal UsedPriceIncomplete { get; set; }
-        /// <summary>
-        /// Filled when the filter asks for inventory information.
-        /// </summary>
-        public bool ExistsInInventory { get; set; }
-        public double NewStock { get; set; }
-        public double UsedStock { get; set; }
     }
 
     /// <summary>
     /// One row of a Ingram Entertainment catalogue search, shown in the vendor search grid.
     /// </summary>
-    public class IngramEntResults
+    public class IngramEntResults : VendorSearchResults
     {
         public string SKU { get; set; }
         public string Title { get; set; }
@@ -85,18 +80,12 @@ namespace StoreClasses
         public decimal Price { get; set; }
         public DateTime Preorder { get; set; }
         public DateTime Street { get; set; }
-        /// <summary>
-        /// Filled when the filter asks for inventory information.
-        /// </summary>
-        public bool ExistsInInventory { get; set; }
-        public double NewStock { get; set; }
-        public double UsedStock { get; set; }
     }
 
     /// <summary>
     /// One row of a Superfile catalogue search, shown in the vendor search grid.
     /// </summary>
-    public class SuperfileResults
+    public class SuperfileResults : VendorSearchResults
     {
         public string Artist { get; set; }
         public string Configuration { get; set; }
@@ -110,18 +99,12 @@ namespace StoreClasses
         public decimal CostPrice { get; set; }
         public decimal RetailPrice { get; set; }
         public DateTime StreetDate { get; set; }
-        /// <summary>
-        /// Filled when the filter asks for inventory information.
-        /// </summary>
-        public bool ExistsInInventory { get; set; }
-        public double NewStock { get; set; }
-        public double UsedStock { get; set; }
     }
 
     /// <summary>
     /// One row of a VGPC catalogue search, shown in the vendor search grid.
     /// </summary>
-    public class VGPCResults
+    public class VGPCResults : VendorSearchResults
     {
         public string SKU { get; set; }
         public string Title { get; set; }
@@ -143,11 +126,5 @@ namespace StoreClasses
         public decimal NewCredit { get; set; }
         public decimal NewPrice { get; set; }
         public DateTime ReleaseDate { get; set; }
-        /// <summary>
-        /// Filled when the filter asks for inventory information.
-        /// </summary>
-        public bool ExistsInInventory { get; set; }
-        public double NewStock { get; set; }
-        public double UsedStock { get; set; }
     }
 }
