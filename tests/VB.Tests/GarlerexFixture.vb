@@ -31,24 +31,9 @@ Public Class GarlerexFixture
         garlerex.My.MySettings.Default("LeadsOnlineAddress") = "https://localhost:" & LeadsOnlinePort & "/leads/ws/pawn/ticketWS.asmx"
         Process.Start(New ProcessStartInfo("bash", Path.Combine(Stubs, "Tls", "cert.sh")) With {.UseShellExecute = False}).WaitForExit()
         Dim Cert As String = Path.Combine(Stubs, "Tls", "localhost.pem") & " " & Path.Combine(Stubs, "Tls", "localhost.key")
-        Start("-m pyftpdlib -i 127.0.0.1 -p " & FtpPort & " -d " & Path.Combine(Work, "ftp") & " -u " & FtpUser & " -P " & FtpPassword & " -w", FtpPort)
-        Start(Path.Combine(Stubs, "Mail", "mailserver.py") & " " & Path.Combine(Work, "mail") & " " & MailPort & " " & Cert, MailPort)
-        Start(Path.Combine(Stubs, "LeadsOnline", "ticketws.py") & " " & Path.Combine(Work, "leadsonline") & " " & LeadsOnlinePort & " " & Cert, LeadsOnlinePort)
-    End Sub
-
-    ' Starts a stand-in with Debian's python3 and waits until it listens on its port.
-    Private Sub Start(Arguments As String, Port As Integer)
-        Hosts.Add(Process.Start(New ProcessStartInfo("/usr/bin/python3", Arguments) With {.UseShellExecute = False, .RedirectStandardError = True}))
-        For i As Integer = 1 To 100
-            Try
-                Using c As New TcpClient("127.0.0.1", Port)
-                    Return
-                End Using
-            Catch ex As SocketException
-                Threading.Thread.Sleep(100)
-            End Try
-        Next
-        Throw New Exception("stand-in did not start: " & Arguments)
+        StartPython(Hosts, FtpPort, "-m pyftpdlib -i 127.0.0.1 -p " & FtpPort & " -d " & Path.Combine(Work, "ftp") & " -u " & FtpUser & " -P " & FtpPassword & " -w")
+        StartPython(Hosts, MailPort, Path.Combine(Stubs, "Mail", "mailserver.py") & " " & Path.Combine(Work, "mail") & " " & MailPort & " " & Cert)
+        StartPython(Hosts, LeadsOnlinePort, Path.Combine(Stubs, "LeadsOnline", "ticketws.py") & " " & Path.Combine(Work, "leadsonline") & " " & LeadsOnlinePort & " " & Cert)
     End Sub
 
     ' Waits for a file or folder a host writes in the background (mail, tickets).

@@ -43,9 +43,9 @@ Public Class VendorFeedsFixture
         File.WriteAllText(Path.Combine(Root, "BRE", "BRE.txt"), EncryptFeed(File.ReadAllText(Path.Combine(Feeds, "BRE", "BRE.txt"))))
 
         Dim FtpPort As Integer = FreePort()
-        StartHost(FtpPort, "-m pyftpdlib -i 127.0.0.1 -p " & FtpPort & " -d """ & Root & """ -u " & License.FTPUserName & " -P " & License.FTPPassword)
+        StartPython(Hosts, FtpPort, "-m pyftpdlib -i 127.0.0.1 -p " & FtpPort & " -d """ & Root & """ -u " & License.FTPUserName & " -P " & License.FTPPassword)
         Dim HttpPort As Integer = FreePort()
-        StartHost(HttpPort, "-m http.server --bind 127.0.0.1 " & HttpPort & " --directory """ & Path.Combine(Root, "STL") & """")
+        StartPython(Hosts, HttpPort, "-m http.server --bind 127.0.0.1 " & HttpPort & " --directory """ & Path.Combine(Root, "STL") & """")
 
         Dim Ftp As String = "ftp://127.0.0.1:" & FtpPort
         With VendorClasses.My.Settings
@@ -83,22 +83,6 @@ Public Class VendorFeedsFixture
         Listener.Stop()
         Return Port
     End Function
-
-    ' Debian's python3 (with python3-pyftpdlib), waited for until it accepts connections.
-    Private Sub StartHost(Port As Integer, Arguments As String)
-        Hosts.Add(Process.Start(New ProcessStartInfo("/usr/bin/python3", Arguments) With {.UseShellExecute = False, .RedirectStandardError = True}))
-        Hosts.Last().BeginErrorReadLine()
-        For i As Integer = 1 To 100
-            Try
-                Using Client As New TcpClient("127.0.0.1", Port)
-                    Return
-                End Using
-            Catch ex As SocketException
-                Threading.Thread.Sleep(100)
-            End Try
-        Next
-        Throw New InvalidOperationException("Feed host did not start: python3 " & Arguments)
-    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each Host As Process In Hosts
