@@ -1,5 +1,6 @@
 // Stand-in for Microsoft SQL Server (instance FENVOTIA) and the SQL Browser service.
-// Speaks TDS on 127.0.0.1:1433 and answers SQL Browser requests on UDP 1434; each database is one SQLite
+// Speaks TDS on port 1433 of every address of this machine (a client that names the server by the
+// machine's name reaches it there) and answers SQL Browser requests on UDP 1434; each database is one SQLite
 // file in the data folder given on the command line, and T-SQL is rewritten into SQLite's dialect.
 // Usage: SqlServer <datadir> [port]
 using System.Net;
@@ -26,10 +27,10 @@ static class Server
         int port = args.Length > 1 ? int.Parse(args[1]) : 1433;
         Directory.CreateDirectory(DataDir);
         if (Canonical("master") == null) CreateDb("master");
-        var listener = new TcpListener(IPAddress.Loopback, port);
+        var listener = new TcpListener(IPAddress.Any, port);
         listener.Start();
         new Thread(() => Browser(port)) { IsBackground = true }.Start();
-        Console.WriteLine($"SQL Server stand-in listening on 127.0.0.1:{port}, data in {DataDir}");
+        Console.WriteLine($"SQL Server stand-in listening on port {port}, data in {DataDir}");
         while (true)
         {
             var c = listener.AcceptTcpClient(); c.NoDelay = true;
