@@ -35,6 +35,9 @@ trap 'pkill -f "SqlServer.dll $ROOT/.data/test" || true; pkill -f "IngramCWS.dll
 bash stubs/IngramCWS/start.sh "$INGRAM_CWS_DATA" 8731
 bash stubs/AmazonMWS/start.sh "$AMAZON_MWS_DATA" 8732
 
+# The TLS certificate of the mail and LeadsOnline stand-ins, trusted before any test process starts
+# (Mono reads its trust store once per process).
+bash stubs/Tls/cert.sh
 # The Cipherlab terminal stand-in's modem lines, preloaded into the test runs (001's device import).
 bash stubs/Cipherlab/build.sh
 NUGET_PACKAGES=${NUGET_PACKAGES:-$HOME/.nuget/packages}

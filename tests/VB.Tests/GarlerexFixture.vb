@@ -6,7 +6,8 @@ Imports Xunit
 ''' <summary>
 ''' Creates ESC_V20 from the shipped scripts and starts the hosts garlerex talks to: the FTP server
 ''' (Debian's python3-pyftpdlib), the mail server (stubs/Mail) and the LeadsOnline ticket service
-''' (stubs/LeadsOnline), both over TLS with the certificate stubs/Tls/cert.sh makes and trusts.
+''' (stubs/LeadsOnline), both over TLS with the certificate stubs/Tls/cert.sh makes and trusts (run by the test
+''' command before the tests: Mono reads its trust store once per process).
 ''' Printers are folders under PRINTER_SPOOL (stubs/Printer).
 ''' </summary>
 Public Class GarlerexFixture
@@ -29,7 +30,6 @@ Public Class GarlerexFixture
         Directory.CreateDirectory(Path.Combine(Work, "printers", "LABELS"))
         Environment.SetEnvironmentVariable("PRINTER_SPOOL", Path.Combine(Work, "printers"))
         garlerex.My.MySettings.Default("LeadsOnlineAddress") = "https://localhost:" & LeadsOnlinePort & "/leads/ws/pawn/ticketWS.asmx"
-        Process.Start(New ProcessStartInfo("bash", Path.Combine(Stubs, "Tls", "cert.sh")) With {.UseShellExecute = False}).WaitForExit()
         Dim Cert As String = Path.Combine(Stubs, "Tls", "localhost.pem") & " " & Path.Combine(Stubs, "Tls", "localhost.key")
         StartPython(Hosts, FtpPort, "-m pyftpdlib -i 127.0.0.1 -p " & FtpPort & " -d " & Path.Combine(Work, "ftp") & " -u " & FtpUser & " -P " & FtpPassword & " -w")
         StartPython(Hosts, MailPort, Path.Combine(Stubs, "Mail", "mailserver.py") & " " & Path.Combine(Work, "mail") & " " & MailPort & " " & Cert)
