@@ -13,6 +13,6 @@ if ! openssl x509 -noout -subject -in "$here/localhost.pem" 2>/dev/null | grep -
     -keyout "$here/localhost.key" -out "$here/localhost.pem" 2>/dev/null
 fi
 cp "$here/localhost.pem" "/usr/local/share/ca-certificates/retail-stand-ins-localhost-$tag.crt"
-update-ca-certificates >/dev/null 2>&1 || true
+update-ca-certificates --fresh >/dev/null 2>&1 || true
 cert-sync --quiet --user "$here/localhost.pem" >/dev/null
 cert-sync --quiet "$here/localhost.pem" >/dev/null 2>&1 || true
