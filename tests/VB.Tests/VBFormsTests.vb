@@ -182,6 +182,40 @@ Public Class VBFormsTests
     End Sub
 
     <Fact>
+    Public Sub OlderEPOSCoreIsUpdatedFromTheEPOSCOREFolderAfterABackup()
+        LauncherFixture.SetLicence("VB14")
+        Dim Message As String = ""
+        Assert.True(New eposldb.LicenseDatabase(LauncherFixture.Server, "FenvotiaL").SaveL("VB14", "Enterprise", "SN14", "2099-12-31", Message))
+        LoadSettings()
+        Assert.True(Launcher.LoadLicense())
+        ' The installed EPOSCore has no version, so it is older than the launcher; the update is the
+        ' EPOSCORE folder beside the launcher, with a subfolder.
+        Dim Installed As String = Path.Combine(Fixture.Folder, "installed")
+        Dim Update As String = Path.Combine(Fixture.Folder, "EPOSCORE")
+        If Directory.Exists(Installed) Then Directory.Delete(Installed, True)
+        Directory.CreateDirectory(Path.Combine(Installed, "backup"))
+        Directory.CreateDirectory(Path.Combine(Update, "Reports"))
+        File.WriteAllText(Path.Combine(Installed, "EPOSCore.exe"), "old")
+        File.Copy(Path.Combine(Fixture.Folder, "EPOSCore.exe"), Path.Combine(Update, "EPOSCore.exe"), True)
+        File.WriteAllText(Path.Combine(Update, "Reports", "Daily.rpt"), "report")
+        [Global].Settings.VB6Path = Path.Combine(Installed, "EPOSCore.exe")
+        [Global].Settings.BackupDirectory = Path.Combine(Installed, "backup")
+        Dim Updated As Boolean
+        Dim Messages As List(Of String)
+        Try
+            Messages = Run(Sub() Updated = Launcher.CheckEPOSCoreVersion(), DialogResult.OK)
+        Finally
+            Directory.Delete(Update, True)
+        End Try
+
+        Assert.True(Updated)
+        Assert.Equal(3, Messages.Count) ' update available, backup first, backup done
+        Assert.Single(Directory.GetFiles(Path.Combine(Installed, "backup"), "ESC_V20_*.bak"))
+        Assert.Equal(File.ReadAllBytes(Path.Combine(Fixture.Folder, "EPOSCore.exe")), File.ReadAllBytes(Path.Combine(Installed, "EPOSCore.exe")))
+        Assert.Equal("report", File.ReadAllText(Path.Combine(Installed, "Reports", "Daily.rpt")))
+    End Sub
+
+    <Fact>
     Public Sub ServerSettingsSavedAreLoadedAgain()
         [Global].Settings = New AppSettings With {.DatabaseServerName = LauncherFixture.Server, .BackupDirectory = Fixture.BackupFolder, .SQLUserName = "sa", .SQLPassword = "secret"}
         [Global].Settings.SaveServerSettings()
