@@ -51,6 +51,30 @@ Public Class VendorClassesTests
         End Using
     End Sub
 
+    ' The BRE screen's store update, once the price book is loaded (the screen's own download shows
+    ' VB's progress window, which fails under Mono).
+    <Fact>
+    Public Sub BREScreenPricesTheStoreFromTheLoadedPriceBook()
+        AddItem("711719000011", 25D, 22D, 1, 0, False)
+        Dim BRE As New BREdb(Folder, AppPath, Server, Fixture.License)
+        Using New MessageBoxes
+            Assert.True(BRE.DownloadFile(False))
+            Assert.True(BRE.UpdateFile())
+        End Using
+        Using Host As New Form, Screen As New VBForms.frmBRE(Server, Fixture.License)
+            Host.Controls.Add(Screen)
+            Host.Show()
+            Screen.Show()
+            Screen.chkUsed.Checked = False
+            Screen.chkCategoryFilter.Checked = False
+            Screen.chkTradeIn.Checked = True
+            Dim Messages = VBFormsTests.Run(AddressOf Screen.btnUpdate.PerformClick, DialogResult.OK)
+            Assert.Single(Messages)
+            Assert.Equal(10D, CDec(Item("711719000011", "Tradein_Price")))
+            Assert.Equal(22D, CDec(Item("711719000011", "Used_Price")))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub BRECategoryFilterTakesTheCategoriesMarkedForUpdate()
         AddItem("711719000011", 25D, 22D, 1, 0, False)
