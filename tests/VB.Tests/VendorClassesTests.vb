@@ -56,11 +56,7 @@ Public Class VendorClassesTests
     <Fact>
     Public Sub BREScreenPricesTheStoreFromTheLoadedPriceBook()
         AddItem("711719000011", 25D, 22D, 1, 0, False)
-        Dim BRE As New BREdb(Folder, AppPath, Server, Fixture.License)
-        Using New MessageBoxes
-            Assert.True(BRE.DownloadFile(False))
-            Assert.True(BRE.UpdateFile())
-        End Using
+        LoadBRE()
         Using Host As New Form, Screen As New VBForms.frmBRE(Server, Fixture.License)
             Host.Controls.Add(Screen)
             Host.Show()
@@ -79,11 +75,7 @@ Public Class VendorClassesTests
     Public Sub BRECategoryFilterTakesTheCategoriesMarkedForUpdate()
         AddItem("711719000011", 25D, 22D, 1, 0, False)
         AddItem("B2", 35D, 30D, 2, 0, False)
-        Dim BRE As New BREdb(Folder, AppPath, Server, Fixture.License)
-        Using New MessageBoxes
-            Assert.True(BRE.DownloadFile(False))
-            Assert.True(BRE.UpdateFile())
-        End Using
+        Dim BRE As BREdb = LoadBRE()
         Dim Saved As StringCollection = VendorClasses.My.Settings.CatPercents
         Try
             ' Three fields: always applied; a fourth field says whether the category is updated.
@@ -245,6 +237,16 @@ Public Class VendorClassesTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(Folder, True)
     End Sub
+
+    ' The BRE price book downloaded and loaded into the BRE database.
+    Private Function LoadBRE() As BREdb
+        Dim BRE As New BREdb(Folder, AppPath, Server, Fixture.License)
+        Using New MessageBoxes
+            Assert.True(BRE.DownloadFile(False))
+            Assert.True(BRE.UpdateFile())
+        End Using
+        Return BRE
+    End Function
 
     ' A feed file dropped into the loader's Downloaded folder as jbddata.txt or jbddata0.txt.
     Private Sub Feed(Vendor As String, Name As String)
