@@ -236,9 +236,14 @@ Public Class VBFormsTests
         Dim Messages = Run(Sub() Result = Dialog.ShowDialog(), DialogResult.OK,
             Function(f)
                 If f IsNot Dialog Then Return False
+                ' OK once; a dialog still open after it (the server did not answer) is cancelled.
+                If Listed.Count > 0 Then
+                    Dialog.BeginInvoke(New Action(AddressOf Dialog.btnCancel.PerformClick))
+                    Return True
+                End If
                 Listed.AddRange(Dialog.cboServer.Items.Cast(Of String))
                 Dialog.BeginInvoke(New Action(AddressOf Dialog.btnOK.PerformClick))
-                Return True
+                Return False
             End Function)
         Assert.Equal(DialogResult.OK, Result)
         Assert.True(Dialog.rdoEPServer.Checked)
