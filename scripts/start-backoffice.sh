@@ -25,7 +25,10 @@ mkdir -p "$PRINTER_SPOOL"
 # The Cipherlab terminal in its cradle on the station's serial port (COM<CL8000ComPort> in the
 # program's folder); its records are the lines of <datadir>/cipherlab.txt.
 bash "$ROOT/stubs/Cipherlab/build.sh"
-export LD_PRELOAD="$ROOT/stubs/Cipherlab/libmodemlines.so"
+# Reports open in a window through the desktop's "open this document" stand-in.
+bash "$ROOT/stubs/Desktop/build.sh"
+export DOCUMENT_OPENER="$ROOT/stubs/Desktop/open.sh"
+export LD_PRELOAD="$ROOT/stubs/Cipherlab/libmodemlines.so $ROOT/stubs/Desktop/libopener.so"
 python3 "$ROOT/stubs/Cipherlab/cipherlab.py" "$data/cipherlab.txt" "$BIN/COM${CIPHERLAB_PORT:-1}" &
 trap "kill $! 2>/dev/null || true" EXIT
 [ -f "$BIN/FenvoTiaSettings.dat" ] || echo "<Settings><DatabaseServer>localhost</DatabaseServer><VB6Location>7597</VB6Location></Settings>" > "$BIN/FenvoTiaSettings.dat"

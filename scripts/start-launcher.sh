@@ -14,6 +14,9 @@ LAUNCHER=$ROOT/014_VBForms/src/bin/Debug/net48
 EPOSCORE=$ROOT/stubs/EPOSCore/bin/Debug/net48
 
 export MONO_IOMAP=all
+# Documents the launcher opens show in a window through the desktop's "open this document" stand-in.
+bash stubs/Desktop/build.sh
+export DOCUMENT_OPENER=$ROOT/stubs/Desktop/open.sh LD_PRELOAD=$ROOT/stubs/Desktop/libopener.so
 export NTLM_USER_FILE=$ROOT/stubs/ntlm_users
 getent group Administrators >/dev/null || groupadd Administrators
 id -nG | grep -qw Administrators || usermod -aG Administrators "$(id -un)"

@@ -6,7 +6,7 @@ cd "$(dirname "$0")/.."
 ROOT=$PWD
 
 need=()
-for p in mono-complete xvfb xauth gss-ntlmssp python3-pyftpdlib python3-aiosmtpd openssl ca-certificates gcc libc6-dev python3; do dpkg -s "$p" >/dev/null 2>&1 || need+=("$p"); done
+for p in mono-complete xvfb xauth gss-ntlmssp python3-pyftpdlib python3-aiosmtpd openssl ca-certificates gcc libc6-dev python3 x11-utils; do dpkg -s "$p" >/dev/null 2>&1 || need+=("$p"); done
 if [ ${#need[@]} -gt 0 ]; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null
@@ -38,8 +38,11 @@ bash stubs/AmazonMWS/start.sh "$AMAZON_MWS_DATA" 8732
 # The TLS certificate of the mail and LeadsOnline stand-ins, trusted before any test process starts
 # (Mono reads its trust store once per process).
 bash stubs/Tls/cert.sh
-# The Cipherlab terminal stand-in's modem lines, preloaded into the test runs (001's device import).
+# The Cipherlab terminal stand-in's modem lines, preloaded into the test runs (001's device import),
+# and the desktop's "open this document" stand-in (the reports the jobs open).
 bash stubs/Cipherlab/build.sh
+bash stubs/Desktop/build.sh
+export DOCUMENT_OPENER=$ROOT/stubs/Desktop/open.sh
 NUGET_PACKAGES=${NUGET_PACKAGES:-$HOME/.nuget/packages}
 RUNNER=$NUGET_PACKAGES/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe
 rm -rf TestResults; mkdir -p TestResults
@@ -51,7 +54,7 @@ for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   # test AppDomain), so the runner takes the test assembly's config.
   cp "$(dirname "$RUNNER")"/* "$(dirname "$dll")/"
   cp "$dll.config" "$(dirname "$dll")/xunit.console.exe.config"
-  LD_PRELOAD=$ROOT/stubs/Cipherlab/libmodemlines.so xvfb-run -a mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -noappdomain -xml "TestResults/$name.xml" || status=1
+  LD_PRELOAD="$ROOT/stubs/Cipherlab/libmodemlines.so $ROOT/stubs/Desktop/libopener.so" xvfb-run -a mono "$(dirname "$dll")/xunit.console.exe" "$dll" -noshadow -noappdomain -xml "TestResults/$name.xml" || status=1
   p=$(grep -o 'passed="[0-9]*"' "TestResults/$name.xml" | head -1 | tr -dc 0-9)
   f=$(grep -o 'failed="[0-9]*"' "TestResults/$name.xml" | head -1 | tr -dc 0-9)
   passed=$((passed + ${p:-0})); failed=$((failed + ${f:-0}))

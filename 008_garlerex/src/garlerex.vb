@@ -488,8 +488,8 @@ Public Class garlerex
     Private Sub InvProcess(mUsername As String, mPassword As String, mPort As Integer, mHost As String, mFrom As String, mTo As String, mSubject As String, mBody As String, mServername As String, mDatabasename As String)
         Dim Conn As New SqlConnection("Persist Security Info=False;Integrated Security=true;Server=" & mServername & ";Database=" & mDatabasename)
         Dim DS As DataSet = DBClasses.DBUtility.GetDataset("Select itemnum, itemname, in_stock, cost, price, used_in_stock, used_cost, used_price, used_price_2, tradein_price, tradein_price_2, tradein_price_cash, tradein_price_cash_2 from Inventory Order by ItemNum", "Inventory", Conn)
-        Directory.CreateDirectory("C:\epos_export\")
-        Dim CurrentInventoryFile As String = "C:\epos_export\" & DateTime.Now.ToShortDateString.Replace("/", "-") & "_" & Now.ToShortTimeString.Replace(":", "-") & ".txt"
+        Directory.CreateDirectory("C:/epos_export/")
+        Dim CurrentInventoryFile As String = "C:/epos_export/" & DateTime.Now.ToShortDateString.Replace("/", "-") & "_" & Now.ToShortTimeString.Replace(":", "-") & ".txt"
         Dim tw As New System.IO.StreamWriter(CurrentInventoryFile, False)
         tw.WriteLine("Itemnum" & vbTab & "Itemname" & vbTab & "In Stock" & vbTab & "Cost" & vbTab & "Price" & vbTab & "Used In Stock" & vbTab & "Used Cost" & vbTab & "Used Price" & vbTab & "Used Price 2" & vbTab & "Tradein Price" & vbTab & "Tradein Price 2" & vbTab & "Tradein Price Cash" & vbTab & "Tradein Price Cash 2")
         For Each dr As DataRow In DS.Tables(0).Rows

@@ -267,6 +267,48 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void J4_FinalizeOpensTheDiscrepancyReportAndSetsTheCountedStock()
+        {
+            var item = Item("J4G-1", stock: 5);
+            item.Cat_ID = item.Dept_ID = "J4G";
+            Add(item);
+            var pi = new PhysicalInventory();
+            pi.CancelPhysicalInventory();
+            Assert.True(pi.InitiatePhysicalInventory(new List<CategoryWrapper> { new CategoryWrapper { CategoryID = "J4G" } }, new List<DepartmentWrapper> { new DepartmentWrapper { DepartmentID = "J4G" } }));
+            var count = Shown(new frmPhysicalCount(ref cmm));
+            Find<TextBox>(count, "txtItemID").Text = "J4G-1";
+            Find<NumericUpDown>(count, "numQuantity").Value = 2;
+            Click(count, "btnCount");
+            cmm.StationSettings.PictureDirectory = Path.GetTempPath();
+            cmm.StoreSettings.BackupDirectory = Path.GetTempPath();
+            var manage = Shown(new frmPhysicalManagement(ref cmm));
+            var answer = new Timer { Interval = 100 };
+            answer.Tick += (s, e) => Application.OpenForms.Cast<Form>().Where(f => f.GetType().Name == "MessageBoxForm").ToList().ForEach(f => f.DialogResult = DialogResult.Yes);
+            answer.Start();
+            Click(manage, "btnFinalizeInventory");
+            answer.Dispose();
+            Assert.True(Opened(Path.Combine(Path.GetTempPath(), "Discrepancy" + DateTime.Now.ToString("MMddyyyy") + ".txt")));
+            Assert.Equal(2, new ItemWrapper("J4G-1").NewInStock);
+            Assert.False(pi.CheckInProgress());
+        }
+
+        /// <summary>Waits until the document shows in the viewer of the desktop stand-in (stubs/Desktop), then closes it.</summary>
+        private static bool Opened(string document)
+        {
+            for (int i = 0; i < 100; i++, System.Threading.Thread.Sleep(100))
+                foreach (string proc in Directory.GetDirectories("/proc"))
+                {
+                    string[] args;
+                    try { args = File.ReadAllText(Path.Combine(proc, "cmdline")).Split('\0'); }
+                    catch (Exception e) when (e is IOException || e is UnauthorizedAccessException) { continue; }
+                    if (args[0] != "xmessage" || !args.Where(a => a.StartsWith("/")).Any(a => Path.GetFullPath(a) == Path.GetFullPath(document.Replace('\\', '/')))) continue;
+                    System.Diagnostics.Process.GetProcessById(int.Parse(Path.GetFileName(proc))).Kill();
+                    return true;
+                }
+            return false;
+        }
+
+        [Fact]
         public void J5_HistoryShowsSoldAndBought()
         {
             Add(Item("J5F-1"), new Inventory_In { ItemNum = "J5F-1", Quantity = 6, CostPer = 4, DateTime = DateTime.Now.AddDays(-100), Used = false });

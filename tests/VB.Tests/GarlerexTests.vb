@@ -165,9 +165,6 @@ Public Class GarlerexTests
 
         ' Used_Cost and Used_Price are nullable and left NULL here.
         Sql("insert into Inventory (ItemNum, ItemName, In_Stock, Price) values ('EXP-1', 'Exported item', 3, 12.5)")
-        ' The export goes to C:\epos_export\, which Mono maps to C:/epos_export in the current folder
-        ' for files but not for the folder the code creates; make it as Windows would have it.
-        Directory.CreateDirectory("C:/epos_export")
         Assert.True(g.SendEmailInventory("store", "pw", GarlerexFixture.MailPort, "localhost", "store@example.com", "a@example.com", "Inventory", "Attached", Server, "esc_v20"))
         GarlerexFixture.WaitFor(Path.Combine(Mail, "mail3", "message.eml"))
         Dim Export As String = File.ReadAllText(Directory.GetFiles(Path.Combine(Mail, "mail3"), "*.txt").Single())

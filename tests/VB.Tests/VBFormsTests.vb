@@ -291,7 +291,7 @@ Public Class VBFormsTests
     ''' <summary>
     ''' A hosted menu as the back office shows it: inside a window, on the enterprise stand-ins.
     ''' </summary>
-    Private Shared Function Host(Menu As Form) As Form
+    Friend Shared Function Host(Menu As Form) As Form
         Dim Window As New Form
         Window.Controls.Add(Menu)
         Menu.Show()
@@ -449,15 +449,11 @@ Public Class VBFormsTests
         LauncherFixture.Exec("insert into invoice_itemized (invoice_number, linenum, itemnum, trade_in, diffitemname, priceper) values (9014, 1, @P0, 1, 'Traded game', 12.5)", LauncherFixture.ItemNum)
         Dim Export As New frmExportLeadsOnline(LauncherFixture.Server)
         Dim Window As Form = Host(Export)
-        Dim Messages = Run(Sub()
-                               Try
-                                   Export.btnExport.PerformClick()
-                               Catch ex As System.ComponentModel.Win32Exception
-                                   ' No program here opens a .csv file.
-                               End Try
-                           End Sub, DialogResult.OK)
+        Dim Messages = Run(AddressOf Export.btnExport.PerformClick, DialogResult.OK)
         Window.Close()
-        Dim Lines As String() = File.ReadAllLines(Messages.Single().Substring("Report was saved as ".Length))
+        Dim Saved As String = Messages.Single().Substring("Report was saved as ".Length)
+        Assert.True(Desktop.Opened(Saved))
+        Dim Lines As String() = File.ReadAllLines(Saved)
         Assert.Contains(Lines, Function(l) l.StartsWith("""1"",""9014"",") AndAlso l.Contains("""Ann"",""Lee""") AndAlso l.EndsWith(",""Licence"",""D1234"""))
     End Sub
 End Class

@@ -51,16 +51,15 @@ Public Class VendorClassesTests
         End Using
     End Sub
 
-    ' The BRE screen's store update, once the price book is loaded (the screen's own download shows
-    ' VB's progress window, which fails under Mono).
+    ' The BRE screen as the user runs it: Update downloads and loads the price book, which enables
+    ' Adjust Pricing, then the store update prices the store.
     <Fact>
-    Public Sub BREScreenPricesTheStoreFromTheLoadedPriceBook()
+    Public Sub BREScreenUpdatesThePriceBookThenPricesTheStore()
         AddItem("711719000011", 25D, 22D, 1, 0, False)
-        LoadBRE()
-        Using Host As New Form, Screen As New VBForms.frmBRE(Server, Fixture.License)
-            Host.Controls.Add(Screen)
-            Host.Show()
-            Screen.Show()
+        Using Screen As New VBForms.frmBRE(Server, Fixture.License), Window As Form = VBFormsTests.Host(Screen)
+            VBFormsTests.Run(AddressOf Screen.btnUpdates.PerformClick, DialogResult.Yes)
+            Assert.Equal(VBForms.My.Resources.DBMResources.rsSuccessfullyCompletedBREUpdate, Screen.lblStatus.Text)
+            Assert.True(Screen.btnAdjustPricing.Enabled)
             Screen.chkUsed.Checked = False
             Screen.chkCategoryFilter.Checked = False
             Screen.chkTradeIn.Checked = True
@@ -68,6 +67,19 @@ Public Class VendorClassesTests
             Assert.Single(Messages)
             Assert.Equal(10D, CDec(Item("711719000011", "Tradein_Price")))
             Assert.Equal(22D, CDec(Item("711719000011", "Used_Price")))
+        End Using
+    End Sub
+
+    ' The STL screen's Go downloads and converts the catalogue; its report opens on the desktop.
+    <Fact>
+    Public Sub STLScreenBuildsTheCatalogueAndOpensThePriceChangeReport()
+        AddItem("978031000001", 20D, 0D, 0, 1, False)
+        Using Screen As New VBForms.frmSTL(Server, Fixture.License), Window As Form = VBFormsTests.Host(Screen)
+            VBFormsTests.Run(AddressOf Screen.btnGo.PerformClick, DialogResult.OK)
+            Assert.Equal(VBForms.My.Resources.DBMResources.rsSTLSuccessfully, Screen.lblStatus.Text)
+            Assert.Equal(2, Value("STL", "select count(*) from Products"))
+            Dim Messages = VBFormsTests.Run(AddressOf Screen.btnPriceChange.PerformClick, DialogResult.OK)
+            Assert.True(Desktop.Opened(Messages.Single().Substring(VendorClasses.My.Resources.DBMResources.rsVPDReportSavedAs.Length)))
         End Using
     End Sub
 
@@ -253,12 +265,12 @@ Public Class VendorClassesTests
         File.Copy(Path.Combine(AppPath, "Feeds", Vendor, Name), Path.Combine(Folder, "Downloaded", Name), True)
     End Sub
 
-    ' Runs a price-change report and returns the report it wrote. The report is then opened with
-    ' the program the .txt association names; where there is none (Mono here) that step throws.
+    ' Runs a price-change report and returns the report it wrote, once it shows on the desktop.
     Private Function Report(Job As Action) As String
-        Dim Failure As Exception = Record.Exception(Job)
-        If Failure IsNot Nothing Then Assert.IsType(Of Win32Exception)(Failure)
-        Return File.ReadAllText(Directory.GetFiles(Folder, "*.txt").Single())
+        Job()
+        Dim Written As String = Directory.GetFiles(Folder, "*.txt").Single()
+        Assert.True(Desktop.Opened(Written))
+        Return File.ReadAllText(Written)
     End Function
 
     Private Sub AddItem(ItemNum As String, Price As Decimal, UsedPrice As Decimal, UsedStock As Double, InStock As Double, Locked As Boolean)
