@@ -1,7 +1,8 @@
 // Stand-in for Microsoft SQL Server (instance FENVOTIA) and the SQL Browser service.
 // Speaks TDS on port 1433 of every address of this machine (a client that names the server by the
-// machine's name reaches it there) and answers SQL Browser requests on UDP 1434; each database is one SQLite
-// file in the data folder given on the command line, and T-SQL is rewritten into SQLite's dialect.
+// machine's name reaches it there) and answers SQL Browser requests for its instance on UDP 1434. The folder
+// given on the command line is laid out as an instance's MSSQL folder: each database is one SQLite file in
+// its Data folder, backups go to its Backup folder by default; T-SQL is rewritten into SQLite's dialect.
 // Usage: SqlServer <datadir> [port]
 using System.Net;
 using System.Net.Sockets;
@@ -14,7 +15,7 @@ namespace SqlServerStandIn;
 static class Server
 {
     public const string Instance = "FENVOTIA";
-    public static string DataDir;
+    public static string Root, DataDir;
     public static int Generation;
     public static readonly string Name = Environment.MachineName.ToUpperInvariant() + "\\" + Instance;
     public const string Version = "Microsoft SQL Server 2019 (RTM) - 15.0.2000.5 (X64) \n\tExpress Edition (64-bit) (stand-in on SQLite)";
@@ -23,9 +24,11 @@ static class Server
 
     static void Main(string[] args)
     {
-        DataDir = Path.GetFullPath(args.Length > 0 ? args[0] : "data");
+        Root = Path.GetFullPath(args.Length > 0 ? args[0] : "data");
+        DataDir = Path.Combine(Root, "Data");
         int port = args.Length > 1 ? int.Parse(args[1]) : 1433;
         Directory.CreateDirectory(DataDir);
+        Directory.CreateDirectory(Path.Combine(Root, "Backup"));
         if (Canonical("master") == null) CreateDb("master");
         var listener = new TcpListener(IPAddress.Any, port);
         listener.Start();
@@ -38,7 +41,7 @@ static class Server
         }
     }
 
-    /// <summary>SQL Browser (UDP 1434): answers instance queries with this server's TCP port.</summary>
+    /// <summary>SQL Browser (UDP 1434): answers queries for all instances or for this one with this server's TCP port.</summary>
     static void Browser(int port)
     {
         try
@@ -49,6 +52,7 @@ static class Server
                 var ep = new IPEndPoint(IPAddress.Any, 0);
                 var req = udp.Receive(ref ep);
                 if (req.Length == 0 || req[0] is not (2 or 3 or 4)) continue;
+                if (req[0] == 4 && !Encoding.ASCII.GetString(req, 1, req.Length - 1).TrimEnd('\0').Equals(Instance, StringComparison.OrdinalIgnoreCase)) continue;
                 var text = $"ServerName;{Environment.MachineName.ToUpperInvariant()};InstanceName;{Instance};IsClustered;No;Version;15.0.2000.5;tcp;{port};;";
                 var body = Encoding.ASCII.GetBytes(text);
                 var resp = new byte[3 + body.Length]; resp[0] = 5; resp[1] = (byte)body.Length; resp[2] = (byte)(body.Length >> 8);
@@ -130,22 +134,22 @@ static class Server
         }
     }
 
-    /// <summary>A Windows path as the server's folder layout sees it: C:\x\y -> {data}/drives/c/x/y; Unix paths stay (with \ read as /).</summary>
+    /// <summary>A Windows path as the server's folder layout sees it: C:\x\y -> {root}/drives/c/x/y; Unix paths stay (with \ read as /).</summary>
     public static string MapPath(string p)
     {
         p = (p ?? "").Trim().Replace('\\', '/');
         if (p.StartsWith("/") && !p.StartsWith("//")) return p;
         var m = Regex.Match(p, "^([A-Za-z]):/?(.*)$");
-        if (m.Success) return Path.Combine(DataDir, "drives", m.Groups[1].Value.ToLowerInvariant(), m.Groups[2].Value);
-        if (p.StartsWith("//")) return Path.Combine(DataDir, "unc", p.TrimStart('/'));
-        return Path.Combine(DataDir, p);
+        if (m.Success) return Path.Combine(Root, "drives", m.Groups[1].Value.ToLowerInvariant(), m.Groups[2].Value);
+        if (p.StartsWith("//")) return Path.Combine(Root, "unc", p.TrimStart('/'));
+        return Path.Combine(Root, p);
     }
 
     public static object Property(string p) => (p ?? "").ToLowerInvariant() switch
     {
         "productversion" => "15.0.2000.5", "productmajorversion" => "15", "productlevel" => "RTM", "edition" => "Express Edition (64-bit)",
         "engineedition" => 4L, "instancename" => Instance, "servername" => Name, "machinename" => Environment.MachineName.ToUpperInvariant(),
-        "instancedefaultdatapath" => DataDir + "/", "instancedefaultlogpath" => DataDir + "/", "instancedefaultbackuppath" => Path.Combine(DataDir, "backup") + "/",
+        "instancedefaultdatapath" => DataDir + "/", "instancedefaultlogpath" => DataDir + "/", "instancedefaultbackuppath" => Path.Combine(Root, "Backup") + "/",
         "collation" => "SQL_Latin1_General_CP1_CI_AS", "isintegratedsecurityonly" => 0L, "isclustered" => 0L, "issingleuser" => 0L,
         "processid" => (long)Environment.ProcessId, _ => null
     };
