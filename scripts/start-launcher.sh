@@ -4,7 +4,8 @@
 # (default .data/launcher), writes the settings files that point at them (Server.dat and VB6.dat
 # beside the launcher, EPOSClientSettings.dat beside the launcher and beside the EPOSCore stand-in),
 # adds the user to the Unix group "Administrators", and runs the launcher under the display
-# (xvfb-run when there is none). VB6.dat names the EPOSCore stand-in.
+# (xvfb-run when there is none). VB6.dat names the EPOSCore stand-in (written only when missing; an
+# empty VB6.dat makes the launcher offer EPOSCore's install, served from this machine).
 # Usage: scripts/start-launcher.sh [datadir]
 set -euo pipefail
 cd "$(dirname "$0")/.."
@@ -38,7 +39,7 @@ mkdir -p "$DATA/backup"
   <BackupDirectory>$DATA/backup</BackupDirectory>
 </FenvoTiaServerSettings>
 XML
-printf '%s' "$EPOSCORE/EPOSCore.exe" > "$LAUNCHER/VB6.dat"
+[ -f "$LAUNCHER/VB6.dat" ] || printf '%s' "$EPOSCORE/EPOSCore.exe" > "$LAUNCHER/VB6.dat"
 for dir in "$LAUNCHER" "$EPOSCORE"; do
   cat > "$dir/EPOSClientSettings.dat" <<XML
 <Settings>
@@ -52,6 +53,16 @@ for dir in "$LAUNCHER" "$EPOSCORE"; do
 </Settings>
 XML
 done
+
+# EPOSCore's installer download (stubs/EPOSCore/installer.sh: the EPOSCore stand-in and its setup),
+# served from this machine on INSTALLER_PORT (default 8733); EPOSCoreInstallUrl points at it.
+INSTALLER_PORT=${INSTALLER_PORT:-8733}
+bash stubs/EPOSCore/installer.sh "$DATA/installer"
+if ! (echo > /dev/tcp/127.0.0.1/$INSTALLER_PORT) 2>/dev/null; then
+  nohup /usr/bin/python3 -m http.server --bind 127.0.0.1 "$INSTALLER_PORT" --directory "$DATA/installer" >> "$DATA/installer/server.log" 2>&1 &
+  for i in $(seq 1 50); do (echo > /dev/tcp/127.0.0.1/$INSTALLER_PORT) 2>/dev/null && break; sleep 0.1; done
+fi
+sed -i "s|<value>[^<]*EPOSCoreInstall.zip</value>|<value>http://127.0.0.1:$INSTALLER_PORT/EPOSCoreInstall.zip</value>|" "$LAUNCHER/VBForms.exe.config"
 
 cd "$LAUNCHER"
 # The launcher ends once it has started EPOSCore; without a display of its own the run waits for the

@@ -2,7 +2,8 @@
 ' DownloadFile overload with showUI, whose progress window (MyProgressDialog) throws
 ' NullReferenceException while it is built. Linked into the VB parts that call it (009, 014), it
 ' gives My.Computer.Network a Network whose DownloadFile does the same transfer without that
-' window; every other member is Visual Basic's own.
+' window, into a destination folder it makes as on Windows (Mono's own takes the part before the
+' last "/" of a path written with "" for the folder); every other member is Visual Basic's own.
 Imports Microsoft.VisualBasic.Devices
 
 Namespace My
@@ -22,6 +23,7 @@ Namespace My
 
         Public Overloads Sub DownloadFile(address As String, destinationFileName As String, userName As String, password As String,
                                           showUI As Boolean, connectionTimeout As Integer, overwrite As Boolean)
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(destinationFileName.Replace("\"c, IO.Path.DirectorySeparatorChar)))
             MyBase.DownloadFile(address, destinationFileName, userName, password, False, connectionTimeout, overwrite)
         End Sub
     End Class

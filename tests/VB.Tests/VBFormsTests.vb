@@ -181,6 +181,40 @@ Public Class VBFormsTests
         Assert.Contains("garlerex.DBExists(ESC_V20) = 1", Request)
     End Sub
 
+    ' Without EPOSCore the launcher downloads EPOSCore's installer (the zip the start command serves,
+    ' made by stubs/EPOSCore/installer.sh), unzips it and starts its setup, which installs EPOSCore.
+    <Fact>
+    Public Sub MissingEPOSCoreIsInstalledFromTheDownloadedInstaller()
+        Dim Root As String = Fixture.Folder
+        While Not Directory.Exists(Path.Combine(Root, "stubs", "EPOSCore"))
+            Root = Path.GetDirectoryName(Root)
+        End While
+        Dim Served As String = VendorFeedsFixture.NewFolder()
+        Process.Start(New ProcessStartInfo("bash", Path.Combine(Root, "stubs", "EPOSCore", "installer.sh") & " " & Served) With {.UseShellExecute = False}).WaitForExit()
+        Dim Hosts As New List(Of Process)
+        Dim Port As Integer = VendorFeedsFixture.FreePort()
+        StartPython(Hosts, Port, "-m http.server --bind 127.0.0.1 " & Port & " --directory " & Served)
+        VBForms.My.Settings.Item("EPOSCoreInstallUrl") = "http://127.0.0.1:" & Port & "/EPOSCoreInstall.zip"
+        Dim Installed As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "QuasaNex", "EPOSCore", "EPOSCore.exe")
+        If File.Exists(Installed) Then File.Delete(Installed)
+        If Directory.Exists(Path.Combine(Fixture.Folder, "Install")) Then Directory.Delete(Path.Combine(Fixture.Folder, "Install"), True)
+        Try
+            Dim Messages = Run(Sub() [Global].Settings.LaunchVB6Install(), DialogResult.OK)
+            ' The install ends with Application.Exit: its quit message is taken here, not by the next dialog.
+            Application.DoEvents()
+            Assert.EndsWith("setup.exe", Messages.Single())
+            For i As Integer = 1 To 100
+                If File.Exists(Installed) Then Exit For
+                Threading.Thread.Sleep(200)
+            Next
+            Assert.Equal(File.ReadAllBytes(Path.Combine(Root, "stubs", "EPOSCore", "bin", "Debug", "net48", "EPOSCore.exe")), File.ReadAllBytes(Installed))
+        Finally
+            Hosts.Single().Kill()
+            Directory.Delete(Served, True)
+            If Directory.Exists(Path.GetDirectoryName(Installed)) Then Directory.Delete(Path.GetDirectoryName(Installed), True)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub OlderEPOSCoreIsUpdatedFromTheEPOSCOREFolderAfterABackup()
         LauncherFixture.SetLicence("VB14")

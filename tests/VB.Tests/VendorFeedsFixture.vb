@@ -76,7 +76,7 @@ Public Class VendorFeedsFixture
         End Using
     End Function
 
-    Private Shared Function FreePort() As Integer
+    Friend Shared Function FreePort() As Integer
         Dim Listener As New TcpListener(IPAddress.Loopback, 0)
         Listener.Start()
         Dim Port As Integer = CType(Listener.LocalEndpoint, IPEndPoint).Port
