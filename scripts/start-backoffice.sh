@@ -31,6 +31,11 @@ export DOCUMENT_OPENER="$ROOT/stubs/Desktop/open.sh"
 export LD_PRELOAD="$ROOT/stubs/Cipherlab/libmodemlines.so $ROOT/stubs/Desktop/libopener.so"
 python3 "$ROOT/stubs/Cipherlab/cipherlab.py" "$data/cipherlab.txt" "$BIN/COM${CIPHERLAB_PORT:-1}" &
 trap "kill $! 2>/dev/null || true" EXIT
+# The vendor feeds of the BRE, STL and VGPC screens (stubs/Feeds on <datadir>/feeds), for the FTP user
+# and password of the licence (FEED_USER/FEED_PASSWORD, default feeds/feed-pw); the program's feed
+# addresses (FenvoTia.exe.config) point at them.
+bash "$ROOT/stubs/Feeds/start.sh" "$data/feeds" "${FEED_USER:-feeds}" "${FEED_PASSWORD:-feed-pw}" 2121 8734
+sed -i -e 's|ftp://[^/<]*/|ftp://127.0.0.1:2121/|' -e 's|<value>http://[^<]*/active-large.csv|<value>http://127.0.0.1:8734/active-large.csv|' "$BIN/FenvoTia.exe.config"
 [ -f "$BIN/FenvoTiaSettings.dat" ] || echo "<Settings><DatabaseServer>localhost</DatabaseServer><VB6Location>7597</VB6Location></Settings>" > "$BIN/FenvoTiaSettings.dat"
 cd "$BIN"
 if [ -n "$DISPLAY" ]; then mono FenvoTia.exe "$cashier"; else xvfb-run -a mono FenvoTia.exe "$cashier"; fi
