@@ -10,13 +10,13 @@ Public Class frmCategoryAdjustments
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         ' Starts a new collection, so the saved list holds exactly the grid rows present at save
         ' time.
-        My.Settings.CatPercents = New Specialized.StringCollection
+        VendorClasses.My.Settings.CatPercents = New Specialized.StringCollection
         For Each row As DataGridViewRow In dgvExclusions.Rows
             ' Fields are stored as ID, price, trade, update, which is not the grid column order;
             ' the load routine reads them back in this stored order.
-            My.Settings.CatPercents.Add(row.Cells(0).Value.ToString & vbTab & row.Cells(2).Value.ToString & vbTab & row.Cells(3).Value.ToString & vbTab & row.Cells(1).Value.ToString)
+            VendorClasses.My.Settings.CatPercents.Add(row.Cells(0).Value.ToString & vbTab & row.Cells(2).Value.ToString & vbTab & row.Cells(3).Value.ToString & vbTab & row.Cells(1).Value.ToString)
         Next
-        My.Settings.Save()
+        VendorClasses.My.Settings.Save()
 
         Me.Close()
     End Sub
@@ -25,8 +25,8 @@ Public Class frmCategoryAdjustments
         Try
             Dim MyAdjustmentItems As New List(Of CatAdjustment)
             dgvExclusions.Rows.Clear()
-            If Not IsNothing(My.Settings.CatPercents) Then
-                Dim enum1 As Specialized.StringEnumerator = My.Settings.CatPercents.GetEnumerator()
+            If Not IsNothing(VendorClasses.My.Settings.CatPercents) Then
+                Dim enum1 As Specialized.StringEnumerator = VendorClasses.My.Settings.CatPercents.GetEnumerator()
                 While enum1.MoveNext
                     Dim data = enum1.Current.Split(vbTab)
                     Dim item As New CatAdjustment

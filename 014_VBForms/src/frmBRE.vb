@@ -203,8 +203,8 @@ Public Class frmBRE
         End If
         If rdoCategory.Checked Then
             'First pull the array from settings
-            If Not IsNothing(My.Settings.CatPercents) Then
-                For Each cat As String In My.Settings.CatPercents
+            If Not IsNothing(VendorClasses.My.Settings.CatPercents) Then
+                For Each cat As String In VendorClasses.My.Settings.CatPercents
                     'Parse it further
                     Dim arr() As String
                     ' Each CatPercents entry is split on tabs: field 0 is the category name, and

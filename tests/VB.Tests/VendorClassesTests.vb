@@ -88,6 +88,37 @@ Public Class VendorClassesTests
         End Try
     End Sub
 
+    ' The list the category screen saves is the one the BRE screen's store update filters by.
+    <Fact>
+    Public Sub BREScreenFiltersByTheCategoriesTheCategoryScreenSaved()
+        AddItem("711719000011", 25D, 22D, 1, 0, False)
+        AddItem("B2", 35D, 25D, 2, 0, False)
+        LoadBRE()
+        Dim Saved As StringCollection = VendorClasses.My.Settings.CatPercents
+        Try
+            Using Host As New Form, Screen As New VBForms.frmBRE(Server, Fixture.License)
+                Host.Controls.Add(Screen)
+                Host.Show()
+                Screen.Show()
+                Screen.btnCatAdjustment.PerformClick()
+                Dim Categories = Application.OpenForms.OfType(Of VBForms.frmCategoryAdjustments)().Single()
+                For Each Row As DataGridViewRow In Categories.dgvExclusions.Rows
+                    Row.Cells(1).Value = Row.Cells(0).Value.ToString() <> "SNES"
+                Next
+                Categories.btnSave.PerformClick()
+                Screen.chkUsed.Checked = True
+                Screen.chkTradeIn.Checked = False
+                Screen.chkCategoryFilter.Checked = True
+                VBFormsTests.Run(AddressOf Screen.btnUpdate.PerformClick, DialogResult.No)
+                Assert.Equal(20D, CDec(Item("711719000011", "Used_Price")))
+                Assert.Equal(25D, CDec(Item("B2", "Used_Price")))
+            End Using
+        Finally
+            VendorClasses.My.Settings.CatPercents = Saved
+            VendorClasses.My.Settings.Save()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub FeedsAreRefusedWithoutTheLicensedFTPCredentials()
         Dim Other As New eposl.License("VC9", "Enterprise", Date.Today.AddYears(1), Fixture.License.FTPUserName, "wrong")

@@ -92,17 +92,6 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
-         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
-        Public Property CatPercents() As Global.System.Collections.Specialized.StringCollection
-            Get
-                Return CType(Me("CatPercents"),Global.System.Collections.Specialized.StringCollection)
-            End Get
-            Set
-                Me("CatPercents") = value
-            End Set
-        End Property
-
-        <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("")>  _
         Public Property CryptoKey() As String
