@@ -165,6 +165,8 @@ namespace FenvoTia
                     return new VBForms.frmSTL(CurrentStoreSettings.DatabaseServer, mLicense);
                 case "frmVGPC":
                     return new VBForms.frmVGPC(CurrentStoreSettings.DatabaseServer, mLicense);
+                case "frmVGPCAlt":
+                    return new VBForms.frmVGPC(CurrentStoreSettings.DatabaseServer, mLicense, true);
                 case "frmEcommerceMenu":
                     return new VBForms.frmEcommerceMenu(StationSettings.CorpIP, StationSettings.CorpPort.ToString(), StationSettings.StoreIP, StationSettings.StorePort.ToString(), StationSettings.CertificateLocation, StationSettings.EnterpriseUsername, StationSettings.EnterprisePassword, CurrentStoreSettings.DatabaseServer);
                 case "frmStoreTransfers":

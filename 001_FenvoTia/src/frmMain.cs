@@ -37,6 +37,7 @@ namespace FenvoTia
             AddScreen("&BRE Price Guide", "frmBRE", tools);
             AddScreen("&STL Catalog", "frmSTL", tools);
             AddScreen("&VGPC Price Guide", "frmVGPC", tools);
+            AddScreen("VGPC &Alternate Feed", "frmVGPCAlt", tools);
             AddScreen("&E-Commerce Orders", "frmEcommerceMenu", tools);
             AddScreen("Store &Transfers", "frmStoreTransfers", tools);
             AddScreen("&LeadsOnline Export", "frmExportLeadsOnline", tools);

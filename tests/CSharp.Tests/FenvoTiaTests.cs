@@ -448,8 +448,11 @@ namespace CSharp.Tests
                 foreach (ToolStripMenuItem item in ((ToolStripMenuItem)main.MainMenuStrip.Items["mnuTools"]).DropDownItems)
                 {
                     item.PerformClick();
-                    Assert.Equal(item.Name, "mnu" + cmm.CurrentForm.GetType().Name);
+                    Assert.StartsWith("mnu" + cmm.CurrentForm.GetType().Name, item.Name);
                     Assert.Same(cmm.Host, cmm.CurrentForm.Parent);
+                    // Only the second VGPC entry opens the alternate feed.
+                    object alt = cmm.CurrentForm.GetType().GetField("UseAltFeed", BindingFlags.Instance | BindingFlags.NonPublic)?.GetValue(cmm.CurrentForm);
+                    Assert.Equal(item.Name == "mnufrmVGPCAlt", Equals(alt, true));
                 }
         }
 
