@@ -965,6 +965,7 @@ namespace FenvoTia
 
                         thisItemFilter.QuickSearch = true;
                         thisItemFilter.QuickSearchString = txtQuickSearch.Text;
+                        thisItemFilter.StartRecord = 0;
                         pictureBox1.Visible = true;
                         dgvInventory.Enabled = false;
                         dgvInventory.Visible = false;

@@ -175,6 +175,23 @@ namespace CSharp.Tests
             Assert.Contains("*J1F-2*", labels[0]);
         }
 
+        [Fact]
+        public void J1_QuickSearchFromTheSecondPageFindsTheItem()
+        {
+            Add(Enumerable.Range(0, 51).Select(i => (object)Item("J1Q-" + i.ToString("00"))).ToArray());
+            WindowsFormsSynchronizationContext.AutoInstall = false;
+            System.Threading.SynchronizationContext.SetSynchronizationContext(ui);
+            var f = Shown(new frmInventoryLookup(ref cmm));
+            var grid = Find<DataGridView>(f, "dgvInventory");
+            WaitFor(() => grid.Enabled && f.iw.Count > 0);
+            Click(f, "btnNext");
+            Assert.Equal("2", Find<TextBox>(f, "txtPageNumber").Text);
+            Find<TextBox>(f, "txtQuickSearch").Text = "J1Q-07";
+            Call(f, "txtQuickSearch_KeyPress", null, new KeyPressEventArgs('\r'));
+            WaitFor(() => grid.Enabled && f.iw.Count == 1 && f.iw[0].ItemID == "J1Q-07");
+            WindowsFormsSynchronizationContext.AutoInstall = true;
+        }
+
         /// <summary>An empty printer of the printer stand-in (a spool folder).</summary>
         private static string Printer(string name)
         {
