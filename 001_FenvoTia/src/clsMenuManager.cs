@@ -152,7 +152,9 @@ namespace FenvoTia
                 case "frmGiftCards":
                     return new frmGiftCards(ref cmm, false);
                 case "frmBundleEdit":
-                    return new frmBundleEdit(ref cmm, new Bundle(), true);
+                    frmBundleEdit bundle = new frmBundleEdit(ref cmm, new Bundle(), true);
+                    bundle.BundleFinished += (s, e) => StartSwitch("frmDashboard");
+                    return bundle;
                 case "frmDashboard":
                     return new frmDashboard(ref cmm);
                 case "frmItemGridLayout":

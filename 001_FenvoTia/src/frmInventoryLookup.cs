@@ -367,6 +367,16 @@ namespace FenvoTia
             SelectedUsed = chkUsed.Checked;
             SelectedItem = new ItemWrapper(iw[dgvInventory.SelectedCells[0].RowIndex].ItemID);
             DialogResult = DialogResult.OK;
+            // On the lookup screen (not as a dialog) a kit opens in the bundle editor.
+            if (!Modal && SelectedItem.Kit)
+            {
+                frmBundleEdit fb = new frmBundleEdit(ref myMenuManager, new Bundle { BundleItemID = SelectedItem.ItemID }, false);
+                Hide();
+                fb.Parent = Parent;
+                fb.BundleFinished += (s, ev) => Show();
+                fb.Show();
+                fb.Dock = DockStyle.Fill;
+            }
         }
 
         private void dgvInventory_DataError(object sender, DataGridViewDataErrorEventArgs e)

@@ -360,6 +360,40 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void J9_KitPickedInTheLookupIsEditedAndFinishedBundlesHandThePanelBack()
+        {
+            Add(Item("J9E-1", 5), new Department { Dept_ID = "J9ED" }, new Category { Cat_ID = "J9EC" });
+            Assert.True(new Bundle { BundleItemID = "J9E-KIT", BundleItemName = "Kit", CategoryID = "J9EC", DepartmentID = "J9ED", Items = new List<BundleItem> { new BundleItem { ItemID = "J9E-1", Quantity = 1 } } }.SaveOrUpdate());
+            var window = new Form();
+            cmm.Host.Parent = window;
+            window.Show();
+            WindowsFormsSynchronizationContext.AutoInstall = false;
+            System.Threading.SynchronizationContext.SetSynchronizationContext(ui);
+            cmm.StartSwitch("frmInventoryLookup");
+            var lookup = (frmInventoryLookup)cmm.CurrentForm;
+            var grid = Find<DataGridView>(lookup, "dgvInventory");
+            WaitFor(() => grid.Enabled && lookup.iw.Count > 0);
+            Find<TextBox>(lookup, "txtQuickSearch").Text = "J9E-KIT";
+            Call(lookup, "txtQuickSearch_KeyPress", null, new KeyPressEventArgs('\r'));
+            WaitFor(() => grid.Enabled && lookup.iw.Count == 1 && lookup.iw[0].ItemID == "J9E-KIT");
+            WindowsFormsSynchronizationContext.AutoInstall = true;
+            grid.Rows[0].Selected = true;
+            Click(lookup, "btnSelect");
+            var edit = cmm.Host.Controls.OfType<frmBundleEdit>().Single();
+            Assert.False(lookup.Visible);
+            Assert.False(Find<TextBox>(edit, "txtBundleItemID").Enabled);
+            Assert.Equal("J9E-1", Find<DataGridView>(edit, "dgvBundleItems").Rows[0].Cells["ItemID"].Value);
+            Click(edit, "btnCancel");
+            Assert.True(lookup.Visible);
+
+            // New Bundle from the menu: once cancelled, the panel shows the dashboard.
+            cmm.StartSwitch("frmBundleEdit");
+            Click(cmm.CurrentForm, "btnCancel");
+            Assert.IsType<frmDashboard>(cmm.CurrentForm);
+            window.Dispose();
+        }
+
+        [Fact]
         public void J10_ChosenCategoryIsTheInput()
         {
             Add(new Category { Cat_ID = "J10C", Description = "Cat J10" });
