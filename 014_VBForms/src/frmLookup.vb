@@ -78,6 +78,8 @@ Public Class frmLookup
             [Global].RecordCount = DBClasses.DBUtility.ExecuteCount("Select Count(ItemNum) from Inventory " & sLookup, [Global].GConn)
         End If
         Me.Hide()
+        ' A list left from an earlier search is made anew, so that its grid lists these results.
+        If My.Forms.m_frmList IsNot Nothing Then frmList.Dispose()
         frmList.Show()
     End Sub
 

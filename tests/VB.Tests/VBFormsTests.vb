@@ -368,6 +368,26 @@ Public Class VBFormsTests
     End Sub
 
     <Fact>
+    Public Sub NewSearchFromTheItemListListsItsOwnResults()
+        LauncherFixture.Exec("delete from inventory where itemnum = 'VB14-NS'")
+        LauncherFixture.Exec("insert into inventory (itemnum, itemname, store_id, in_stock, used_in_stock, cost, used_cost) values ('VB14-NS', 'Other item', '1001', 1, 0, 2, 1)")
+        Dim Window As Form = StoreTransfers()
+        CType(Window.Controls(0), frmStoreTransfers).btnGenerate.PerformClick()
+        Dim Generate As frmGenerate = OpenForm(Of frmGenerate)()
+        Generate.btnAddItems.PerformClick()
+        [Global].FLookup.txtBarcode.Text = LauncherFixture.ItemNum
+        [Global].FLookup.btnOK.PerformClick()
+        OpenForm(Of frmList)().btnNewSearch.PerformClick()
+        [Global].FLookup.txtBarcode.Text = "VB14-NS"
+        [Global].FLookup.btnOK.PerformClick()
+        Dim List As frmList = OpenForm(Of frmList)()
+        Assert.Equal("VB14-NS", List.grdItems.Rows(0).Cells("ItemNum").Value)
+        List.btnCancel.PerformClick()
+        Generate.btnCancel.PerformClick()
+        Window.Close()
+    End Sub
+
+    <Fact>
     Public Sub ReceiveStoreTransferAddsItsItemsToStockAndViewPrintShowsIt()
         LauncherFixture.Exec("delete from storetransferitems where storetransferid = 900")
         LauncherFixture.Exec("delete from storetransfers where storetransferid = 900")
