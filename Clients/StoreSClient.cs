@@ -35,6 +35,7 @@ namespace Clients
         public bool SaveGiftCardTransaction(out string message, GiftCardTransaction transaction) => Invoke<bool>("SaveGiftCardTransaction", out message, transaction);
 
         public bool SaveStoreTransfer(out string message, StoreTransfer transfer) => Invoke<bool>("SaveStoreTransfer", out message, transfer);
+        public List<StoreTransfer> GetStoreTransfers(out string message, string storeId) => Invoke<List<StoreTransfer>>("GetStoreTransfers", out message, storeId);
         public bool SaveTask(out string message, Task task) => Invoke<bool>("SaveTask", out message, task);
         public bool UpdateTaskStatus(out string message, AssignedTask assignedTask) => Invoke<bool>("UpdateTaskStatus", out message, assignedTask);
 

@@ -23,7 +23,8 @@ namespace EnterpriseServer
         public List<Option> Options = new List<Option>();
         public List<Option> StoreOptions = new List<Option>();
         public List<StoreTransfer> StoreTransfers = new List<StoreTransfer>();
-        public List<StoreTransferItem> StoreTransferItems = new List<StoreTransferItem>();
+        // Each transfer's items, under "<source store>/<transfer ID>".
+        public Dictionary<string, List<StoreTransferItem>> StoreTransferItems = new Dictionary<string, List<StoreTransferItem>>();
         public List<Task> Tasks = new List<Task>();
         public List<AssignedTask> AssignedTasks = new List<AssignedTask>();
         public List<Order> Orders = new List<Order>();

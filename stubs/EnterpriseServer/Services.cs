@@ -204,15 +204,27 @@ namespace EnterpriseServer
         public Category GetCategory(out string message, string categoryId) => Find(data.Categories, c => c.CategoryID == categoryId, out message);
         public Department GetDepartment(out string message, string departmentId) => Find(data.Departments, d => d.DepartmentID == departmentId, out message);
 
-        // A transfer numbered 0 gets the next number; its items replace those saved before.
+        // A transfer is kept under its source store and number (numbered 0, it gets its store's next
+        // number); its items replace those saved before.
         public bool SaveStoreTransfer(out string message, StoreTransfer transfer)
         {
             if (transfer.StoreTransferID == 0)
-                transfer.StoreTransferID = data.StoreTransfers.Select(t => t.StoreTransferID).DefaultIfEmpty().Max() + 1;
-            data.StoreTransferItems.RemoveAll(i => i.StoreTransferID == transfer.StoreTransferID);
-            data.StoreTransferItems.AddRange(transfer.StoreTransferItems.Select(Wire.Copy));
+                transfer.StoreTransferID = data.StoreTransfers.Where(t => t.Source == transfer.Source).Select(t => t.StoreTransferID).DefaultIfEmpty().Max() + 1;
+            data.StoreTransferItems[transfer.Source + "/" + transfer.StoreTransferID] = transfer.StoreTransferItems.Select(Wire.Copy).ToList();
             message = "Saved transfer " + transfer.StoreTransferID;
-            return Put(data.StoreTransfers, transfer, t => t.StoreTransferID == transfer.StoreTransferID, out string m);
+            return Put(data.StoreTransfers, transfer, t => t.StoreTransferID == transfer.StoreTransferID && t.Source == transfer.Source, out string m);
+        }
+
+        // The transfers addressed to a store, with their items.
+        public List<StoreTransfer> GetStoreTransfers(out string message, string storeId)
+        {
+            message = "OK";
+            return data.StoreTransfers.Where(t => t.Destination == storeId).Select(t =>
+            {
+                StoreTransfer transfer = Wire.Copy(t);
+                data.StoreTransferItems[t.Source + "/" + t.StoreTransferID].ForEach(i => transfer.StoreTransferItems.Add(Wire.Copy(i)));
+                return transfer;
+            }).ToList();
         }
 
         // A task (numbered by its source store) replaces its assignments saved before.

@@ -393,13 +393,23 @@ Public Class VBFormsTests
         LauncherFixture.Exec("delete from storetransfers where storetransferid = 900")
         LauncherFixture.Exec("insert into storetransfers (storetransferid, from_storeid, to_storeid, date_created) values (900, '1002', '1001', @P0)", Now)
         LauncherFixture.Exec("insert into storetransferitems (storetransferid, from_storeid, itemnum, new_quan, used_quan, new_cost, used_cost) values (900, '1002', @P0, 2, 1, 5, 3)", LauncherFixture.ItemNum)
+        ' Store 1002 sends its transfer 900 through the store server; this store's own 900 does not replace it.
+        Dim StoreS As New Clients.StoreSClient("127.0.0.1", "7599", New Clients.Credentials("pos", "secret", "", ""))
+        Dim Response As String = ""
+        For Each Source As String In {"1002", "1001"}
+            Dim Sent As New CorpPOCO.StoreTransfer With {.StoreTransferID = 900, .Source = Source, .Destination = If(Source = "1002", "1001", "1002"), .DateFilled = Now}
+            Sent.StoreTransferItems.Add(New CorpPOCO.StoreTransferItem With {.ItemID = LauncherFixture.ItemNum, .NewQuantity = 2, .UsedQuantity = 1, .NewCost = 5, .UsedCost = 3})
+            Assert.True(StoreS.SaveStoreTransfer(Response, Sent))
+        Next
         Dim InStock As Decimal = Stock("in_stock"), UsedInStock As Decimal = Stock("used_in_stock")
         Dim Window As Form = StoreTransfers()
 
         CType(Window.Controls(0), frmStoreTransfers).btnReceive.PerformClick()
         Dim Receive As frmReceive = OpenForm(Of frmReceive)()
-        Receive.cboTransfers.SelectedIndex = Receive.cboTransfers.Items.Cast(Of String).ToList().FindIndex(Function(t) t.StartsWith("ID: 900,"))
+        Receive.cboTransfers.SelectedIndex = Receive.cboTransfers.Items.Cast(Of String).ToList().FindIndex(Function(t) t.StartsWith("ID: 900,  From: 1002"))
         Dim Messages = Run(AddressOf Receive.btnReceive.PerformClick, DialogResult.OK)
+        ' Received, it is not offered again.
+        Assert.DoesNotContain(Receive.cboTransfers.Items.Cast(Of String), Function(t) t.StartsWith("ID: 900,"))
         Receive.Close()
         Assert.Contains(Messages, Function(m) m.EndsWith("was received into stock."))
         Assert.Equal(InStock + 2, Stock("in_stock"))
