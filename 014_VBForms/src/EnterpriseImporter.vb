@@ -84,9 +84,9 @@ Public Class EnterpriseImporter
                 DAInv.Table.Rows(0)("Vendor_Part_Num") = CurrItem.VendorPartNum
                 DAInv.Table.Rows(0)("Vendor_Part_Num2") = CurrItem.VendorPartNum2
                 DAInv.Table.Rows(0)("Vendor_Part_Num3") = CurrItem.VendorPartNum3
-                DAInv.Table.Rows(0)("Vendor_Cost") = CurrItem.VendorCost
-                DAInv.Table.Rows(0)("Vendor_Cost2") = CurrItem.VendorCost2
-                DAInv.Table.Rows(0)("Vendor_Cost3") = CurrItem.VendorCost3
+                DAInv.Table.Rows(0)("Vendor_Cost") = If(CurrItem.VendorCost, DBNull.Value)
+                DAInv.Table.Rows(0)("Vendor_Cost2") = If(CurrItem.VendorCost2, DBNull.Value)
+                DAInv.Table.Rows(0)("Vendor_Cost3") = If(CurrItem.VendorCost3, DBNull.Value)
                 DAInv.Table.Rows(0)("IsKit") = False
                 DAInv.Table.Rows(0)("IsModifier") = False
                 DAInv.Table.Rows(0)("Inv_Num_Barcode_Labels") = 1
@@ -108,15 +108,16 @@ Public Class EnterpriseImporter
                 'Added 4/25/2018
                 DAInv.Table.Rows(0)("ISBN") = CurrItem.ItemID3
                 DAInv.Table.Rows(0)("Rated") = CurrItem.Rated
-                DAInv.Table.Rows(0)("StreetDate") = CurrItem.StreetDate
+                DAInv.Table.Rows(0)("StreetDate") = If(CurrItem.StreetDate, DBNull.Value)
                 DAInv.Table.Rows(0)("Returnable") = CurrItem.Returnable
                 DAInv.Table.Rows(0)("Internet") = CurrItem.Online
-                DAInv.Table.Rows(0)("Vendor_Disc1") = CurrItem.VendorDiscount
-                DAInv.Table.Rows(0)("Vendor_Disc2") = CurrItem.VendorDiscount2
-                DAInv.Table.Rows(0)("Vendor_Disc3") = CurrItem.VendorDiscount3
-                DAInv.Table.Rows(0)("UseVendorDisc1") = CurrItem.UseVendorDiscount
-                DAInv.Table.Rows(0)("UseVendorDisc2") = CurrItem.UseVendorDiscount
-                DAInv.Table.Rows(0)("UseVendorDisc3") = CurrItem.UseVendorDiscount
+                DAInv.Table.Rows(0)("Vendor_Disc1") = If(CurrItem.VendorDiscount, DBNull.Value)
+                DAInv.Table.Rows(0)("Vendor_Disc2") = If(CurrItem.VendorDiscount2, DBNull.Value)
+                DAInv.Table.Rows(0)("Vendor_Disc3") = If(CurrItem.VendorDiscount3, DBNull.Value)
+                ' UseVendorDisc1-3 and PreorderMinPayment take no NULL: an empty value writes their default.
+                DAInv.Table.Rows(0)("UseVendorDisc1") = If(CurrItem.UseVendorDiscount, False)
+                DAInv.Table.Rows(0)("UseVendorDisc2") = If(CurrItem.UseVendorDiscount, False)
+                DAInv.Table.Rows(0)("UseVendorDisc3") = If(CurrItem.UseVendorDiscount, False)
 
                 Dim LabelsToPrint2 As Integer
                 If CDbl(DAInv.Table.Rows(0)("Used_Price")) <> CDbl(CurrItem.UsedPrice) Then
@@ -127,7 +128,7 @@ Public Class EnterpriseImporter
 
                 DAInv.Table.Rows(0)("Used_Price") = CurrItem.UsedPrice
                 DAInv.Table.Rows(0)("Used_Max") = CurrItem.UsedMax
-                DAInv.Table.Rows(0)("CutOut_Date") = CurrItem.CutOutDate
+                DAInv.Table.Rows(0)("CutOut_Date") = If(CurrItem.CutOutDate, DBNull.Value)
                 DAInv.Table.Rows(0)("InvFld1") = CurrItem.CustomerDisplay1
                 DAInv.Table.Rows(0)("InvFld2") = CurrItem.CustomerDisplay2
                 DAInv.Table.Rows(0)("DateEntered") = CurrItem.DateCreated
@@ -137,12 +138,12 @@ Public Class EnterpriseImporter
                 DAInv.Table.Rows(0)("Used_Price_2") = CurrItem.UsedPrice2
                 DAInv.Table.Rows(0)("Tradein_Price_Cash") = CurrItem.TradeinPriceCash
                 DAInv.Table.Rows(0)("Tradein_Price_Cash_2") = CurrItem.TradeinPriceCash2
-                DAInv.Table.Rows(0)("Preorder_Date") = CurrItem.PreorderDate
+                DAInv.Table.Rows(0)("Preorder_Date") = If(CurrItem.PreorderDate, DBNull.Value)
                 DAInv.Table.Rows(0)("Label_Studio_Name") = CurrItem.Manufacturer2
                 DAInv.Table.Rows(0)("IsDiscountCard") = False
                 DAInv.Table.Rows(0)("ScriptMark") = False
                 DAInv.Table.Rows(0)("Preorder") = CurrItem.Preorder
-                DAInv.Table.Rows(0)("PreorderMinPayment") = CurrItem.PreorderMinPayment
+                DAInv.Table.Rows(0)("PreorderMinPayment") = If(CurrItem.PreorderMinPayment, 0D)
                 DAInv.Table.Rows(0)("LockPrices") = False
                 DAInv.Table.Rows(0)("EnableAutofill") = False
                 DAInv.Table.Rows(0)("Notes") = CurrItem.Note
@@ -200,9 +201,9 @@ Public Class EnterpriseImporter
                 CurrInvItem("Vendor_Part_Num") = CurrItem.VendorPartNum
                 CurrInvItem("Vendor_Part_Num2") = CurrItem.VendorPartNum2
                 CurrInvItem("Vendor_Part_Num3") = CurrItem.VendorPartNum3
-                CurrInvItem("Vendor_Cost") = CurrItem.VendorCost
-                CurrInvItem("Vendor_Cost2") = CurrItem.VendorCost2
-                CurrInvItem("Vendor_Cost3") = CurrItem.VendorCost3
+                CurrInvItem("Vendor_Cost") = If(CurrItem.VendorCost, DBNull.Value)
+                CurrInvItem("Vendor_Cost2") = If(CurrItem.VendorCost2, DBNull.Value)
+                CurrInvItem("Vendor_Cost3") = If(CurrItem.VendorCost3, DBNull.Value)
                 CurrInvItem("IsKit") = False
                 CurrInvItem("IsModifier") = False
                 CurrInvItem("Inv_Num_Barcode_Labels") = 1
@@ -223,20 +224,21 @@ Public Class EnterpriseImporter
                 'Added 4/25/2018
                 CurrInvItem("ISBN") = CurrItem.ItemID3
                 CurrInvItem("Rated") = CurrItem.Rated
-                CurrInvItem("StreetDate") = CurrItem.StreetDate
+                CurrInvItem("StreetDate") = If(CurrItem.StreetDate, DBNull.Value)
                 CurrInvItem("Returnable") = CurrItem.Returnable
                 CurrInvItem("Internet") = CurrItem.Online
-                CurrInvItem("Vendor_Disc1") = CurrItem.VendorDiscount
-                CurrInvItem("Vendor_Disc2") = CurrItem.VendorDiscount2
-                CurrInvItem("Vendor_Disc3") = CurrItem.VendorDiscount3
-                CurrInvItem("UseVendorDisc1") = CurrItem.UseVendorDiscount
-                CurrInvItem("UseVendorDisc2") = CurrItem.UseVendorDiscount
-                CurrInvItem("UseVendorDisc3") = CurrItem.UseVendorDiscount
+                CurrInvItem("Vendor_Disc1") = If(CurrItem.VendorDiscount, DBNull.Value)
+                CurrInvItem("Vendor_Disc2") = If(CurrItem.VendorDiscount2, DBNull.Value)
+                CurrInvItem("Vendor_Disc3") = If(CurrItem.VendorDiscount3, DBNull.Value)
+                ' UseVendorDisc1-3 and PreorderMinPayment take no NULL: an empty value writes their default.
+                CurrInvItem("UseVendorDisc1") = If(CurrItem.UseVendorDiscount, False)
+                CurrInvItem("UseVendorDisc2") = If(CurrItem.UseVendorDiscount, False)
+                CurrInvItem("UseVendorDisc3") = If(CurrItem.UseVendorDiscount, False)
                 CurrInvItem("Used_In_stock") = 0
                 CurrInvItem("Used_Cost") = CurrItem.UsedCost
                 CurrInvItem("Used_Price") = CurrItem.UsedPrice
                 CurrInvItem("Used_Max") = CurrItem.UsedMax
-                CurrInvItem("CutOut_Date") = CurrItem.CutOutDate
+                CurrInvItem("CutOut_Date") = If(CurrItem.CutOutDate, DBNull.Value)
                 CurrInvItem("InvFld1") = CurrItem.CustomerDisplay1
                 CurrInvItem("InvFld2") = CurrItem.CustomerDisplay2
                 CurrInvItem("DateEntered") = CurrItem.DateCreated
@@ -246,12 +248,12 @@ Public Class EnterpriseImporter
                 CurrInvItem("Used_Price_2") = CurrItem.UsedPrice2
                 CurrInvItem("Tradein_Price_Cash") = CurrItem.TradeinPriceCash
                 CurrInvItem("Tradein_Price_Cash_2") = CurrItem.TradeinPriceCash2
-                CurrInvItem("Preorder_Date") = CurrItem.PreorderDate
+                CurrInvItem("Preorder_Date") = If(CurrItem.PreorderDate, DBNull.Value)
                 CurrInvItem("Label_Studio_Name") = CurrItem.Manufacturer2
                 CurrInvItem("IsDiscountCard") = False
                 CurrInvItem("ScriptMark") = False
                 CurrInvItem("Preorder") = CurrItem.Preorder
-                CurrInvItem("PreorderMinPayment") = CurrItem.PreorderMinPayment
+                CurrInvItem("PreorderMinPayment") = If(CurrItem.PreorderMinPayment, 0D)
                 CurrInvItem("LockPrices") = False
                 CurrInvItem("EnableAutofill") = False
                 CurrInvItem("Notes") = CurrItem.Note
@@ -448,8 +450,8 @@ Public Class EnterpriseImporter
                 DAVendors.Table.Rows(0)("email1") = CurrVendor.Email
                 DAVendors.Table.Rows(0)("email2") = CurrVendor.Email2
                 DAVendors.Table.Rows(0)("Vendor_Tax_Id") = CurrVendor.TaxID
-                DAVendors.Table.Rows(0)("Commission") = CurrVendor.Commission
-                DAVendors.Table.Rows(0)("Rent") = CurrVendor.Rent
+                DAVendors.Table.Rows(0)("Commission") = If(CurrVendor.Commission, DBNull.Value)
+                DAVendors.Table.Rows(0)("Rent") = If(CurrVendor.Rent, DBNull.Value)
                 DAVendors.Table.Rows(0)("Dirty") = True
                 DAVendors.Table.Rows(0)("Active") = True
                 DAVendors.Table.Rows(0)("Store_ID") = "1001"
@@ -475,8 +477,8 @@ Public Class EnterpriseImporter
                 viewrow("email1") = CurrVendor.Email
                 viewrow("email2") = CurrVendor.Email2
                 viewrow("Vendor_Tax_Id") = CurrVendor.TaxID
-                viewrow("Commission") = CurrVendor.Commission
-                viewrow("Rent") = CurrVendor.Rent
+                viewrow("Commission") = If(CurrVendor.Commission, DBNull.Value)
+                viewrow("Rent") = If(CurrVendor.Rent, DBNull.Value)
                 viewrow("Dirty") = True
                 viewrow("Active") = True
                 viewrow("Store_ID") = "1001"

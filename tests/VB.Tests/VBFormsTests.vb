@@ -427,12 +427,19 @@ Public Class VBFormsTests
         Assert.Equal(1, CInt(LauncherFixture.Scalar("select count(*) from TransferToShowItems")))
     End Sub
 
-    <Fact>
-    Public Sub EnterpriseImporterUpdatesTheStoresItemAndAddsItsCategory()
+    ''' <summary>
+    ''' The head-office import's globals, and the store's item ItemNum as it is before the import.
+    ''' </summary>
+    Private Shared Sub StoreItemBeforeImport(ItemNum As String)
         [Global].GConn = LauncherFixture.Connection()
         [Global].myEnterpriseSettings = New ClientsCOM.EnterpriseSettings
-        LauncherFixture.Exec("delete from inventory where itemnum = 'VB14-HO'")
-        LauncherFixture.Exec("insert into inventory (itemnum, itemname, store_id, price, in_stock, used_price, used_in_stock) values ('VB14-HO', 'Old name', '1001', 10, 1, 5, 0)")
+        LauncherFixture.Exec("delete from inventory where itemnum = @P0", ItemNum)
+        LauncherFixture.Exec("insert into inventory (itemnum, itemname, store_id, price, in_stock, used_price, used_in_stock, vendor_cost) values (@P0, 'Old name', '1001', 10, 1, 5, 0, 4)", ItemNum)
+    End Sub
+
+    <Fact>
+    Public Sub EnterpriseImporterUpdatesTheStoresItemAndAddsItsCategory()
+        StoreItemBeforeImport("VB14-HO")
         LauncherFixture.Exec("delete from categories where cat_id = 'VB14-CAT'")
         Dim Item As New CorpPOCO.Item With {.ItemID = "VB14-HO", .ItemID2 = "", .ItemID3 = "", .Name = "Head office item", .Description = "", .Description2 = "",
             .Manufacturer = "", .Manufacturer2 = "", .Location = "", .Note = "", .VendorPartNum = "", .VendorPartNum2 = "", .VendorPartNum3 = "",
@@ -447,6 +454,25 @@ Public Class VBFormsTests
         Assert.Equal("Head office item", LauncherFixture.Scalar("select itemname from inventory where itemnum = 'VB14-HO'"))
         Assert.Equal(12D, CDec(LauncherFixture.Scalar("select price from inventory where itemnum = 'VB14-HO'")))
         Assert.Equal("Imported category", LauncherFixture.Scalar("select description from categories where cat_id = 'VB14-CAT'"))
+    End Sub
+
+    <Fact>
+    Public Sub EnterpriseImporterWritesEmptyValuesAsNull()
+        StoreItemBeforeImport("VB14-E1")
+        LauncherFixture.Exec("delete from inventory where itemnum = 'VB14-E2'")
+        LauncherFixture.Exec("delete from vendors where vendor_number = 'VB14-V'")
+        Dim Importer As New EnterpriseImporter()
+        Dim Imported As Boolean
+        ' An item the store has and a new one, with no vendor costs, discounts or dates.
+        For Each ID As String In {"VB14-E1", "VB14-E2"}
+            Dim Item As New CorpPOCO.Item With {.ItemID = ID, .Name = "Empty values", .Price = 12D, .UsedPrice = 5D, .Active = True, .DateCreated = Today}
+            Assert.Empty(Run(Sub() Imported = Importer.ImportToInventory(Item, False), DialogResult.OK))
+            Assert.True(Imported)
+            Assert.Equal(DBNull.Value, LauncherFixture.Scalar("select vendor_cost from inventory where itemnum = @P0", ID))
+        Next
+        Assert.Empty(Run(Sub() Imported = Importer.ImportVendor(New CorpPOCO.Vendor With {.VendorID = "VB14-V", .Company = "No commission"}), DialogResult.OK))
+        Assert.True(Imported)
+        Assert.Equal(DBNull.Value, LauncherFixture.Scalar("select commission from vendors where vendor_number = 'VB14-V'"))
     End Sub
 
     <Fact>
