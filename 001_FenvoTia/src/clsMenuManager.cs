@@ -152,7 +152,9 @@ namespace FenvoTia
                 case "frmGiftCards":
                     return new frmGiftCards(ref cmm, false);
                 case "frmBundleEdit":
-                    return new frmBundleEdit(ref cmm, new Bundle(), true);
+                    frmBundleEdit bundle = new frmBundleEdit(ref cmm, new Bundle(), true);
+                    bundle.BundleFinished += (s, e) => StartSwitch("frmDashboard");
+                    return bundle;
                 case "frmDashboard":
                     return new frmDashboard(ref cmm);
                 case "frmItemGridLayout":
@@ -165,6 +167,8 @@ namespace FenvoTia
                     return new VBForms.frmSTL(CurrentStoreSettings.DatabaseServer, mLicense);
                 case "frmVGPC":
                     return new VBForms.frmVGPC(CurrentStoreSettings.DatabaseServer, mLicense);
+                case "frmVGPCAlt":
+                    return new VBForms.frmVGPC(CurrentStoreSettings.DatabaseServer, mLicense, true);
                 case "frmEcommerceMenu":
                     return new VBForms.frmEcommerceMenu(StationSettings.CorpIP, StationSettings.CorpPort.ToString(), StationSettings.StoreIP, StationSettings.StorePort.ToString(), StationSettings.CertificateLocation, StationSettings.EnterpriseUsername, StationSettings.EnterprisePassword, CurrentStoreSettings.DatabaseServer);
                 case "frmStoreTransfers":

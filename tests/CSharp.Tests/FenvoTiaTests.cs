@@ -175,6 +175,23 @@ namespace CSharp.Tests
             Assert.Contains("*J1F-2*", labels[0]);
         }
 
+        [Fact]
+        public void J1_QuickSearchFromTheSecondPageFindsTheItem()
+        {
+            Add(Enumerable.Range(0, 51).Select(i => (object)Item("J1Q-" + i.ToString("00"))).ToArray());
+            WindowsFormsSynchronizationContext.AutoInstall = false;
+            System.Threading.SynchronizationContext.SetSynchronizationContext(ui);
+            var f = Shown(new frmInventoryLookup(ref cmm));
+            var grid = Find<DataGridView>(f, "dgvInventory");
+            WaitFor(() => grid.Enabled && f.iw.Count > 0);
+            Click(f, "btnNext");
+            Assert.Equal("2", Find<TextBox>(f, "txtPageNumber").Text);
+            Find<TextBox>(f, "txtQuickSearch").Text = "J1Q-07";
+            Call(f, "txtQuickSearch_KeyPress", null, new KeyPressEventArgs('\r'));
+            WaitFor(() => grid.Enabled && f.iw.Count == 1 && f.iw[0].ItemID == "J1Q-07");
+            WindowsFormsSynchronizationContext.AutoInstall = true;
+        }
+
         /// <summary>An empty printer of the printer stand-in (a spool folder).</summary>
         private static string Printer(string name)
         {
@@ -385,6 +402,40 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void J9_KitPickedInTheLookupIsEditedAndFinishedBundlesHandThePanelBack()
+        {
+            Add(Item("J9E-1", 5), new Department { Dept_ID = "J9ED" }, new Category { Cat_ID = "J9EC" });
+            Assert.True(new Bundle { BundleItemID = "J9E-KIT", BundleItemName = "Kit", CategoryID = "J9EC", DepartmentID = "J9ED", Items = new List<BundleItem> { new BundleItem { ItemID = "J9E-1", Quantity = 1 } } }.SaveOrUpdate());
+            var window = new Form();
+            cmm.Host.Parent = window;
+            window.Show();
+            WindowsFormsSynchronizationContext.AutoInstall = false;
+            System.Threading.SynchronizationContext.SetSynchronizationContext(ui);
+            cmm.StartSwitch("frmInventoryLookup");
+            var lookup = (frmInventoryLookup)cmm.CurrentForm;
+            var grid = Find<DataGridView>(lookup, "dgvInventory");
+            WaitFor(() => grid.Enabled && lookup.iw.Count > 0);
+            Find<TextBox>(lookup, "txtQuickSearch").Text = "J9E-KIT";
+            Call(lookup, "txtQuickSearch_KeyPress", null, new KeyPressEventArgs('\r'));
+            WaitFor(() => grid.Enabled && lookup.iw.Count == 1 && lookup.iw[0].ItemID == "J9E-KIT");
+            WindowsFormsSynchronizationContext.AutoInstall = true;
+            grid.Rows[0].Selected = true;
+            Click(lookup, "btnSelect");
+            var edit = cmm.Host.Controls.OfType<frmBundleEdit>().Single();
+            Assert.False(lookup.Visible);
+            Assert.False(Find<TextBox>(edit, "txtBundleItemID").Enabled);
+            Assert.Equal("J9E-1", Find<DataGridView>(edit, "dgvBundleItems").Rows[0].Cells["ItemID"].Value);
+            Click(edit, "btnCancel");
+            Assert.True(lookup.Visible);
+
+            // New Bundle from the menu: once cancelled, the panel shows the dashboard.
+            cmm.StartSwitch("frmBundleEdit");
+            Click(cmm.CurrentForm, "btnCancel");
+            Assert.IsType<frmDashboard>(cmm.CurrentForm);
+            window.Dispose();
+        }
+
+        [Fact]
         public void J10_ChosenCategoryIsTheInput()
         {
             Add(new Category { Cat_ID = "J10C", Description = "Cat J10" });
@@ -490,8 +541,11 @@ namespace CSharp.Tests
                 foreach (ToolStripMenuItem item in ((ToolStripMenuItem)main.MainMenuStrip.Items["mnuTools"]).DropDownItems)
                 {
                     item.PerformClick();
-                    Assert.Equal(item.Name, "mnu" + cmm.CurrentForm.GetType().Name);
+                    Assert.StartsWith("mnu" + cmm.CurrentForm.GetType().Name, item.Name);
                     Assert.Same(cmm.Host, cmm.CurrentForm.Parent);
+                    // Only the second VGPC entry opens the alternate feed.
+                    object alt = cmm.CurrentForm.GetType().GetField("UseAltFeed", BindingFlags.Instance | BindingFlags.NonPublic)?.GetValue(cmm.CurrentForm);
+                    Assert.Equal(item.Name == "mnufrmVGPCAlt", Equals(alt, true));
                 }
         }
 

@@ -402,18 +402,48 @@ Public Class VBFormsTests
     End Sub
 
     <Fact>
+    Public Sub NewSearchFromTheItemListListsItsOwnResults()
+        LauncherFixture.Exec("delete from inventory where itemnum = 'VB14-NS'")
+        LauncherFixture.Exec("insert into inventory (itemnum, itemname, store_id, in_stock, used_in_stock, cost, used_cost) values ('VB14-NS', 'Other item', '1001', 1, 0, 2, 1)")
+        Dim Window As Form = StoreTransfers()
+        CType(Window.Controls(0), frmStoreTransfers).btnGenerate.PerformClick()
+        Dim Generate As frmGenerate = OpenForm(Of frmGenerate)()
+        Generate.btnAddItems.PerformClick()
+        [Global].FLookup.txtBarcode.Text = LauncherFixture.ItemNum
+        [Global].FLookup.btnOK.PerformClick()
+        OpenForm(Of frmList)().btnNewSearch.PerformClick()
+        [Global].FLookup.txtBarcode.Text = "VB14-NS"
+        [Global].FLookup.btnOK.PerformClick()
+        Dim List As frmList = OpenForm(Of frmList)()
+        Assert.Equal("VB14-NS", List.grdItems.Rows(0).Cells("ItemNum").Value)
+        List.btnCancel.PerformClick()
+        Generate.btnCancel.PerformClick()
+        Window.Close()
+    End Sub
+
+    <Fact>
     Public Sub ReceiveStoreTransferAddsItsItemsToStockAndViewPrintShowsIt()
         LauncherFixture.Exec("delete from storetransferitems where storetransferid = 900")
         LauncherFixture.Exec("delete from storetransfers where storetransferid = 900")
         LauncherFixture.Exec("insert into storetransfers (storetransferid, from_storeid, to_storeid, date_created) values (900, '1002', '1001', @P0)", Now)
         LauncherFixture.Exec("insert into storetransferitems (storetransferid, from_storeid, itemnum, new_quan, used_quan, new_cost, used_cost) values (900, '1002', @P0, 2, 1, 5, 3)", LauncherFixture.ItemNum)
+        ' Store 1002 sends its transfer 900 through the store server; this store's own 900 does not replace it.
+        Dim StoreS As New Clients.StoreSClient("127.0.0.1", "7599", New Clients.Credentials("pos", "secret", "", ""))
+        Dim Response As String = ""
+        For Each Source As String In {"1002", "1001"}
+            Dim Sent As New CorpPOCO.StoreTransfer With {.StoreTransferID = 900, .Source = Source, .Destination = If(Source = "1002", "1001", "1002"), .DateFilled = Now}
+            Sent.StoreTransferItems.Add(New CorpPOCO.StoreTransferItem With {.ItemID = LauncherFixture.ItemNum, .NewQuantity = 2, .UsedQuantity = 1, .NewCost = 5, .UsedCost = 3})
+            Assert.True(StoreS.SaveStoreTransfer(Response, Sent))
+        Next
         Dim InStock As Decimal = Stock("in_stock"), UsedInStock As Decimal = Stock("used_in_stock")
         Dim Window As Form = StoreTransfers()
 
         CType(Window.Controls(0), frmStoreTransfers).btnReceive.PerformClick()
         Dim Receive As frmReceive = OpenForm(Of frmReceive)()
-        Receive.cboTransfers.SelectedIndex = Receive.cboTransfers.Items.Cast(Of String).ToList().FindIndex(Function(t) t.StartsWith("ID: 900,"))
+        Receive.cboTransfers.SelectedIndex = Receive.cboTransfers.Items.Cast(Of String).ToList().FindIndex(Function(t) t.StartsWith("ID: 900,  From: 1002"))
         Dim Messages = Run(AddressOf Receive.btnReceive.PerformClick, DialogResult.OK)
+        ' Received, it is not offered again.
+        Assert.DoesNotContain(Receive.cboTransfers.Items.Cast(Of String), Function(t) t.StartsWith("ID: 900,"))
         Receive.Close()
         Assert.Contains(Messages, Function(m) m.EndsWith("was received into stock."))
         Assert.Equal(InStock + 2, Stock("in_stock"))
@@ -431,12 +461,19 @@ Public Class VBFormsTests
         Assert.Equal(1, CInt(LauncherFixture.Scalar("select count(*) from TransferToShowItems")))
     End Sub
 
-    <Fact>
-    Public Sub EnterpriseImporterUpdatesTheStoresItemAndAddsItsCategory()
+    ''' <summary>
+    ''' The head-office import's globals, and the store's item ItemNum as it is before the import.
+    ''' </summary>
+    Private Shared Sub StoreItemBeforeImport(ItemNum As String)
         [Global].GConn = LauncherFixture.Connection()
         [Global].myEnterpriseSettings = New ClientsCOM.EnterpriseSettings
-        LauncherFixture.Exec("delete from inventory where itemnum = 'VB14-HO'")
-        LauncherFixture.Exec("insert into inventory (itemnum, itemname, store_id, price, in_stock, used_price, used_in_stock) values ('VB14-HO', 'Old name', '1001', 10, 1, 5, 0)")
+        LauncherFixture.Exec("delete from inventory where itemnum = @P0", ItemNum)
+        LauncherFixture.Exec("insert into inventory (itemnum, itemname, store_id, price, in_stock, used_price, used_in_stock, vendor_cost) values (@P0, 'Old name', '1001', 10, 1, 5, 0, 4)", ItemNum)
+    End Sub
+
+    <Fact>
+    Public Sub EnterpriseImporterUpdatesTheStoresItemAndAddsItsCategory()
+        StoreItemBeforeImport("VB14-HO")
         LauncherFixture.Exec("delete from categories where cat_id = 'VB14-CAT'")
         Dim Item As New CorpPOCO.Item With {.ItemID = "VB14-HO", .ItemID2 = "", .ItemID3 = "", .Name = "Head office item", .Description = "", .Description2 = "",
             .Manufacturer = "", .Manufacturer2 = "", .Location = "", .Note = "", .VendorPartNum = "", .VendorPartNum2 = "", .VendorPartNum3 = "",
@@ -451,6 +488,25 @@ Public Class VBFormsTests
         Assert.Equal("Head office item", LauncherFixture.Scalar("select itemname from inventory where itemnum = 'VB14-HO'"))
         Assert.Equal(12D, CDec(LauncherFixture.Scalar("select price from inventory where itemnum = 'VB14-HO'")))
         Assert.Equal("Imported category", LauncherFixture.Scalar("select description from categories where cat_id = 'VB14-CAT'"))
+    End Sub
+
+    <Fact>
+    Public Sub EnterpriseImporterWritesEmptyValuesAsNull()
+        StoreItemBeforeImport("VB14-E1")
+        LauncherFixture.Exec("delete from inventory where itemnum = 'VB14-E2'")
+        LauncherFixture.Exec("delete from vendors where vendor_number = 'VB14-V'")
+        Dim Importer As New EnterpriseImporter()
+        Dim Imported As Boolean
+        ' An item the store has and a new one, with no vendor costs, discounts or dates.
+        For Each ID As String In {"VB14-E1", "VB14-E2"}
+            Dim Item As New CorpPOCO.Item With {.ItemID = ID, .Name = "Empty values", .Price = 12D, .UsedPrice = 5D, .Active = True, .DateCreated = Today}
+            Assert.Empty(Run(Sub() Imported = Importer.ImportToInventory(Item, False), DialogResult.OK))
+            Assert.True(Imported)
+            Assert.Equal(DBNull.Value, LauncherFixture.Scalar("select vendor_cost from inventory where itemnum = @P0", ID))
+        Next
+        Assert.Empty(Run(Sub() Imported = Importer.ImportVendor(New CorpPOCO.Vendor With {.VendorID = "VB14-V", .Company = "No commission"}), DialogResult.OK))
+        Assert.True(Imported)
+        Assert.Equal(DBNull.Value, LauncherFixture.Scalar("select commission from vendors where vendor_number = 'VB14-V'"))
     End Sub
 
     <Fact>
