@@ -21,11 +21,7 @@ Public Class GarlerexFixture
 
     Public Sub New()
         Assert.True(Utilities.SQLServer.CheckDB(Server))
-        Dim Root As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(Root, "stubs", "Tls"))
-            Root = Path.GetDirectoryName(Root.TrimEnd("/"c))
-        End While
-        Dim Stubs As String = Path.Combine(Root, "stubs")
+        Dim Stubs As String = StubsFolder()
         Directory.CreateDirectory(Path.Combine(Work, "ftp"))
         Directory.CreateDirectory(Path.Combine(Work, "printers", "LABELS"))
         Environment.SetEnvironmentVariable("PRINTER_SPOOL", Path.Combine(Work, "printers"))
@@ -35,6 +31,15 @@ Public Class GarlerexFixture
         StartPython(Hosts, MailPort, Path.Combine(Stubs, "Mail", "mailserver.py") & " " & Path.Combine(Work, "mail") & " " & MailPort & " " & Cert)
         StartPython(Hosts, LeadsOnlinePort, Path.Combine(Stubs, "LeadsOnline", "ticketws.py") & " " & Path.Combine(Work, "leadsonline") & " " & LeadsOnlinePort & " " & Cert)
     End Sub
+
+    ' The stand-ins' folder of this checkout (stubs/), above the test program's folder.
+    Public Shared Function StubsFolder() As String
+        Dim Root As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(Root, "stubs", "Tls"))
+            Root = Path.GetDirectoryName(Root.TrimEnd("/"c))
+        End While
+        Return Path.Combine(Root, "stubs")
+    End Function
 
     ' Waits for a file or folder a host writes in the background (mail, tickets).
     Public Shared Function WaitFor(PathName As String) As String

@@ -185,12 +185,9 @@ Public Class VBFormsTests
     ' made by stubs/EPOSCore/installer.sh), unzips it and starts its setup, which installs EPOSCore.
     <Fact>
     Public Sub MissingEPOSCoreIsInstalledFromTheDownloadedInstaller()
-        Dim Root As String = Fixture.Folder
-        While Not Directory.Exists(Path.Combine(Root, "stubs", "EPOSCore"))
-            Root = Path.GetDirectoryName(Root)
-        End While
+        Dim EPOSCore As String = Path.Combine(GarlerexFixture.StubsFolder(), "EPOSCore")
         Dim Served As String = VendorFeedsFixture.NewFolder()
-        Process.Start(New ProcessStartInfo("bash", Path.Combine(Root, "stubs", "EPOSCore", "installer.sh") & " " & Served) With {.UseShellExecute = False}).WaitForExit()
+        Process.Start(New ProcessStartInfo("bash", Path.Combine(EPOSCore, "installer.sh") & " " & Served) With {.UseShellExecute = False}).WaitForExit()
         Dim Hosts As New List(Of Process)
         Dim Port As Integer = VendorFeedsFixture.FreePort()
         StartPython(Hosts, Port, "-m http.server --bind 127.0.0.1 " & Port & " --directory " & Served)
@@ -203,11 +200,7 @@ Public Class VBFormsTests
             ' The install ends with Application.Exit: its quit message is taken here, not by the next dialog.
             Application.DoEvents()
             Assert.EndsWith("setup.exe", Messages.Single())
-            For i As Integer = 1 To 100
-                If File.Exists(Installed) Then Exit For
-                Threading.Thread.Sleep(200)
-            Next
-            Assert.Equal(File.ReadAllBytes(Path.Combine(Root, "stubs", "EPOSCore", "bin", "Debug", "net48", "EPOSCore.exe")), File.ReadAllBytes(Installed))
+            Assert.Equal(File.ReadAllBytes(Path.Combine(EPOSCore, "bin", "Debug", "net48", "EPOSCore.exe")), File.ReadAllBytes(GarlerexFixture.WaitFor(Installed)))
         Finally
             Hosts.Single().Kill()
             Directory.Delete(Served, True)

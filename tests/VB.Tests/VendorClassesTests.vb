@@ -1,5 +1,4 @@
 Imports System.Collections.Specialized
-Imports System.ComponentModel
 Imports System.Data.SqlClient
 Imports System.IO
 Imports VendorClasses
