@@ -60,31 +60,32 @@ Public Class frmGenerate
             Return
         End Try
 
-        SaveTransfer()
+        SaveTransfer(myST, myST.Source, -1)
         MsgBox("Transfer " & myST.StoreTransferID.ToString & " was sent to store " & myST.Destination & ".", , "Store Transfers")
         myST = Nothing
         Me.Close()
     End Sub
 
     ''' <summary>
-    ''' Writes the transfer and its items to the store database and lowers the stock by the sent
-    ''' quantities, all in one transaction.
+    ''' Writes the transfer and its items to the store database and moves their quantities in Store's
+    ''' stock (Sign -1: a sent transfer leaves its source store; 1: a received one enters this store),
+    ''' all in one transaction.
     ''' </summary>
-    Private Sub SaveTransfer()
+    Public Shared Sub SaveTransfer(ST As CorpPOCO.StoreTransfer, Store As String, Sign As Integer)
         GConn.Open()
         Dim Trans As SqlTransaction = GConn.BeginTransaction()
         Try
             Using Cmd As New SqlCommand("insert into storetransfers (storetransferid, from_storeid, to_storeid, date_created) values (@ID, @Source, @Destination, @Created)", GConn, Trans)
-                Cmd.Parameters.AddWithValue("@ID", myST.StoreTransferID)
-                Cmd.Parameters.AddWithValue("@Source", myST.Source)
-                Cmd.Parameters.AddWithValue("@Destination", myST.Destination)
-                Cmd.Parameters.AddWithValue("@Created", Now)
+                Cmd.Parameters.AddWithValue("@ID", ST.StoreTransferID)
+                Cmd.Parameters.AddWithValue("@Source", ST.Source)
+                Cmd.Parameters.AddWithValue("@Destination", ST.Destination)
+                Cmd.Parameters.AddWithValue("@Created", If(ST.DateFilled, Now))
                 Cmd.ExecuteNonQuery()
             End Using
-            For Each sti As CorpPOCO.StoreTransferItem In myST.StoreTransferItems
+            For Each sti As CorpPOCO.StoreTransferItem In ST.StoreTransferItems
                 Using Cmd As New SqlCommand("insert into storetransferitems (storetransferid, from_storeid, itemnum, new_quan, used_quan, new_cost, used_cost) values (@ID, @Source, @ItemNum, @NewQuan, @UsedQuan, @NewCost, @UsedCost)", GConn, Trans)
-                    Cmd.Parameters.AddWithValue("@ID", myST.StoreTransferID)
-                    Cmd.Parameters.AddWithValue("@Source", myST.Source)
+                    Cmd.Parameters.AddWithValue("@ID", ST.StoreTransferID)
+                    Cmd.Parameters.AddWithValue("@Source", ST.Source)
                     Cmd.Parameters.AddWithValue("@ItemNum", sti.ItemID)
                     Cmd.Parameters.AddWithValue("@NewQuan", sti.NewQuantity)
                     Cmd.Parameters.AddWithValue("@UsedQuan", sti.UsedQuantity)
@@ -92,7 +93,7 @@ Public Class frmGenerate
                     Cmd.Parameters.AddWithValue("@UsedCost", sti.UsedCost)
                     Cmd.ExecuteNonQuery()
                 End Using
-                AdjustStock(sti.ItemID, myST.Source, -sti.NewQuantity, -sti.UsedQuantity, Trans)
+                AdjustStock(sti.ItemID, Store, Sign * sti.NewQuantity, Sign * sti.UsedQuantity, Trans)
             Next
             Trans.Commit()
         Catch

@@ -1,9 +1,7 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' Receives a store transfer sent to this store: lists the transfers the store server holds for it
-''' that are not yet received, shows the chosen one's items, adds their quantities to this store's
-''' stock and reports the received quantities to the store server.
+''' that are not yet received, shows the chosen one's items, reports the received quantities to the
+''' store server, and records the transfer in the store database with its quantities added to stock.
 ''' </summary>
 Public Class frmReceive
     Private Transfers As List(Of CorpPOCO.StoreTransfer)
@@ -53,19 +51,7 @@ Public Class frmReceive
             Return
         End Try
 
-        GConn.Open()
-        Dim Trans As SqlTransaction = GConn.BeginTransaction()
-        Try
-            For Each sti As CorpPOCO.StoreTransferItem In ST.StoreTransferItems
-                frmGenerate.AdjustStock(sti.ItemID, ThisStore, sti.NewQuantityReceived, sti.UsedQuantityReceived, Trans)
-            Next
-            Trans.Commit()
-        Catch
-            Trans.Rollback()
-            Throw
-        Finally
-            GConn.Close()
-        End Try
+        frmGenerate.SaveTransfer(ST, ThisStore, 1)
         MsgBox("Transfer " & ST.StoreTransferID.ToString & " from store " & ST.Source & " was received into stock.", , "Store Transfers")
         frmReceive_Load(Me, EventArgs.Empty)
     End Sub

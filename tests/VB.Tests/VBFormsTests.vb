@@ -418,8 +418,6 @@ Public Class VBFormsTests
     Public Sub ReceiveStoreTransferAddsItsItemsToStockAndViewPrintShowsIt()
         LauncherFixture.Exec("delete from storetransferitems where storetransferid = 900")
         LauncherFixture.Exec("delete from storetransfers where storetransferid = 900")
-        LauncherFixture.Exec("insert into storetransfers (storetransferid, from_storeid, to_storeid, date_created) values (900, '1002', '1001', @P0)", Now)
-        LauncherFixture.Exec("insert into storetransferitems (storetransferid, from_storeid, itemnum, new_quan, used_quan, new_cost, used_cost) values (900, '1002', @P0, 2, 1, 5, 3)", LauncherFixture.ItemNum)
         ' Store 1002 sends its transfer 900 through the store server; this store's own 900 does not replace it.
         Dim StoreS As New Clients.StoreSClient("127.0.0.1", "7599", New Clients.Credentials("pos", "secret", "", ""))
         Dim Response As String = ""
@@ -444,7 +442,7 @@ Public Class VBFormsTests
 
         CType(Window.Controls(0), frmStoreTransfers).btnViewTransfers.PerformClick()
         Dim View As frmViewPrintTransfers = OpenForm(Of frmViewPrintTransfers)()
-        View.cboDateCreated.SelectedIndex = View.cboDateCreated.Items.Cast(Of String).ToList().FindIndex(Function(t) t.StartsWith("ID: 900,"))
+        View.cboDateCreated.SelectedIndex = View.cboDateCreated.Items.Cast(Of String).ToList().FindIndex(Function(t) t.StartsWith("ID: 900,  From: 1002,  To: 1001,"))
         View.btnOpen.PerformClick()
         Dim Viewer As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.GetType().Name = "frmReportViewer")
         Viewer.Close()
@@ -452,6 +450,9 @@ Public Class VBFormsTests
         Window.Close()
         Assert.Equal("1002", LauncherFixture.Scalar("select from_storeid from TransferToShow where storetransferid = 900"))
         Assert.Equal(1, CInt(LauncherFixture.Scalar("select count(*) from TransferToShowItems")))
+        ' The back office's Item History shows it under Transfers In: 2 new and 1 used.
+        Dim BackOffice As New FenvoTia.clsMenuManager() With {.StationSettings = New StoreClasses.StationWrapper() With {.Store_ID = "1001"}, .CurrentStoreSettings = New FenvoTia.StoreSettings() With {.DatabaseServer = LauncherFixture.Server}}
+        Assert.Equal(3.0, New FenvoTia.DashboardWidgets.ReportPanel(BackOffice, LauncherFixture.ItemNum, FenvoTia.DashboardWidgets.ReportPanel.HistoryMode.TransfersIn).QuanTotal)
     End Sub
 
     ''' <summary>
@@ -524,12 +525,16 @@ Public Class VBFormsTests
 
     <Fact>
     Public Sub LeadsOnlineExportWritesTheDaysTradeIns()
-        LauncherFixture.Exec("delete from invoice_itemized where invoice_number = 9014")
-        LauncherFixture.Exec("delete from invoice_totals where invoice_number = 9014")
-        LauncherFixture.Exec("delete from customer where custnum = 'VB14-C'")
+        LauncherFixture.Exec("delete from invoice_itemized where invoice_number in (9014, 9015)")
+        LauncherFixture.Exec("delete from invoice_totals where invoice_number in (9014, 9015)")
+        LauncherFixture.Exec("delete from customer where custnum in ('VB14-C', 'VB14-E')")
         LauncherFixture.Exec("insert into customer (custnum, first_name, last_name, since, misc1, misc2) values ('VB14-C', 'Ann', 'Lee', @P0, 'D1234', 'Licence')", Today)
-        LauncherFixture.Exec("insert into invoice_totals (invoice_number, custnum, status, datetime, cashier_id) values (9014, 'VB14-C', 'c', @P0, 'ADMIN')", Today.AddHours(10))
-        LauncherFixture.Exec("insert into invoice_itemized (invoice_number, linenum, itemnum, trade_in, diffitemname, priceper) values (9014, 1, @P0, 1, 'Traded game', 12.5)", LauncherFixture.ItemNum)
+        ' Only encrypted IDs, with the key the test's configuration gives (CryptoKey): "P-55443322" and "Passport".
+        LauncherFixture.Exec("insert into customer (custnum, first_name, last_name, since, userdefined1, userdefined2) values ('VB14-E', 'Bo', 'Kim', @P0, 'gPu76R+bd1rU40TqdEbFLGSxOh1rkHmmFgABK1fKT1Y=', 'L7FMNzASq/Gccbt5iGKkpCGuEvzjOGKArloGPmut3Eg=')", Today)
+        For Each Invoice In {New With {.Number = 9014, .Customer = "VB14-C"}, New With {.Number = 9015, .Customer = "VB14-E"}}
+            LauncherFixture.Exec("insert into invoice_totals (invoice_number, custnum, status, datetime, cashier_id) values (@P0, @P1, 'c', @P2, 'ADMIN')", Invoice.Number, Invoice.Customer, Today.AddHours(10))
+            LauncherFixture.Exec("insert into invoice_itemized (invoice_number, linenum, itemnum, trade_in, diffitemname, priceper) values (@P0, 1, @P1, 1, 'Traded game', 12.5)", Invoice.Number, LauncherFixture.ItemNum)
+        Next
         Dim Export As New frmExportLeadsOnline(LauncherFixture.Server)
         Dim Window As Form = Host(Export)
         Dim Messages = Run(AddressOf Export.btnExport.PerformClick, DialogResult.OK)
@@ -538,5 +543,6 @@ Public Class VBFormsTests
         Assert.True(Desktop.Opened(Saved))
         Dim Lines As String() = File.ReadAllLines(Saved)
         Assert.Contains(Lines, Function(l) l.StartsWith("""1"",""9014"",") AndAlso l.Contains("""Ann"",""Lee""") AndAlso l.EndsWith(",""Licence"",""D1234"""))
+        Assert.Contains(Lines, Function(l) l.StartsWith("""1"",""9015"",") AndAlso l.EndsWith(",""Passport"",""P-55443322"""))
     End Sub
 End Class

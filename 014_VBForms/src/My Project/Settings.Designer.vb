@@ -91,16 +91,13 @@ Namespace My
             End Set
         End Property
 
-        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("")>  _
-        Public Property CryptoKey() As String
+        Public ReadOnly Property CryptoKey() As String
             Get
                 Return CType(Me("CryptoKey"),String)
             End Get
-            Set
-                Me("CryptoKey") = value
-            End Set
         End Property
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
