@@ -108,7 +108,7 @@ Public Class frmGenerate
     ''' Adds the given new and used quantities to an item's stock in this store (negative to take
     ''' them out), on the open GConn inside Trans.
     ''' </summary>
-    Public Shared Sub AdjustStock(ItemNum As String, Store As String, NewQuantity As Decimal, UsedQuantity As Decimal, Trans As SqlTransaction)
+    Private Shared Sub AdjustStock(ItemNum As String, Store As String, NewQuantity As Decimal, UsedQuantity As Decimal, Trans As SqlTransaction)
         Using Cmd As New SqlCommand("update inventory set in_stock = in_stock + @NewQuan, used_in_stock = used_in_stock + @UsedQuan where itemnum = @ItemNum and store_id = @Store", GConn, Trans)
             Cmd.Parameters.AddWithValue("@NewQuan", NewQuantity)
             Cmd.Parameters.AddWithValue("@UsedQuan", UsedQuantity)

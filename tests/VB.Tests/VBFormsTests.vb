@@ -102,11 +102,13 @@ Public Class LauncherFixture
         Scalar(SQL, Values)
     End Sub
 
-    Public Shared Sub SetLicence(CustomerID As String)
+    ' The customer and product the licence check looks up; with Licensed, also their valid licence.
+    Public Shared Sub SetLicence(CustomerID As String, Optional Licensed As Boolean = False)
         Dim db As New eposldb.LicenseDatabase(Server, "FenvotiaL")
         Dim Message As String = ""
         Assert.True(db.SaveSetting("CustomerID", CustomerID, Message))
         Assert.True(db.SaveSetting("Product", "Enterprise", Message))
+        If Licensed Then Assert.True(db.SaveL(CustomerID, "Enterprise", "SN14", "2099-12-31", Message))
     End Sub
 End Class
 
@@ -156,9 +158,7 @@ Public Class VBFormsTests
 
     <Fact>
     Public Sub StartWithLicenceLaunchesEPOSCoreWithTheRequest()
-        LauncherFixture.SetLicence("VB14")
-        Dim Message As String = ""
-        Assert.True(New eposldb.LicenseDatabase(LauncherFixture.Server, "FenvotiaL").SaveL("VB14", "Enterprise", "SN14", "2099-12-31", Message))
+        LauncherFixture.SetLicence("VB14", True)
 
         Dim Launch As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Fixture.Folder, "VBForms.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = Fixture.Folder})
         If Not Launch.WaitForExit(120000) Then Launch.Kill()
@@ -210,9 +210,7 @@ Public Class VBFormsTests
 
     <Fact>
     Public Sub OlderEPOSCoreIsUpdatedFromTheEPOSCOREFolderAfterABackup()
-        LauncherFixture.SetLicence("VB14")
-        Dim Message As String = ""
-        Assert.True(New eposldb.LicenseDatabase(LauncherFixture.Server, "FenvotiaL").SaveL("VB14", "Enterprise", "SN14", "2099-12-31", Message))
+        LauncherFixture.SetLicence("VB14", True)
         LoadSettings()
         Assert.True(Launcher.LoadLicense())
         ' The installed EPOSCore has no version, so it is older than the launcher; the update is the
