@@ -211,12 +211,11 @@ namespace FenvoTia
                 return 1;
             }
             var cnt = 1;
-            // Samples at 15 minutes past the start and then every 30 minutes, so a 10:00 to 11:00
-            // appointment is checked at 10:15 and 10:45. Overlaps that start and end between two
-            // samples are not counted.
-            for (DateTime c = NewAppointment.StartDate.AddMinutes(15); c < NewAppointment.EndDate; c = c.AddMinutes(30))
+            // Checks the new appointment's start and every overlapping booking's start inside it,
+            // since the number of concurrent bookings can only rise at one of those times.
+            foreach (DateTime c in ExistingAppointments.Select(z => z.StartDate > NewAppointment.StartDate ? z.StartDate : NewAppointment.StartDate).ToList())
             {
-                var result = AppointmentCountAtTime(c, ExistingAppointments);
+                var result = ExistingAppointments.Count(z => z.StartDate <= c && z.EndDate > c);
                 if ((result + 1) > cnt)
                 {
                     cnt = result + 1;
