@@ -296,6 +296,7 @@ namespace FenvoTia
             // one row to remove.
             if (dgvBundleItems.SelectedCells.Count == 0) return;
             CurrentItems.RemoveAt(dgvBundleItems.SelectedCells[0].RowIndex);
+            ShowGrid();
         }
 
         private void dgvBundleItems_CellValidating(object sender, DataGridViewCellValidatingEventArgs e)
