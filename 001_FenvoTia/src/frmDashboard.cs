@@ -102,7 +102,9 @@ namespace FenvoTia
         private void initializegrid()
         {
             SetLabels();
+            var oldWidgets = this.DashboardPanel.Controls.Cast<Control>().ToList();
             this.DashboardPanel.Controls.Clear();
+            foreach (Control c in oldWidgets) c.Dispose();
             // If no widgets are cached on the menu manager, the cashier's saved layout is loaded
             // and cached there, so later resizes skip this lookup.
             if (myMenuManager.DashboardWidgets.Count == 0)
