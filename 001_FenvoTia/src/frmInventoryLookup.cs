@@ -136,9 +136,15 @@ namespace FenvoTia
                 ItemManagement im = new ItemManagement();
                 PageSize = 50;
 
-                biw.Clear();
-                biw.AddRange(im.GetItemsPaged(thisItemFilter, out RecordCount));
-                mut.ReleaseMutex();
+                try
+                {
+                    biw.Clear();
+                    biw.AddRange(im.GetItemsPaged(thisItemFilter, out RecordCount));
+                }
+                finally
+                {
+                    mut.ReleaseMutex();
+                }
             }
         }
 
@@ -164,7 +170,15 @@ namespace FenvoTia
             {
                 ItemManagement im = new ItemManagement();
                 PageSize = 50;
-                iw = new BindingList<ItemWrapper>(im.GetItemsPaged(thisItemFilter, out RecordCount));
+                try
+                {
+                    iw = new BindingList<ItemWrapper>(im.GetItemsPaged(thisItemFilter, out RecordCount));
+                }
+                catch
+                {
+                    mut.ReleaseMutex();
+                    throw;
+                }
                 if (bw2.CancellationPending)
                 {
                     e.Cancel = true;
@@ -861,19 +875,39 @@ namespace FenvoTia
 
         private void ExportSearch(ItemFilter itemf, String FileName)
         {
+            var oldStart = itemf.StartRecord;
+            var oldSize = itemf.PageSize;
             itemf.StartRecord = 0;
             itemf.PageSize = 100000;
-            ItemManagement im = new ItemManagement();
-            im.WriteItemsTabDelimited(itemf, FileName
-                ,ew.GetItemGrid());
+            try
+            {
+                ItemManagement im = new ItemManagement();
+                im.WriteItemsTabDelimited(itemf, FileName
+                    ,ew.GetItemGrid());
+            }
+            finally
+            {
+                itemf.StartRecord = oldStart;
+                itemf.PageSize = oldSize;
+            }
         }
 
         private List<ItemSimple> GetSimpleItems(ItemFilter itemf)
         {
+            var oldStart = itemf.StartRecord;
+            var oldSize = itemf.PageSize;
             itemf.StartRecord = 0;
             itemf.PageSize = 100000;
-            ItemManagement im = new ItemManagement();
-            return im.GetSimpleItemsFiltered(itemf);
+            try
+            {
+                ItemManagement im = new ItemManagement();
+                return im.GetSimpleItemsFiltered(itemf);
+            }
+            finally
+            {
+                itemf.StartRecord = oldStart;
+                itemf.PageSize = oldSize;
+            }
         }
 
         private void Fip_POFinished(object sender, EventArgs e)
@@ -987,6 +1021,11 @@ namespace FenvoTia
                 }
                 else
                 {
+                    if (bw1.IsBusy)
+                    {
+                        e.Handled = true;
+                        return;
+                    }
                     bool ip = thisItemFilter?.inPhysicalInventory ?? false;
                     thisItemFilter = new ItemFilter();
                     thisItemFilter.inPhysicalInventory = ip;
