@@ -1231,11 +1231,12 @@ namespace FenvoTia
         }
 
         /// <summary>
-        /// Changing the picker changes only Mode. It neither runs a search nor rebinds the grid, so
-        /// the grid keeps the previous results until the next search.
+        /// Changing the picker changes Mode and clears the grid. It does not run a search, so the
+        /// grid stays empty until the next search.
         /// </summary>
         private void dupDatabase_SelectedItemChanged(object sender, EventArgs e)
         {
+            dgvSearchResults.DataSource = null;
             switch (dupDatabase.SelectedItem.ToString())
             {
                 case "AMS":
@@ -1270,7 +1271,7 @@ namespace FenvoTia
                     // with 60 records and a page size of 25: from StartRecord 25, 60 > 50, so
                     // StartRecord becomes 50. From 50, 60 > 75 fails and nothing happens. The same
                     // filter is reused, so the criteria do not change.
-                    if (AECSearch.TotalRecords > AECSearch.PageSize + AECSearch.StartRecord)
+                    if (AECSearch != null && AECSearch.TotalRecords > AECSearch.PageSize + AECSearch.StartRecord)
                     {
                         AECSearch.StartRecord = AECSearch.StartRecord + AECSearch.PageSize;
                         AECSearchResults = vdf.SearchAEC(ref AECSearch);
@@ -1278,7 +1279,7 @@ namespace FenvoTia
                     }
                     break;
                 case ScreenDatabase.AMS:
-                    if (AMSSearch.TotalRecords > AMSSearch.PageSize + AMSSearch.StartRecord)
+                    if (AMSSearch != null && AMSSearch.TotalRecords > AMSSearch.PageSize + AMSSearch.StartRecord)
                     {
                         AMSSearch.StartRecord = AMSSearch.StartRecord + AMSSearch.PageSize;
                         AMSSearchResults = vdf.SearchAMS(ref AMSSearch);
@@ -1286,7 +1287,7 @@ namespace FenvoTia
                     }
                     break;
                 case ScreenDatabase.BRE:
-                    if (BRESearch.TotalRecords > BRESearch.PageSize + BRESearch.StartRecord)
+                    if (BRESearch != null && BRESearch.TotalRecords > BRESearch.PageSize + BRESearch.StartRecord)
                     {
                         BRESearch.StartRecord = BRESearch.StartRecord + BRESearch.PageSize;
                         BRESearchResults = vdf.SearchBRE(ref BRESearch);
@@ -1294,7 +1295,7 @@ namespace FenvoTia
                     }
                     break;
                 case ScreenDatabase.IngramEnt:
-                    if (IngramEntSearch.TotalRecords > IngramEntSearch.PageSize + IngramEntSearch.StartRecord)
+                    if (IngramEntSearch != null && IngramEntSearch.TotalRecords > IngramEntSearch.PageSize + IngramEntSearch.StartRecord)
                     {
                         IngramEntSearch.StartRecord = IngramEntSearch.StartRecord + IngramEntSearch.PageSize;
                         IngramEntSearchResults = vdf.SearchIngramENT(ref IngramEntSearch);
@@ -1302,7 +1303,7 @@ namespace FenvoTia
                     }
                     break;
                 case ScreenDatabase.Superfile:
-                    if (SuperfileSearch.TotalRecords > SuperfileSearch.PageSize + SuperfileSearch.StartRecord)
+                    if (SuperfileSearch != null && SuperfileSearch.TotalRecords > SuperfileSearch.PageSize + SuperfileSearch.StartRecord)
                     {
                         SuperfileSearch.StartRecord = SuperfileSearch.StartRecord + SuperfileSearch.PageSize;
                         SuperfileSearchResults = vdf.SearchSuperfile(ref SuperfileSearch);
@@ -1311,7 +1312,7 @@ namespace FenvoTia
 
                     break;
                 case ScreenDatabase.VGPC:
-                    if (VGPCSearch.TotalRecords > VGPCSearch.PageSize + VGPCSearch.StartRecord)
+                    if (VGPCSearch != null && VGPCSearch.TotalRecords > VGPCSearch.PageSize + VGPCSearch.StartRecord)
                     {
                         VGPCSearch.StartRecord = VGPCSearch.StartRecord + VGPCSearch.PageSize;
                         VGPCSearchResults = vdf.SearchVGPC(ref VGPCSearch);
@@ -1327,7 +1328,7 @@ namespace FenvoTia
             {
                 case ScreenDatabase.AEC:
                     // Does nothing when the last search found no records.
-                    if (AECSearch.TotalRecords > 0)
+                    if (AECSearch != null && AECSearch.TotalRecords > 0)
                     {
                         // Steps back one page and clamps at 0. For example, StartRecord 10 with
                         // page size 25 gives -15, which becomes 0. On the first page it still
@@ -1339,7 +1340,7 @@ namespace FenvoTia
                     }
                     break;
                 case ScreenDatabase.AMS:
-                    if (AMSSearch.TotalRecords > 0)
+                    if (AMSSearch != null && AMSSearch.TotalRecords > 0)
                     {
                         AMSSearch.StartRecord = AMSSearch.StartRecord - AMSSearch.PageSize;
                         if (AMSSearch.StartRecord < 0) AMSSearch.StartRecord = 0;
@@ -1348,7 +1349,7 @@ namespace FenvoTia
                     }
                     break;
                 case ScreenDatabase.BRE:
-                    if (BRESearch.TotalRecords > 0)
+                    if (BRESearch != null && BRESearch.TotalRecords > 0)
                     {
                         BRESearch.StartRecord = BRESearch.StartRecord - BRESearch.PageSize;
                         if (BRESearch.StartRecord < 0) BRESearch.StartRecord = 0;
@@ -1357,7 +1358,7 @@ namespace FenvoTia
                     }
                     break;
                 case ScreenDatabase.IngramEnt:
-                    if (IngramEntSearch.TotalRecords > 0)
+                    if (IngramEntSearch != null && IngramEntSearch.TotalRecords > 0)
                     {
                         IngramEntSearch.StartRecord = IngramEntSearch.StartRecord - IngramEntSearch.PageSize;
                         if (IngramEntSearch.StartRecord < 0) IngramEntSearch.StartRecord = 0;
@@ -1366,7 +1367,7 @@ namespace FenvoTia
                     }
                     break;
                 case ScreenDatabase.Superfile:
-                    if (SuperfileSearch.TotalRecords > 0)
+                    if (SuperfileSearch != null && SuperfileSearch.TotalRecords > 0)
                     {
                         SuperfileSearch.StartRecord = SuperfileSearch.StartRecord - SuperfileSearch.PageSize;
                         if (SuperfileSearch.StartRecord < 0) SuperfileSearch.StartRecord = 0;
@@ -1375,7 +1376,7 @@ namespace FenvoTia
                     }
                     break;
                 case ScreenDatabase.VGPC:
-                    if (VGPCSearch.TotalRecords > 0)
+                    if (VGPCSearch != null && VGPCSearch.TotalRecords > 0)
                     {
                         VGPCSearch.StartRecord = VGPCSearch.StartRecord - VGPCSearch.PageSize;
                         if (VGPCSearch.StartRecord < 0) VGPCSearch.StartRecord = 0;
