@@ -85,14 +85,16 @@ namespace Utilities
             try
             {
                 // Create Connection
-                SqlConnection objConn = new SqlConnection("Persist Security Info=False;Integrated Security=True;Server=" + Server + ";Database=" + Database);
-                objConn.Open();
-                //
-                string cmdText = SQL;
-                SqlCommand objCommand = new SqlCommand(cmdText, objConn);
-                int Rows = objCommand.ExecuteNonQuery();
-                objConn.Close();
-                return Rows;
+                using (SqlConnection objConn = new SqlConnection("Persist Security Info=False;Integrated Security=True;Server=" + Server + ";Database=" + Database))
+                {
+                    objConn.Open();
+                    //
+                    string cmdText = SQL;
+                    SqlCommand objCommand = new SqlCommand(cmdText, objConn);
+                    int Rows = objCommand.ExecuteNonQuery();
+                    objConn.Close();
+                    return Rows;
+                }
             }
             catch
             {
