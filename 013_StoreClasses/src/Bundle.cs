@@ -55,6 +55,8 @@ namespace StoreClasses
                     // The bundle price is stored as KitOverride, not as the item's regular price.
                     item.KitOverride = OverridePrice;
                     item.UsedPrice = OverrideUsed;
+                    item.Kit = true;
+                    item.Active = true;
                     item.SaveOrUpdate();
 
                     // The component list is replaced, not merged: all old rows go first, so an
