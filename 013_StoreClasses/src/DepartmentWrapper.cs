@@ -66,6 +66,10 @@ namespace StoreClasses
         {
             try
             {
+                if (string.Equals(OldID ?? "", NewID ?? "", StringComparison.OrdinalIgnoreCase))
+                {
+                    return true;
+                }
                 db.Database.ExecuteSqlCommand("update inventory set dept_id = {0} where dept_id = {1}", NewID ?? "", OldID ?? "");
                 db.Database.ExecuteSqlCommand("update PromotionDepts set dept_id = {0} where dept_id = {1}", NewID ?? "", OldID ?? "");
                 db.Database.ExecuteSqlCommand("delete from departments where dept_id = {0}", OldID ?? "");
