@@ -50,8 +50,9 @@ namespace StoreClasses
         private StoreClasses.Models.esc_v20Entities1 db =   EntityUtility.getEntities();
         public IngramPOSummary(int mPONumber)
         {
-            // When no summary row matches, the properties keep their defaults (PONumber stays 0),
-            // yet the item rows for the number are still loaded below.
+            // When no summary row matches, the other properties keep their defaults (PONumber takes
+            // the requested number), and the item rows for the number are still loaded below.
+            PONumber = mPONumber;
             if(db.Ingram_PO_Summary.Where(z=> z.PO_Number== mPONumber).Count()>0)
             { 
                 var x = db.Ingram_PO_Summary.Where(z=> z.PO_Number==mPONumber).First();
@@ -109,8 +110,10 @@ namespace StoreClasses
         /// </summary>
         public bool SaveOrUpdate()
         {
+            DbContextTransaction tx = null;
             try
             {
+                tx = db.Database.BeginTransaction();
                 #region Ingram_PO_Summary
 
                 // Upsert by PONumber: an existing row is overwritten field by field, otherwise a
@@ -180,8 +183,8 @@ namespace StoreClasses
                     x.Store_ID = StoreID;
                     db.Ingram_PO_Summary.Add(x);
                     db.Entry<Ingram_PO_Summary>(x).State = EntityState.Added;
-                    // The summary is committed here, before the items are touched, so a later
-                    // failure leaves the summary saved with the items not fully replaced.
+                    // The summary is written here inside the transaction opened above, so a later
+                    // failure rolls it back together with the items.
                     db.SaveChanges();
                 }
 
@@ -190,7 +193,7 @@ namespace StoreClasses
                 #region Ingram_Po_Items
 
                 // Items are replaced, not merged: all rows for this PO are deleted by direct SQL,
-                // which runs at once, outside the SaveChanges below.
+                // which runs at once inside the transaction, outside the SaveChanges below.
                 db.Database.ExecuteSqlCommand("delete from ingram_po_items where po_number = {0}", PONumber.ToString());
                 // Each row takes its PO number from the item itself, not from the summary, so an
                 // item carrying another PONumber is stored under that number.
@@ -204,11 +207,17 @@ namespace StoreClasses
 
                 #endregion
 
+                tx.Commit();
                 return true;
             }
             catch (Exception)
             {
                 return false;
+            }
+            finally
+            {
+                if (tx != null)
+                    tx.Dispose();
             }
         }
         #endregion
