@@ -55,8 +55,8 @@ namespace StoreClasses
 
         public InvoiceWrapper(int InvoiceID)
         {
-            // Any exception stops the copy at the property that threw. Properties after it keep
-            // their defaults and the caller gets no signal.
+            // Any exception stops the copy at the property that threw and is passed on to the
+            // caller.
             try
             {
                 // If several rows share the number, only the first one returned is used.
@@ -105,6 +105,7 @@ namespace StoreClasses
             }
             catch
             {
+                throw;
             }
         }
         /// <summary>
