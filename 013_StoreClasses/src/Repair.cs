@@ -150,7 +150,7 @@ namespace StoreClasses
                         I.LastModified = LastModified;
                         I.Last_Name = LastName;
                         I.SerialNumber = SerialNumber;
-                        I.Status = Status.ToString();
+                        I.Status = Status;
                         I.TechnicianID = TechnicianID;
 
                         // Marks every column changed, so all fields are written even if unchanged.
@@ -181,7 +181,7 @@ namespace StoreClasses
                     i2.LastModified = LastModified;
                     i2.Last_Name = LastName;
                     i2.SerialNumber = SerialNumber;
-                    i2.Status = Status.ToString();
+                    i2.Status = Status;
                     i2.TechnicianID = TechnicianID;
 
                     db.Entry(i2).State = EntityState.Added;
