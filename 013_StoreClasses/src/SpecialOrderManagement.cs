@@ -254,13 +254,13 @@ namespace StoreClasses
             results.ForEach(z =>
             {
                 // Runs one Inventory query per result row, and a second pass below runs another,
-                // so N orders cost 2N extra round trips. First throws InvalidOperationException if
-                // an order's ItemID has no Inventory row.
-                z.NewQuantity = db.Inventories.First(y => y.ItemNum == z.ItemID).In_Stock;
+                // so N orders cost 2N extra round trips. An order whose ItemID has no Inventory row
+                // gets a count of 0.
+                z.NewQuantity = db.Inventories.Where(y => y.ItemNum == z.ItemID).Select(y => y.In_Stock).FirstOrDefault();
             });
             results.ForEach(z => {
                 // A null used count becomes 0, matching the open-order methods.
-                z.UsedQuantity = db.Inventories.First(y => y.ItemNum == z.ItemID).Used_In_Stock ?? 0;
+                z.UsedQuantity = db.Inventories.Where(y => y.ItemNum == z.ItemID).Select(y => y.Used_In_Stock).FirstOrDefault() ?? 0;
             });
             return results;
         }
