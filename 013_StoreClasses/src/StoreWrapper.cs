@@ -251,7 +251,7 @@ namespace StoreClasses
                 DiscountD = (float)(setup.Discount_D == null ? 0 : setup.Discount_D);
                 DiscountE = (float)(setup.Discount_E == null ? 0 : setup.Discount_E);
                 // This value only holds until the CostMarkup load further down. The expanded
-                // setting always overwrites it, and when that key is missing or unparsable it
+                // setting overwrites it when that key exists, and when that key is unparsable it
                 // becomes -1.
                 PricebyCostPercent = (float)(setup.CostMarkUpPerc == null ? 0 : setup.CostMarkUpPerc);
                 GeneralInvoiceNotes = new string[10];
@@ -296,7 +296,8 @@ namespace StoreClasses
                 AmazonSecretKeyID = LoadExpandedString("AWSSecretKey");
                 DoNotAcceptTradesFromCashCustomer = LoadExpandedBool("BlockCashCustomerTrades");
                 BonusPointsStyle = LoadExpandedString("BonusPointsPlan");
-                PricebyCostPercent = LoadExpandedDouble("CostMarkup");
+                if (db.Setup_Expanded.Any(z => z.Parameter.Equals("CostMarkup")))
+                    PricebyCostPercent = LoadExpandedDouble("CostMarkup");
                 // The stored key holds the opposite flag. "DefaultUsed" = True gives
                 // DefaultInvoicetoNew = false. SaveOrUpdate negates it again on the way back, so
                 // both places must change together.
@@ -501,8 +502,8 @@ namespace StoreClasses
         public bool SaveOrUpdate()
         {
             // Every change below is only staged on the context. Nothing reaches the database until
-            // SaveChanges at the end, and any exception before that, including ToString on a null
-            // string field, makes the method return false. Changes staged before a failure stay
+            // SaveChanges at the end, and any exception before that makes the method return
+            // false. Changes staged before a failure stay
             // pending in this context.
             try
             {
@@ -567,14 +568,13 @@ namespace StoreClasses
                     SaveOrUpdateExpanded("AutoUsed1", Used1DiscountfromNew.ToString());
                     SaveOrUpdateExpanded("AutoUsed2", Used2DiscountfromNew.ToString());
                     SaveOrUpdateExpanded("Average_Cost_Used", AverageCostUsed.ToString());
-                    // ToString on a null string throws, which aborts the whole save with false.
-                    // The fields written without ToString accept null.
-                    SaveOrUpdateExpanded("AWSKey", AmazonAccessKeyID.ToString());
-                    SaveOrUpdateExpanded("AWSMarketID", AmazonMarketplaceID.ToString());
-                    SaveOrUpdateExpanded("AWSMerchantID", AmazonMerchantID.ToString());
-                    SaveOrUpdateExpanded("AWSSecretKey", AmazonSecretKeyID.ToString());
+                    // String fields are written without ToString, so they accept null.
+                    SaveOrUpdateExpanded("AWSKey", AmazonAccessKeyID);
+                    SaveOrUpdateExpanded("AWSMarketID", AmazonMarketplaceID);
+                    SaveOrUpdateExpanded("AWSMerchantID", AmazonMerchantID);
+                    SaveOrUpdateExpanded("AWSSecretKey", AmazonSecretKeyID);
                     SaveOrUpdateExpanded("BlockCashCustomerTrades", DoNotAcceptTradesFromCashCustomer.ToString());
-                    SaveOrUpdateExpanded("BonusPointsPlan", BonusPointsStyle.ToString());
+                    SaveOrUpdateExpanded("BonusPointsPlan", BonusPointsStyle);
                     // PricebyCostPercent is written both to Setup.CostMarkUpPerc, as a float, and
                     // to the CostMarkup key. On load the key value wins.
                     SaveOrUpdateExpanded("CostMarkup", PricebyCostPercent.ToString());
@@ -584,14 +584,14 @@ namespace StoreClasses
                     SaveOrUpdateExpanded("CorpBBMarkup", UsedPricebyTradeinPricePercentage.ToString());
                     // The flag is negated again here to match the inverted load of "DefaultUsed".
                     SaveOrUpdateExpanded("DefaultUsed", (!DefaultInvoicetoNew).ToString());
-                    SaveOrUpdateExpanded("DescriptionCond1", ConditionLabel[0].ToString());
-                    SaveOrUpdateExpanded("DescriptionCond2", ConditionLabel[1].ToString());
-                    SaveOrUpdateExpanded("DescriptionCondA", ConditionDesc[0].ToString());
-                    SaveOrUpdateExpanded("DescriptionCondB", ConditionDesc[1].ToString());
-                    SaveOrUpdateExpanded("DescriptionCondC", ConditionDesc[2].ToString());
+                    SaveOrUpdateExpanded("DescriptionCond1", ConditionLabel[0]);
+                    SaveOrUpdateExpanded("DescriptionCond2", ConditionLabel[1]);
+                    SaveOrUpdateExpanded("DescriptionCondA", ConditionDesc[0]);
+                    SaveOrUpdateExpanded("DescriptionCondB", ConditionDesc[1]);
+                    SaveOrUpdateExpanded("DescriptionCondC", ConditionDesc[2]);
                     SaveOrUpdateExpanded("ShowUsedMods", ShowUsedModifiers.ToString());
-                    SaveOrUpdateExpanded("DescriptionCondD", ConditionDesc[3].ToString());
-                    SaveOrUpdateExpanded("DescriptionCondE", ConditionDesc[4].ToString());
+                    SaveOrUpdateExpanded("DescriptionCondD", ConditionDesc[3]);
+                    SaveOrUpdateExpanded("DescriptionCondE", ConditionDesc[4]);
                     SaveOrUpdateExpanded("LabelQuantity", LabelQuantity.ToString());
                     SaveOrUpdateExpanded("DisableInactive", DotNotSellInactiveItems.ToString());
                     SaveOrUpdateExpanded("DisableTax1_Used", NoUsedTax[0].ToString());
@@ -602,28 +602,28 @@ namespace StoreClasses
                     SaveOrUpdateExpanded("DisableTax2_Used", NoUsedTax[1].ToString());
                     SaveOrUpdateExpanded("RepairDisclaimer", RepairDisclaimer);
                     SaveOrUpdateExpanded("DisableTax3_Used", NoUsedTax[2].ToString());
-                    SaveOrUpdateExpanded("EmailCouponText", EmailCouponText.ToString());
-                    SaveOrUpdateExpanded("EmailFrom", EmailFrom.ToString());
+                    SaveOrUpdateExpanded("EmailCouponText", EmailCouponText);
+                    SaveOrUpdateExpanded("EmailFrom", EmailFrom);
                     SaveOrUpdateExpanded("AutogenerateCustnums", AutogenerateCustnums.ToString());
                     SaveOrUpdateExpanded("SuppressErrors", SuppressErrors.ToString());
                     SaveOrUpdateExpanded("DisplayItemNotes", ShowNotesItem.ToString());
-                    SaveOrUpdateExpanded("EmailPassword", EmailPassword.ToString());
+                    SaveOrUpdateExpanded("EmailPassword", EmailPassword);
                     SaveOrUpdateExpanded("EmailPort", EmailPort);
                     SaveOrUpdateExpanded("EmailMode", EmailReceiptForInvoice.ToString());
                     SaveOrUpdateExpanded("EmailServer", EmailServer);
                     SaveOrUpdateExpanded("EmailUsername", EmailUsername);
                     SaveOrUpdateExpanded("EnableAutofill", AutoGenUsed.ToString());
                     SaveOrUpdateExpanded("EnableAutofillTrades", AutoGenTradein.ToString());
-                    SaveOrUpdateExpanded("GCCreditDefault", DefaultGiftCredit.ToString());
-                    SaveOrUpdateExpanded("GCSaleDefault", DefaultGiftSales.ToString());
-                    SaveOrUpdateExpanded("GiftCards_Type", GiftMethod.ToString());
-                    SaveOrUpdateExpanded("IngramAccountPassword", IngramAccountPassword.ToString());
-                    SaveOrUpdateExpanded("IngramFTPPassword", IngramFTPPassword.ToString());
-                    SaveOrUpdateExpanded("IngramFTPUsername", IngramFTPUsername.ToString());
+                    SaveOrUpdateExpanded("GCCreditDefault", DefaultGiftCredit);
+                    SaveOrUpdateExpanded("GCSaleDefault", DefaultGiftSales);
+                    SaveOrUpdateExpanded("GiftCards_Type", GiftMethod);
+                    SaveOrUpdateExpanded("IngramAccountPassword", IngramAccountPassword);
+                    SaveOrUpdateExpanded("IngramFTPPassword", IngramFTPPassword);
+                    SaveOrUpdateExpanded("IngramFTPUsername", IngramFTPUsername);
                     SaveOrUpdateExpanded("IngramIP", IngramIP);
                     SaveOrUpdateExpanded("LeadsOnlineEnabled", LeadsOnlineEnabled.ToString());
-                    SaveOrUpdateExpanded("LeadsOnlinePassword", LeadsOnlinePassword.ToString());
-                    SaveOrUpdateExpanded("LeadsOnlineStoreID", LeadsOnlineStoreID.ToString());
+                    SaveOrUpdateExpanded("LeadsOnlinePassword", LeadsOnlinePassword);
+                    SaveOrUpdateExpanded("LeadsOnlineStoreID", LeadsOnlineStoreID);
                     SaveOrUpdateExpanded("LeadsOnlineUsername", LeadsOnlineUsername);
                     SaveOrUpdateExpanded("LimitDDRDates", CurrentDateForDDR.ToString());
                     SaveOrUpdateExpanded("MaxPercentPrebooks", PercentAbovePrebooks.ToString());
@@ -814,8 +814,7 @@ namespace StoreClasses
         }
 
         /// <summary>
-        /// Returns "" for a missing key. A stored null is returned as null, and callers that later
-        /// call ToString on it make SaveOrUpdate fail.
+        /// Returns "" for a missing key. A stored null is returned as null.
         /// </summary>
         private string LoadExpandedString(string parameter)
         {
