@@ -389,10 +389,17 @@ namespace CSharp.Tests
         [Fact]
         public void J9_ScannedItemsMakeABundle()
         {
-            Add(Item("J9F-1", 5), new Department { Dept_ID = "J9D" }, new Category { Cat_ID = "J9C" });
+            Add(Item("J9F-1", 5), Item("J9F-2", 7), new Department { Dept_ID = "J9D" }, new Category { Cat_ID = "J9C" });
             var f = Shown(new frmBundleEdit(ref cmm, new Bundle(), true));
-            Find<TextBox>(f, "txtScanItemID").Text = "J9F-1";
-            Call(f, "txtScanItemID_KeyPress", null, new KeyPressEventArgs('\r'));
+            foreach (var id in new[] { "J9F-1", "J9F-2" })
+            {
+                Find<TextBox>(f, "txtScanItemID").Text = id;
+                Call(f, "txtScanItemID_KeyPress", null, new KeyPressEventArgs('\r'));
+            }
+            var items = Find<DataGridView>(f, "dgvBundleItems");
+            items.CurrentCell = items.Rows[1].Cells[0];
+            Click(f, "btnDelete");
+            Assert.Equal(5M, Find<NumericUpDown>(f, "numCalculatedPrice").Value);
             Find<TextBox>(f, "txtBundleItemID").Text = "J9F-KIT";
             Find<TextBox>(f, "txtBundleName").Text = "Kit";
             Find<ComboBox>(f, "cboDepartment").SelectedIndex = 0;
@@ -506,6 +513,9 @@ namespace CSharp.Tests
             Assert.False(SchedulerUtility.Conflicts(a, c));
             // b and one other booking at a time: a until ten, then c.
             Assert.Equal(2, SchedulerUtility.GetConflicts(new List<Scheduler.Appointment> { a, c }, b));
+            // A ten-minute booking inside a.
+            var d = new Scheduler.Appointment(nine.AddMinutes(40), nine.AddMinutes(50), res, null, null, "", false, 4);
+            Assert.Equal(2, SchedulerUtility.GetConflicts(new List<Scheduler.Appointment> { a }, d));
         }
 
         [Fact]

@@ -80,6 +80,9 @@ namespace CSharp.Tests
             Assert.True(bm.DeleteBundle("J3-KIT"));
             Assert.DoesNotContain(bm.GetAllBundles(), z => z.BundleItemID == "J3-KIT");
             Assert.Equal(0, EntityUtility.getEntities().Kit_Index.Count(z => z.Kit_ID == "J3-KIT"));
+            // A deleted bundle saved again is a bundle again.
+            Assert.True(b.SaveOrUpdate());
+            Assert.Contains(bm.GetAllBundles(), z => z.BundleItemID == "J3-KIT");
         }
 
         [Fact]
@@ -95,6 +98,8 @@ namespace CSharp.Tests
             Assert.DoesNotContain(all, d => d.DepartmentID == "J4OLD");
             Assert.Equal("New", all.Single(d => d.DepartmentID == "J4NEW").ToString());
             Assert.Equal("J4NEW", new ItemWrapper("J4-I").DepartmentID);
+            Assert.True(new DepartmentWrapper().MergeDepartment("J4NEW", "J4NEW"));
+            Assert.Contains(new DepartmentManagement().GetAllDepartments(true), d => d.DepartmentID == "J4NEW");
         }
 
         [Fact]
@@ -184,6 +189,9 @@ namespace CSharp.Tests
             Assert.Equal("Item J8-I", open.Single().ItemName);
             Assert.Equal(2, open.Single().NewQuantity);
             Assert.Equal(2, SpecialOrderManagement.GetSpecialOrders(new SpecialOrderFilter { CustomerID = "J8C" }).Count);
+            // An order whose item is no longer in inventory is still found, with no stock.
+            Add(new SpecialOrder { ItemNum = "J8-GONE", CustNum = "J8G", Status = "O", Quan = 1, DateTime = DateTime.Now, ScheduledFillDate = DateTime.Now });
+            Assert.Equal(0, SpecialOrderManagement.GetSpecialOrders(new SpecialOrderFilter { CustomerID = "J8G" }).Single().NewQuantity);
         }
 
         [Fact]
@@ -300,9 +308,14 @@ namespace CSharp.Tests
         [Fact]
         public void J15_StoreSettingsRoundTrip()
         {
+            var db = EntityUtility.getEntities();
+            db.Database.ExecuteSqlCommand("delete from Setup_Expanded where Parameter = 'CostMarkup'");
+            db.Database.ExecuteSqlCommand("update Setup set CostMarkUpPerc = 25");
             var s = new StoreWrapper(DatabasesFixture.Server);
             Assert.Equal("My Store", s.CompanyInfo[0]);
+            Assert.Equal(25, s.PricebyCostPercent, 5);
             s.CompanyInfo[1] = "Main Street 1";
+            s.EmailFrom = null;
             s.EmailServer = "mail.example";
             s.TaxRates[0] = 0.07;
             Assert.True(s.SaveOrUpdate());
@@ -336,6 +349,8 @@ namespace CSharp.Tests
             var db = EntityUtility.getEntities();
             Assert.Equal("Screen", db.Repairs.Single(z => z.RepairID == r.RepairID).Description);
             Assert.Equal(15, db.Repair_Items.Single(z => z.RepairID == r.RepairID).Price);
+            // A repair saved before any status is set.
+            Assert.True(new StoreClasses.Repair { CustomerID = "101", DateInitiated = DateTime.Now, Description = "Not yet looked at" }.SaveOrUpdate());
         }
 
         [Fact]
