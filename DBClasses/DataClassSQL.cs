@@ -7,7 +7,7 @@ namespace DBClasses
     // A table read with selectSql whose added, changed and deleted
     // rows Update() writes back. The schema comes with its keys and
     // constraints, so Table.Rows.Add refuses a row with a null in a
-    // NOT NULL column (the loaders of 009 rely on that).
+    // NOT NULL column (the loaders of VendorClasses rely on that).
     //----------------------------------------------------------
     public class DataClassSQL
     {

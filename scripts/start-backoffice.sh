@@ -1,22 +1,22 @@
 #!/bin/bash
-# Starts the back office (001_FenvoTia) for a cashier, as EPOSCore does: the stand-ins it needs (SQL
+# Starts the back office (FenvoTia) for a cashier, as EPOSCore does: the stand-ins it needs (SQL
 # Server, the head-office server, the printers' spool folders, the Cipherlab terminal), then
 # FenvoTia.exe under the display ($DISPLAY, or a virtual one through xvfb-run).
 # Usage: scripts/start-backoffice.sh <cashierID> [datadir]   (default datadir: .data/backoffice)
 # The databases and the licence record must already be in the SQL stand-in's data (<datadir>/sql);
-# the launcher (014) makes them. FenvoTiaSettings.dat beside the program names the server
+# the launcher (VBForms) makes them. FenvoTiaSettings.dat beside the program names the server
 # (written with "localhost" when missing).
 set -e
 ROOT="$(cd "$(dirname "$0")/.." && pwd)"
 cashier="${1:?usage: scripts/start-backoffice.sh <cashierID> [datadir]}"
 data="$(realpath -m "${2:-$ROOT/.data/backoffice}")"
-BIN="$ROOT/001_FenvoTia/src/bin/Debug/net48"
-[ -f "$BIN/FenvoTia.exe" ] || dotnet build "$ROOT/001_FenvoTia/src/FenvoTia.csproj" -nologo -v quiet -clp:ErrorsOnly >/dev/null
+BIN="$ROOT/FenvoTia/bin/Debug/net48"
+[ -f "$BIN/FenvoTia.exe" ] || dotnet build "$ROOT/FenvoTia/FenvoTia.csproj" -nologo -v quiet -clp:ErrorsOnly >/dev/null
 export MONO_IOMAP=all NTLM_USER_FILE="$ROOT/stubs/ntlm_users"
 mkdir -p "$data"
 bash "$ROOT/stubs/SqlServer/start.sh" "$data/sql"
 bash "$ROOT/stubs/EnterpriseServer/start.sh" "$data/enterprise" "${CORP_PORT:-7597}"
-# Labels and receipts: each printer the station names is a folder of print jobs here (008's
+# Labels and receipts: each printer the station names is a folder of print jobs here (garlerex's
 # printer stand-in, found through LD_LIBRARY_PATH).
 bash "$ROOT/stubs/Printer/build.sh"
 export LD_LIBRARY_PATH="$ROOT/stubs/Printer${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"

@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# Starts the launcher (014_VBForms) against the stand-ins: the SQL Server stand-in and the enterprise
+# Starts the launcher (VBForms) against the stand-ins: the SQL Server stand-in and the enterprise
 # server stand-in (head office and store server on port 7597) on data folders under <datadir>
 # (default .data/launcher), writes the settings files that point at them (Server.dat and VB6.dat
 # beside the launcher, EPOSClientSettings.dat beside the launcher and beside the EPOSCore stand-in),
@@ -11,7 +11,7 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 ROOT=$PWD
 DATA=$(realpath -m "${1:-$ROOT/.data/launcher}")
-LAUNCHER=$ROOT/014_VBForms/src/bin/Debug/net48
+LAUNCHER=$ROOT/VBForms/bin/Debug/net48
 EPOSCORE=$ROOT/stubs/EPOSCore/bin/Debug/net48
 
 export MONO_IOMAP=all

@@ -18,7 +18,7 @@ export NTLM_USER_FILE=$ROOT/stubs/ntlm_users
 getent group Administrators >/dev/null || groupadd Administrators
 id -nG | grep -qw Administrators || usermod -aG Administrators "$(id -un)"
 dotnet build Enterprise.sln -c Debug -nologo -v q -clp:NoSummary
-# Hosts of 008_garlerex: the printer stand-in (winspool for RawPrinterHelper) and a local event log.
+# Hosts of garlerex: the printer stand-in (winspool for RawPrinterHelper) and a local event log.
 bash stubs/Printer/build.sh
 export LD_LIBRARY_PATH=$ROOT/stubs/Printer${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}
 rm -rf "$ROOT/.data/eventlog"
@@ -38,7 +38,7 @@ bash stubs/AmazonMWS/start.sh "$AMAZON_MWS_DATA" 8732
 # The TLS certificate of the mail and LeadsOnline stand-ins, trusted before any test process starts
 # (Mono reads its trust store once per process).
 bash stubs/Tls/cert.sh
-# The Cipherlab terminal stand-in's modem lines, preloaded into the test runs (001's device import),
+# The Cipherlab terminal stand-in's modem lines, preloaded into the test runs (FenvoTia's device import),
 # and the desktop's "open this document" stand-in (the reports the jobs open).
 bash stubs/Cipherlab/build.sh
 bash stubs/Desktop/build.sh

@@ -1,6 +1,6 @@
 #!/usr/bin/env python3
 """Stand-in for the Cipherlab CL8000 data terminal in its cradle on a serial port, for
-001_FenvoTia's CipherlabUtility. It makes a pseudo-terminal and links it at PORT (the program opens
+FenvoTia's CipherlabUtility. It makes a pseudo-terminal and links it at PORT (the program opens
 COM<n> in its folder). Asked "UPLOAD", it sends the records it holds, one "barcode,quantity" line
 each, then "END". The records are the lines of RECORDS (read at each upload; a missing file holds
 none).

@@ -1,5 +1,5 @@
 // Crystal Reports stand-in: the report engine types (CrystalDecisions.CrystalReports.Engine) that
-// 008 and 014 use. A report is the .rpt file it was loaded from; a missing file or embedded report
+// garlerex and VBForms use. A report is the .rpt file it was loaded from; a missing file or embedded report
 // loads as a blank placeholder with the five sections of a new report.
 using System;
 using System.Collections.Generic;

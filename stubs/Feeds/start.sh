@@ -1,5 +1,5 @@
 #!/bin/bash
-# Stand-in for the vendors' feed servers that 009_VendorClasses downloads from: an FTP server
+# Stand-in for the vendors' feed servers that VendorClasses downloads from: an FTP server
 # (Debian's pyftpdlib) giving the BRE and VGPC price books in <datadir>/BRE and <datadir>/VGPC to the
 # licence's FTP user, and an HTTP server (python3 -m http.server) giving the STL catalogue in
 # <datadir>/STL. A BRE price book kept as plain text in <datadir>/BRE/BRE.plain.txt is served as

@@ -1,5 +1,5 @@
 // Stand-in for Ingram's companion content service (SOAP 1.1 over HTTP, namespace
-// http://ingrambook.com/CompDataAccess/companion), answering the operations 010's CWS.CWS calls:
+// http://ingrambook.com/CompDataAccess/companion), answering the operations CWSCWSReference's CWS.CWS calls:
 // testLogin and the query-type 1-4 search (SearchRequestTypes1234).
 // Its data is a folder the test or start writes; both files are read again on every request:
 //   accounts.tsv  UserName<TAB>Password per line (the accounts the UserInfo header may sign in with)

@@ -2,7 +2,7 @@
    Linux. Each RAW job sent to a printer is kept as a file $PRINTER_SPOOL/<printer name>/job<N>.prn
    (PRINTER_SPOOL defaults to /tmp/printers); a printer is a folder, so OpenPrinter fails for a
    printer whose folder does not exist. Build: stubs/Printer/build.sh; Mono finds it through the
-   dllmap in 008_garlerex/src/garlerex.dll.config. */
+   dllmap in garlerex/garlerex.dll.config. */
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>

@@ -1,5 +1,5 @@
 // Stand-in for Microsoft ReportViewer (Microsoft.Reporting.WinForms), which no package served here
-// provides: the members 001_FenvoTia calls. RefreshReport reads the embedded RDLC named by
+// provides: the members FenvoTia calls. RefreshReport reads the embedded RDLC named by
 // LocalReport.ReportEmbeddedResource and shows, for each of its data sets, the data source of that
 // name with the fields the report lists (no layout is rendered).
 using System;

@@ -1,6 +1,6 @@
 ' Stand-in for one member of Visual Basic's run-time library that fails under Mono: the
 ' DownloadFile overload with showUI, whose progress window (MyProgressDialog) throws
-' NullReferenceException while it is built. Linked into the VB parts that call it (009, 014), it
+' NullReferenceException while it is built. Linked into the VB parts that call it (VendorClasses, VBForms), it
 ' gives My.Computer.Network a Network whose DownloadFile does the same transfer without that
 ' window, into a destination folder it makes as on Windows (Mono's own takes the part before the
 ' last "/" of a path written with "" for the folder); every other member is Visual Basic's own.

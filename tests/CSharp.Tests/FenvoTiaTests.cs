@@ -17,7 +17,7 @@ namespace CSharp.Tests
     public class BackOfficeCollection : ICollectionFixture<DatabasesFixture> { }
 
     /// <summary>
-    /// The back office (001) as its start makes it: a licence in FenvotiaL, the cashier ADMIN and
+    /// The back office (FenvoTia) as its start makes it: a licence in FenvotiaL, the cashier ADMIN and
     /// this machine's station from the starter data; screens under Xvfb, alone (Mono's forms do
     /// not share the display with other tests' forms on other threads).
     /// </summary>

@@ -11,7 +11,7 @@ namespace CSharp.Tests
 {
     /// <summary>
     /// J13, quick import as the back office's QuickImportUtility calls it: from the vendor
-    /// catalogue databases made by 009's scripts, and from the web sources, content@Ingram through
+    /// catalogue databases made by VendorClasses' scripts, and from the web sources, content@Ingram through
     /// CWS.CWS and Amazon through AmazonMWS.AmazonProducts, against their stand-ins (started by the
     /// test command; data folders INGRAM_CWS_DATA and AMAZON_MWS_DATA). No script of the project
     /// makes the AMS database, so GetFromAMS is not tested.
@@ -42,7 +42,7 @@ namespace CSharp.Tests
         }
 
         /// <summary>
-        /// Makes a vendor catalogue database as 009's loaders do: its database script on master
+        /// Makes a vendor catalogue database as VendorClasses' loaders do: its database script on master
         /// with the server's data folder for &lt;Datadir&gt;, then its tables script on the new
         /// database; then adds the given rows.
         /// </summary>

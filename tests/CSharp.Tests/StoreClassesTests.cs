@@ -281,7 +281,7 @@ namespace CSharp.Tests
         [Fact]
         public void J14_VendorCatalogueSearchPagesAndFlagsStock()
         {
-            // A BRE price book made by 009's scripts, with three items.
+            // A BRE price book made by VendorClasses' scripts, with three items.
             QuickImporterTests.CreateCatalogue("BRE", "createBRETables.sql", string.Concat(new[] { "J14-1", "J14-2", "J14-3" }.Select(upc =>
                 "insert into Items values ('" + upc + "', '" + upc + "', 'Game " + upc + "', 'NES', 'Nintendo', 10, 5, 4, 2, 3, 1); ")));
             try

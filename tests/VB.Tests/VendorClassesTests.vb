@@ -5,7 +5,7 @@ Imports VendorClasses
 Imports Xunit
 
 ''' <summary>
-''' The vendor loaders of 009 against the SQL Server stand-in and the feed hosts: each loader's
+''' The vendor loaders of VendorClasses against the SQL Server stand-in and the feed hosts: each loader's
 ''' update flow as the tool screens run it, then the rules those flows rest on.
 ''' </summary>
 <Collection("VendorFeeds")>
