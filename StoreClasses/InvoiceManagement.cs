@@ -196,13 +196,13 @@ namespace StoreClasses
             try
             {
                 esc_v20Entities1 dbs = EntityUtility.getEntities();
-                var Invoice_Toset = dbs.Invoice_Totals.First(z => z.Invoice_Number == InvoiceID);
-                if (NewBalanceDue != Invoice_Toset.Acct_Balance_Due && NewBalanceDue == 0)
+                var invoiceTotals = dbs.Invoice_Totals.First(z => z.Invoice_Number == InvoiceID);
+                if (NewBalanceDue != invoiceTotals.Acct_Balance_Due && NewBalanceDue == 0)
                 {
-                    Invoice_Toset.Acct_FullyPaid_Date = DateTime.Now;
+                    invoiceTotals.Acct_FullyPaid_Date = DateTime.Now;
                 }
-                Invoice_Toset.Acct_Balance_Due = NewBalanceDue;
-                dbs.Entry(Invoice_Toset).State = System.Data.Entity.EntityState.Modified;
+                invoiceTotals.Acct_Balance_Due = NewBalanceDue;
+                dbs.Entry(invoiceTotals).State = System.Data.Entity.EntityState.Modified;
                 dbs.SaveChanges();
                 return true;
             }

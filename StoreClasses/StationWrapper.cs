@@ -328,15 +328,15 @@ namespace StoreClasses
 
 
             // New rows are keyed by Station_ID, so Station_ID must be set before saving.
-            Station_Expanded xtpe = new Station_Expanded
+            Station_Expanded expanded = new Station_Expanded
             {
                 Store_ID = "1001",
                 Station_Number = Station_ID,
                 Parameter = mParameter,
                 Value = mValue
             };
-            db.Station_Expanded.Add(xtpe);
-            db.Entry(xtpe).State = System.Data.Entity.EntityState.Added;
+            db.Station_Expanded.Add(expanded);
+            db.Entry(expanded).State = System.Data.Entity.EntityState.Added;
         }
         /// <summary>
         /// The station row is committed first by its own SaveChanges. The expanded rows are then
@@ -415,7 +415,7 @@ namespace StoreClasses
                 {
                     // Only new stations get "NONE" for the BCB, scale, ticket and voucher ports.
                     // Updates never touch these columns, so existing values survive.
-                    Station stationn = new Station
+                    Station station = new Station
                     {
                         API = AutoPrintInvoices,
                         BarcodePrinter = BarcodePrinter,
@@ -467,8 +467,8 @@ namespace StoreClasses
                         VSO = ShowVendorsbyDescription ? 2 : 1,
                         Station_ID = Station_ID
                     };
-                    db.Stations.Add(stationn);
-                    db.Entry(stationn).State = System.Data.Entity.EntityState.Added;
+                    db.Stations.Add(station);
+                    db.Entry(station).State = System.Data.Entity.EntityState.Added;
                     db.SaveChanges();
                 }
                 // Every string field passed here must be non-null. ToString on a null string

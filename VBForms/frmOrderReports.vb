@@ -57,16 +57,16 @@ Public Class frmOrderReports
             myStoreS = New StoreSClient(myEnterpriseSettings.StoreServerIP, myEnterpriseSettings.StorePort, New Credentials(myEnterpriseSettings.UserName, myEnterpriseSettings.Password, myEnterpriseSettings.SC, ""))
             Dim errmsg As String = ""
 
-            Dim pagenammber As Integer = 100
+            Dim totalRows As Integer = 100
             Dim startingPageItem As Integer = 0
 
             Dim ofil As New EPOSStoreServiceS.OrderFilter
 
             OutstandingOrders = New List(Of Order)
-            ' Runs only once: startingPageItem goes from 0 to 100, and 100 is not below
-            ' pagenammber, so at most one page of 100 orders is loaded.
-            Do While startingPageItem < pagenammber
-                OutstandingOrders.AddRange(myStoreS.GetOrders(errmsg, pagenammber, ofil, startingPageItem, 100))
+            ' Loads pages of 100 until startingPageItem reaches totalRows, which each call sets to
+            ' the number of orders that match the filter.
+            Do While startingPageItem < totalRows
+                OutstandingOrders.AddRange(myStoreS.GetOrders(errmsg, totalRows, ofil, startingPageItem, 100))
                 startingPageItem += 100
             Loop
 
