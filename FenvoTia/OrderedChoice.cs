@@ -23,8 +23,8 @@ namespace FenvoTia
                 lstAvailable.Items.Add(o);
             Controls.Add(lstAvailable);
             Controls.Add(lstChosen);
-            FormFields.AddButton(this, "btnAdd", "Add >", 230, 20, (s, e) => Move(lstAvailable, lstChosen));
-            FormFields.AddButton(this, "btnRemove", "< Remove", 230, 60, (s, e) => Move(lstChosen, lstAvailable));
+            FormFields.AddButton(this, "btnAdd", "Add >", 230, 20, (s, e) => MoveSelected(lstAvailable, lstChosen));
+            FormFields.AddButton(this, "btnRemove", "< Remove", 230, 60, (s, e) => MoveSelected(lstChosen, lstAvailable));
             FormFields.AddButton(this, "btnUp", "Up", 230, 120, (s, e) => Shift(-1));
             FormFields.AddButton(this, "btnDown", "Down", 230, 160, (s, e) => Shift(1));
             Size = new Size(580, 365);
@@ -35,7 +35,7 @@ namespace FenvoTia
             get { return lstChosen.Items.Cast<object>().ToList(); }
         }
 
-        private static void Move(ListBox from, ListBox to)
+        private static void MoveSelected(ListBox from, ListBox to)
         {
             object o = from.SelectedItem;
             if (o == null)

@@ -73,7 +73,7 @@ namespace StoreClasses
         private string mstrACK_VendorMessage;
         private List<ACKItemInfoType> mACK_ItemInfo;
         private int mintACK_TotalLineItems;
-        private long mlgACK_TotalUnitsAcked;
+        private long mlngACK_TotalUnitsAcked;
 
         private string ERR_PO_NOEXIST = "The purchase order you are attempting to retrieve does not exist";
 

@@ -1,4 +1,3 @@
-Imports Crystal
 Imports CrystalDecisions.CrystalReports.Engine
 Imports CrystalDecisions.Shared
 Imports System.Management

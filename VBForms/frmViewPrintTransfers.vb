@@ -49,7 +49,7 @@ Public Class frmViewPrintTransfers
 
     Private Sub btnOpen_Click(sender As Object, e As EventArgs) Handles btnOpen.Click
         If cboDateCreated.SelectedIndex <> -1 Then
-            Dim dn As New garleRex.garleRex
+            Dim dn As New garlerex.garlerex
             Dim smoDatabase As Microsoft.SqlServer.Management.Smo.Database = New Microsoft.SqlServer.Management.Smo.Server(Settings.DatabaseServerName).Databases("ESC_V20")
 
             ' SELECT INTO creates its target table and fails if it already exists, so both working

@@ -65,7 +65,7 @@ Public Class AECdb
         'read the text files into the dataset arrays
         Dim strQuery As String = "SELECT sku, label_ab, label, vendorname, catalognumber, configuration, artist, title, music_cat_1, music_cat_2, music_cat_3, sellprice, listprice, upc, old_upc, sku, release, infofield FROM jbddata.txt"
         Try
-            dsText = DBUtility.GetDataset(strQuery, "ProductsUpdate", strPath, ConnectionTypes.OLEDB)
+            dsText = DBUtility.GetDataset(strQuery, "ProductsUpdate", strPath, ConnectionTypes.OleDb)
         Catch ex As Exception
             MsgBox(My.Resources.DBMResources.rsVPDErrorReadingTextFile, MsgBoxStyle.OkOnly + MsgBoxStyle.DefaultButton1, "FenvoTia")
             Return False
@@ -195,7 +195,7 @@ Public Class AECdb
             ' files 0, 1 and 2.
             Dim strQuery As String = "SELECT sku, label_ab, label, vendorname, catalognumber, configuration, artist, title, music_cat_1, music_cat_2, music_cat_3, sellprice, listprice, upc, old_upc, sku, release FROM jbddata" & cntr & ".txt"
             Try
-                dsText = DBUtility.GetDataset(strQuery, "Products", strPath, ConnectionTypes.OLEDB)
+                dsText = DBUtility.GetDataset(strQuery, "Products", strPath, ConnectionTypes.OleDb)
             Catch ex As Exception
                 Return False
             End Try
