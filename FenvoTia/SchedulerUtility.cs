@@ -20,7 +20,7 @@ namespace FenvoTia
         {
             // A ScheduleType of 0 means employees are booked; any other value books named
             // resources. The same test is used in GetAppointments.
-            if (store.ScheduleType == 0)
+            if (store.ScheduleType == (int)SC.ScheduleTypes.Employee)
             {
                 List<EmployeeWrapper> employees = GetEmployees();
                 return employees.Select(e => new SC.ScheduleResource(e.EmployeeID, e.FirstName + " " + e.LastName, SC.ScheduleTypes.Employee)).ToList();
@@ -89,7 +89,7 @@ namespace FenvoTia
             List<SC.ScheduleResource> resources = GetResources(store);
             // Employee stores with the labor scheduler take slots from the saved schedule entries.
             // Every other case gives each resource the store's opening hours for every day.
-            if (store.ScheduleType == 0 && store.UseLaborScheduler)
+            if (store.ScheduleType == (int)SC.ScheduleTypes.Employee && store.UseLaborScheduler)
             {
                 List<string> ids = resources.Select(e => e.ID).ToList();
                 ScheduleManagement manager = new ScheduleManagement();
@@ -134,7 +134,7 @@ namespace FenvoTia
             {
                 List<AppointmentWrapper> apptWrappers;
                 List<SC.Appointment> result = new List<SC.Appointment>();
-                if (store.ScheduleType == 0)
+                if (store.ScheduleType == (int)SC.ScheduleTypes.Employee)
                 {
                     List<EmployeeWrapper> employees = GetEmployees();
                     apptWrappers = new AppointmentManager().GetEmployeeAppointments(StartDate, EndDate, employees.Select(e => e.EmployeeID).ToList());

@@ -212,12 +212,12 @@ Public Class DatabaseServer
         Try
             Dim svr As New Microsoft.SqlServer.Management.Smo.Server(ServerName)
 
-            ' Item returns Nothing for a missing database, so that case ends up as -1.
+            ' Item returns Nothing for a missing database, so that case ends up as Error.
             Dim dbase As Database = svr.Databases.Item(DatabaseName)
-            If dbase.Tables.Contains(TableName) Then Return 1
-            Return 0
+            If dbase.Tables.Contains(TableName) Then Return ExistsResult.Success
+            Return ExistsResult.NotFound
         Catch ex As Exception
-            Return -1
+            Return ExistsResult.[Error]
         End Try
     End Function
     ''' <summary>

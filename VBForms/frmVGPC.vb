@@ -146,8 +146,8 @@ Partial Public Class frmVGPC
 
     Private Sub btnChangeReport_Click(sender As Object, e As EventArgs) Handles btnChangeReport.Click
         Dim dnfuncs As New garlerex.garlerex()
-        ' Any DBExists result other than 1 is treated as a missing database.
-        If dnfuncs.DBExists(mServerName, "VGPC") <> 1 Then
+        ' Any DBExists result other than Success is treated as a missing database.
+        If dnfuncs.DBExists(mServerName, "VGPC") <> ExistsResult.Success Then
             MsgBox("The VGPC database does not exist and must be created", MsgBoxStyle.OkOnly, "FenvoTia")
             Exit Sub
         End If

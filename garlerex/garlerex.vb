@@ -438,12 +438,12 @@ Public Class garlerex
         Try
             Dim S As New Server(ServerName)
             If (S.Databases.Contains(DatabaseName)) Then
-                Return 1
+                Return ExistsResult.Success
             Else
-                Return 0
+                Return ExistsResult.NotFound
             End If
         Catch ex As Exception
-            Return -1
+            Return ExistsResult.[Error]
         End Try
     End Function
 
@@ -453,12 +453,12 @@ Public Class garlerex
         Try
             Dim S As New Server(ServerName)
             If (S.Databases(DatabaseName).Tables.Contains(TableName)) Then
-                Return 1
+                Return ExistsResult.Success
             Else
-                Return 0
+                Return ExistsResult.NotFound
             End If
         Catch ex As Exception
-            Return -1
+            Return ExistsResult.[Error]
         End Try
     End Function
 
@@ -468,12 +468,12 @@ Public Class garlerex
         Try
             Dim S As New Server(ServerName)
             If (S.Databases(DatabaseName).Tables(TableName).Columns.Contains(ColumnName)) Then
-                Return 1
+                Return ExistsResult.Success
             Else
-                Return 0
+                Return ExistsResult.NotFound
             End If
         Catch ex As Exception
-            Return -1
+            Return ExistsResult.[Error]
         End Try
     End Function
 

@@ -126,10 +126,10 @@ Public Class GarlerexTests
     Public Sub G05_ExistsChecksAnswerOneZeroOrMinusOne()
         Assert.Equal(CInt(ExistsResult.Success), g.DBExists(Server, "ESC_V20"))
         Assert.Equal(CInt(ExistsResult.NotFound), g.DBExists(Server, "NoSuchDb"))
-        Assert.Equal(1, g.TableExists(Server, "ESC_V20", "Schedule"))
-        Assert.Equal(0, g.TableExists(Server, "ESC_V20", "NoSuchTable"))
-        Assert.Equal(1, g.ColumnExists(Server, "ESC_V20", "Schedule", "NumMinutes"))
-        Assert.Equal(0, g.ColumnExists(Server, "ESC_V20", "Schedule", "NoSuchColumn"))
+        Assert.Equal(CInt(ExistsResult.Success), g.TableExists(Server, "ESC_V20", "Schedule"))
+        Assert.Equal(CInt(ExistsResult.NotFound), g.TableExists(Server, "ESC_V20", "NoSuchTable"))
+        Assert.Equal(CInt(ExistsResult.Success), g.ColumnExists(Server, "ESC_V20", "Schedule", "NumMinutes"))
+        Assert.Equal(CInt(ExistsResult.NotFound), g.ColumnExists(Server, "ESC_V20", "Schedule", "NoSuchColumn"))
         Assert.Equal(CInt(ExistsResult.Error), g.TableExists(Server, "NoSuchDb", "Schedule"))
     End Sub
 
@@ -144,7 +144,7 @@ Public Class GarlerexTests
         Assert.StartsWith("Suspect_GarlerexBak_", Path.GetFileName(BakFile))
 
         Assert.True(g.AttachDatabase(Server, "GarlerexCopy", BakFile))
-        Assert.Equal(1, g.TableExists(Server, "GarlerexCopy", "Notes"))
+        Assert.Equal(CInt(ExistsResult.Success), g.TableExists(Server, "GarlerexCopy", "Notes"))
         Assert.True(Directory.Exists(g.GetDefaultDataDirectory(Server)))
         Assert.False(g.Backup(Server, "NoSuchDb", Folder, False))
     End Sub
