@@ -50,9 +50,7 @@ Public Class CorpSClient
     End Function
 
     Public Function GetCustomer(CustomerID As String) As Customer
-        ' DirectCast needs the client created in Initialize to be an EPOSCorpSClient at runtime.
-        ' Any other type throws InvalidCastException here and in every method below.
-        Dim myC As CorpPOCO.Customer = DirectCast(myCorpSClient, EPOSCorpSClient).GetCustomer(Response, CustomerID)
+        Dim myC As CorpPOCO.Customer = myCorpSClient.GetCustomer(Response, CustomerID)
         ' A lookup that finds nothing returns an empty Customer rather than Nothing, so COM
         ' callers always get an object. The other Get methods follow the same pattern.
         If Not IsNothing(myC) Then
@@ -64,7 +62,7 @@ Public Class CorpSClient
     End Function
 
     Public Function GetOptions() As Options()
-        Dim opts As List(Of CorpPOCO.Option) = DirectCast(myCorpSClient, EPOSCorpSClient).GetOptions(Response)
+        Dim opts As List(Of CorpPOCO.Option) = myCorpSClient.GetOptions(Response)
         Dim myResult(opts.Count - 1) As Options
         Dim count As Integer = 0
         For Each op As CorpPOCO.Option In opts
@@ -78,11 +76,11 @@ Public Class CorpSClient
     End Sub
 
     Public Function GetCustomerBalance(CustomerID As String) As Double
-        Return DirectCast(myCorpSClient, EPOSCorpSClient).GetCustomerBalance(Response, CustomerID)
+        Return myCorpSClient.GetCustomerBalance(Response, CustomerID)
     End Function
 
     Public Function GetGiftCard(GiftCardID As String) As GiftCard
-        Dim myGC As CorpPOCO.GiftCard = DirectCast(myCorpSClient, EPOSCorpSClient).GetGiftCard(Response, GiftCardID)
+        Dim myGC As CorpPOCO.GiftCard = myCorpSClient.GetGiftCard(Response, GiftCardID)
         If Not IsNothing(myGC) Then
             Return New GiftCard(myGC)
         Else
@@ -91,10 +89,10 @@ Public Class CorpSClient
     End Function
 
     Public Function GetGiftCardBalance(GiftCardID As String) As Double
-        Return DirectCast(myCorpSClient, EPOSCorpSClient).GetGiftCardBalance(Response, GiftCardID)
+        Return myCorpSClient.GetGiftCardBalance(Response, GiftCardID)
     End Function
     Public Function GetItem(ItemID As String) As Item
-        Dim myItem As CorpPOCO.Item = DirectCast(myCorpSClient, EPOSCorpSClient).GetItem(Response, ItemID)
+        Dim myItem As CorpPOCO.Item = myCorpSClient.GetItem(Response, ItemID)
         If Not IsNothing(myItem) Then
             Return New Item(myItem)
         Else
@@ -103,7 +101,7 @@ Public Class CorpSClient
     End Function
 
     Public Function GetVendor(VendorID As String) As Vendor
-        Dim myVendor As CorpPOCO.Vendor = DirectCast(myCorpSClient, EPOSCorpSClient).GetVendor(Response, VendorID)
+        Dim myVendor As CorpPOCO.Vendor = myCorpSClient.GetVendor(Response, VendorID)
         If Not IsNothing(myVendor) Then
             Return New Vendor(myVendor)
         Else
@@ -116,22 +114,22 @@ Public Class CorpSClient
     ''' back to the caller.
     ''' </summary>
     Public Function Notify(ByRef Response As String, Request As String) As Boolean
-        Return DirectCast(myCorpSClient, EPOSCorpSClient).Notify(Response, Request)
+        Return myCorpSClient.Notify(Response, Request)
     End Function
 
     Public Function SaveCustomer(ByRef Response As String, myCustomer As Customer) As Boolean
-        Return DirectCast(myCorpSClient, EPOSCorpSClient).SaveCustomer(Response, myCustomer.myCustomer)
+        Return myCorpSClient.SaveCustomer(Response, myCustomer.myCustomer)
     End Function
 
     Public Function UpdateCustomer(ByRef Response As String, myCustomer As Customer, myStoreID As String) As Boolean
-        Return DirectCast(myCorpSClient, EPOSCorpSClient).UpdateCustomer(Response, myCustomer.myCustomer, myStoreID)
+        Return myCorpSClient.UpdateCustomer(Response, myCustomer.myCustomer, myStoreID)
     End Function
 
     Public Function SaveCustomerTransaction(ByRef Response As String, myTrans As CustomerTransaction) As Boolean
         ' Only this save method turns an exception into a False result, with the message in
         ' Response. Failures in the other methods reach the COM caller as errors.
         Try
-            Return DirectCast(myCorpSClient, EPOSCorpSClient).SaveCustomerTransaction(Response, myTrans.myCustomerTransaction)
+            Return myCorpSClient.SaveCustomerTransaction(Response, myTrans.myCustomerTransaction)
         Catch ex As Exception
             Response = ex.Message
             Return False
@@ -139,19 +137,19 @@ Public Class CorpSClient
     End Function
 
     Public Function SaveGiftCard(ByRef Response As String, myGC As GiftCard) As Boolean
-        Return DirectCast(myCorpSClient, EPOSCorpSClient).SaveGiftCard(Response, myGC.myGiftCard)
+        Return myCorpSClient.SaveGiftCard(Response, myGC.myGiftCard)
     End Function
 
     Public Function SaveGiftCardTransaction(ByRef Response As String, myTrans As GiftCardTransaction) As Boolean
-        Return DirectCast(myCorpSClient, EPOSCorpSClient).SaveGiftCardTransaction(Response, myTrans.myGiftCardTransaction)
+        Return myCorpSClient.SaveGiftCardTransaction(Response, myTrans.myGiftCardTransaction)
     End Function
 
     Public Function SaveItem(ByRef Response As String, myItem As Item) As Boolean
-        Return DirectCast(myCorpSClient, EPOSCorpSClient).SaveItem(Response, myItem.myItem)
+        Return myCorpSClient.SaveItem(Response, myItem.myItem)
     End Function
 
     Public Function Test(ByRef Response As String) As Boolean
-        Return DirectCast(myCorpSClient, EPOSCorpSClient).Test(Response)
+        Return myCorpSClient.Test(Response)
     End Function
 
 End Class

@@ -103,7 +103,7 @@ namespace FenvoTia
                 DateTime schedDay = StartDate.Date;
                 // Counts whole days between the two dates, so the end day is excluded: 3 March to
                 // 5 March gives 2 days, 3 and 4 March. Equal dates give 0 and no slots.
-                int daysToProcess = (int)(EndDate.Date - StartDate.Date).Days;
+                int daysToProcess = (EndDate.Date - StartDate.Date).Days;
                 for (int i = 1; i <= daysToProcess; i++)
                 {
                     // Days whose hours fail to parse return null and get no slots, so resources

@@ -150,7 +150,7 @@ namespace FenvoTia
 
         private void Bw1_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
-            txtPageNumber.Text = ((int)(thisItemFilter.StartRecord / PageSize) + 1).ToString();
+            txtPageNumber.Text = (thisItemFilter.StartRecord / PageSize + 1).ToString();
             label2.Text = "of " + Math.Ceiling((decimal)RecordCount / (decimal)PageSize);
 
             iw.Clear();
@@ -196,7 +196,7 @@ namespace FenvoTia
             {
                 if (!e.Cancelled)
                 {
-                    txtPageNumber.Text = ((int)(thisItemFilter.StartRecord / PageSize) + 1).ToString();
+                    txtPageNumber.Text = (thisItemFilter.StartRecord / PageSize + 1).ToString();
                     label2.Text = "of " + Math.Ceiling((decimal)RecordCount / (decimal)PageSize);
                     dgvInventory.DataSource = iw;
                     initializeGrid();
@@ -628,7 +628,7 @@ namespace FenvoTia
                             iw.Add(t);
                         });
 
-                        txtPageNumber.Text = ((int)(thisItemFilter.StartRecord / PageSize) + 1).ToString();
+                        txtPageNumber.Text = (thisItemFilter.StartRecord / PageSize + 1).ToString();
                         label2.Text = "of " + Math.Ceiling((decimal)RecordCount / (decimal)PageSize);
                     }
                     catch { }
@@ -660,7 +660,7 @@ namespace FenvoTia
                             iw.Add(t);
                         });
 
-                        txtPageNumber.Text = ((int)(thisItemFilter.StartRecord / PageSize) + 1).ToString();
+                        txtPageNumber.Text = (thisItemFilter.StartRecord / PageSize + 1).ToString();
                         label2.Text = "of " + Math.Ceiling((decimal)RecordCount / (decimal)PageSize);
                     }
                     catch { }

@@ -70,17 +70,17 @@ namespace StoreClasses
                 this.InvoiceID = invoiceTotals.Invoice_Number;
                 this.CustomerID = invoiceTotals.CustNum;
                 this.EmployeeID = invoiceTotals.Cashier_ID;
-                this.AccountAmount = (decimal)invoiceTotals.OA_Amount;
+                this.AccountAmount = invoiceTotals.OA_Amount;
                 this.AccountBalanceDue = invoiceTotals.Acct_Balance_Due;
                 this.AmountPaid = invoiceTotals.Amt_Tendered;
-                this.CashAmount = (decimal)invoiceTotals.CA_Amount;
+                this.CashAmount = invoiceTotals.CA_Amount;
                 this.Change = invoiceTotals.Amt_Change;
-                this.CheckAmount = (decimal)invoiceTotals.CH_Amount;
+                this.CheckAmount = invoiceTotals.CH_Amount;
                 this.CheckNumber = invoiceTotals.CheckNum;
                 this.Cost = invoiceTotals.Total_Cost;
-                this.CreditAmount = (decimal)invoiceTotals.CC_Amount;
+                this.CreditAmount = invoiceTotals.CC_Amount;
                 this.Discount = invoiceTotals.Discount;
-                this.GiftAmount = (decimal)invoiceTotals.GC_Amount;
+                this.GiftAmount = invoiceTotals.GC_Amount;
                 this.GrandTotal = invoiceTotals.Grand_Total;
                 this.HasInvoiceNotes = invoiceTotals.InvoiceNotesUsed;
                 // A null in the database becomes 0 here and below, so an unset amount cannot be
@@ -89,14 +89,14 @@ namespace StoreClasses
                 this.OldBalance = (invoiceTotals.Old_Balance ?? 0);
                 // Stores the long tender name, not the abbreviation held in the row.
                 this.PaymentMethod = InvoiceManagement.ConvertAbbrToLongTender(invoiceTotals.Payment_Method);
-                this.PrepayAmount = (decimal)invoiceTotals.PP_Amount;
-                this.PromosApplied = (bool)invoiceTotals.PromotionsApplied;
+                this.PrepayAmount = invoiceTotals.PP_Amount;
+                this.PromosApplied = invoiceTotals.PromotionsApplied;
                 this.SalesPerson = invoiceTotals.Salesperson;
                 this.StationID = invoiceTotals.Station_ID;
                 this.Status = invoiceTotals.Status;
                 this.SubTotal = invoiceTotals.Total_Price;
-                this.TaxedSales = (decimal)invoiceTotals.Taxed_Sales;
-                this.TaxExemptSales = (decimal)invoiceTotals.Tax_Exempt_Sales;
+                this.TaxedSales = invoiceTotals.Taxed_Sales;
+                this.TaxExemptSales = invoiceTotals.Tax_Exempt_Sales;
                 this.TotalTax1 = invoiceTotals.Total_Tax1;
                 this.TotalTax2 = invoiceTotals.Total_Tax2;
                 this.TotalTax3 = invoiceTotals.Total_Tax3;

@@ -420,11 +420,11 @@ namespace StoreClasses
                         // New and used stock are judged separately, and OutOfStock treats zero and
                         // negative counts alike.
                         case ItemFilter.StockLevel.AnyStockLevel: break; //No extra query
-                        case ItemFilter.StockLevel.InStockBoth: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0 && z.Used_In_Stock > (int)0); break;
-                        case ItemFilter.StockLevel.InStockEither: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0 || z.Used_In_Stock > (int)0); break;
+                        case ItemFilter.StockLevel.InStockBoth: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0 && z.Used_In_Stock > 0); break;
+                        case ItemFilter.StockLevel.InStockEither: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0 || z.Used_In_Stock > 0); break;
                         case ItemFilter.StockLevel.InStockNew: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0); break;
-                        case ItemFilter.StockLevel.InStockUsed: ExistingItems = ExistingItems.Where(z => z.Used_In_Stock > (int)0); break;
-                        case ItemFilter.StockLevel.OutOfStock: ExistingItems = ExistingItems.Where(z => z.In_Stock <= 0 && z.Used_In_Stock <= (int)0); break;
+                        case ItemFilter.StockLevel.InStockUsed: ExistingItems = ExistingItems.Where(z => z.Used_In_Stock > 0); break;
+                        case ItemFilter.StockLevel.OutOfStock: ExistingItems = ExistingItems.Where(z => z.In_Stock <= 0 && z.Used_In_Stock <= 0); break;
                     }
                 }
 
@@ -619,11 +619,11 @@ namespace StoreClasses
                     switch (filter.stocklevel)
                     {
                         case ItemFilter.StockLevel.AnyStockLevel: break; //No extra query
-                        case ItemFilter.StockLevel.InStockBoth: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0 && z.Used_In_Stock > (int)0); break;
-                        case ItemFilter.StockLevel.InStockEither: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0 || z.Used_In_Stock > (int)0); break;
+                        case ItemFilter.StockLevel.InStockBoth: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0 && z.Used_In_Stock > 0); break;
+                        case ItemFilter.StockLevel.InStockEither: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0 || z.Used_In_Stock > 0); break;
                         case ItemFilter.StockLevel.InStockNew: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0); break;
-                        case ItemFilter.StockLevel.InStockUsed: ExistingItems = ExistingItems.Where(z => z.Used_In_Stock > (int)0); break;
-                        case ItemFilter.StockLevel.OutOfStock: ExistingItems = ExistingItems.Where(z => z.In_Stock <= 0 && z.Used_In_Stock <= (int)0); break;
+                        case ItemFilter.StockLevel.InStockUsed: ExistingItems = ExistingItems.Where(z => z.Used_In_Stock > 0); break;
+                        case ItemFilter.StockLevel.OutOfStock: ExistingItems = ExistingItems.Where(z => z.In_Stock <= 0 && z.Used_In_Stock <= 0); break;
                     }
                 }
 
@@ -912,11 +912,11 @@ namespace StoreClasses
                     switch (filter.stocklevel)
                     {
                         case ItemFilter.StockLevel.AnyStockLevel: break; //No extra query
-                        case ItemFilter.StockLevel.InStockBoth: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0 && z.Used_In_Stock > (int)0); break;
-                        case ItemFilter.StockLevel.InStockEither: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0 || z.Used_In_Stock > (int)0); break;
+                        case ItemFilter.StockLevel.InStockBoth: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0 && z.Used_In_Stock > 0); break;
+                        case ItemFilter.StockLevel.InStockEither: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0 || z.Used_In_Stock > 0); break;
                         case ItemFilter.StockLevel.InStockNew: ExistingItems = ExistingItems.Where(z => z.In_Stock > 0); break;
-                        case ItemFilter.StockLevel.InStockUsed: ExistingItems = ExistingItems.Where(z => z.Used_In_Stock > (int)0); break;
-                        case ItemFilter.StockLevel.OutOfStock: ExistingItems = ExistingItems.Where(z => z.In_Stock <= 0 && z.Used_In_Stock <= (int)0); break;
+                        case ItemFilter.StockLevel.InStockUsed: ExistingItems = ExistingItems.Where(z => z.Used_In_Stock > 0); break;
+                        case ItemFilter.StockLevel.OutOfStock: ExistingItems = ExistingItems.Where(z => z.In_Stock <= 0 && z.Used_In_Stock <= 0); break;
                     }
                 }
 

@@ -382,7 +382,7 @@ Public Class garlerex
             If ShiftEnd > EndDate Then ShiftEnd = EndDate
             Dim Minutes As Integer = Math.Abs(DateAndTime.DateDiff(DateInterval.Minute, ShiftStart, ShiftEnd))
             If MinuteTotals.Exists(Function(x) x.CashierID.ToUpper = dr("cashier_id").ToString.ToUpper) Then
-                MinuteTotals.First(Function(x) x.CashierID.ToUpper = dr("cashier_id").ToString.ToUpper).Minutes += CInt(Minutes)
+                MinuteTotals.First(Function(x) x.CashierID.ToUpper = dr("cashier_id").ToString.ToUpper).Minutes += Minutes
             Else
                 Dim MT As New MinutesTotals
                 MT.CashierID = dr("cashier_id").ToString
