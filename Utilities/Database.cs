@@ -71,8 +71,7 @@ namespace Utilities
             {
                 string ConnectionString = "Persist Security Info=False;Integrated Security=True;Server=" + Server + ";Database=" + Database;
                 ConnectionString = ConnectionString + ";user id=" + UserName + ";Password=" + Password;
-                SqlConnection objConn = new SqlConnection(ConnectionString);
-                return objConn;
+                return new SqlConnection(ConnectionString);
             }
             catch
             {

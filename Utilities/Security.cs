@@ -80,8 +80,7 @@ namespace Utilities
         {
             try
             {
-                X509Certificate2 C = new X509Certificate2(FileName, Password);
-                return C;
+                return new X509Certificate2(FileName, Password);
             }
             catch { return null; }
         }

@@ -467,8 +467,7 @@ Public Class Superfiledb
 
     Public Function GetItemCategories() As DataSet
 
-        Dim ds As DataSet = DBUtility.GetDataset("Select Distinct Music_Cat_3 from Products", "Category", Conn)
-        Return ds
+        Return DBUtility.GetDataset("Select Distinct Music_Cat_3 from Products", "Category", Conn)
 
     End Function
 
