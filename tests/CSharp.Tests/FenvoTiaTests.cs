@@ -149,7 +149,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J1_LookupListsSearchesAndOffersItsMenu()
+        public void LookupListsSearchesAndOffersItsMenu()
         {
             Add(Item("J1F-1"), Item("J1F-2"));
             // The screen's background loads report back on this thread, as on the program's UI
@@ -176,7 +176,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J1_QuickSearchFromTheSecondPageFindsTheItem()
+        public void QuickSearchFromTheSecondPageFindsTheItem()
         {
             Add(Enumerable.Range(0, 51).Select(i => (object)Item("J1Q-" + i.ToString("00"))).ToArray());
             WindowsFormsSynchronizationContext.AutoInstall = false;
@@ -213,7 +213,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J2_CatalogueItemIsImportedThroughTheItemScreen()
+        public void CatalogueItemIsImportedThroughTheItemScreen()
         {
             BrePriceBook("J2F-1");
             ItemWrapper item = QuickImportUtility.QuickImportItemFromSpecificDB(cmm, "J2F-1", "BRE");
@@ -226,7 +226,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J3_NewVendorReturnIsSavedAndListed()
+        public void NewVendorReturnIsSavedAndListed()
         {
             Add(Item("J3F-1"), new Vendor { Vendor_Number = "J3V", Company = "Vendor J3" });
             var list = Shown(new frmVendorReturnList(ref cmm));
@@ -244,7 +244,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J4_CountsComeFromTheScreenAndTheTerminal()
+        public void CountsComeFromTheScreenAndTheTerminal()
         {
             Add(Item("J4F-1"), Item("0J4F-2"));
             var pi = new PhysicalInventory();
@@ -284,7 +284,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J4_FinalizeOpensTheDiscrepancyReportAndSetsTheCountedStock()
+        public void FinalizeOpensTheDiscrepancyReportAndSetsTheCountedStock()
         {
             var item = Item("J4G-1", stock: 5);
             item.Cat_ID = item.Dept_ID = "J4G";
@@ -326,7 +326,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J5_HistoryShowsSoldAndBought()
+        public void HistoryShowsSoldAndBought()
         {
             Add(Item("J5F-1"), new Inventory_In { ItemNum = "J5F-1", Quantity = 6, CostPer = 4, DateTime = DateTime.Now.AddDays(-100), Used = false });
             Sale(5001, "J5F-1", 2);
@@ -337,7 +337,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J6_J14_GiftCardHistoryIsShownInTheReport()
+        public void GiftCardHistoryIsShownInTheReport()
         {
             Add(new StoreClasses.Models.GiftCard { GiftCardID = "J6F-1", Balance = 30, CreatingStore = "1001", DateCreated = DateTime.Today });
             Assert.True(new GiftTransaction { GiftCardID = "J6F-1", TransactionDate = DateTime.Now, TransType = "SL", Amount = 30, EndBalance = 30, CashierID = "ADMIN", StationID = "1" }.SaveOrUpdate());
@@ -361,7 +361,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J7_AdjustmentChangesBalanceAndIsRecorded()
+        public void AdjustmentChangesBalanceAndIsRecorded()
         {
             Add(new StoreClasses.Models.GiftCard { GiftCardID = "J7F-1", Balance = 10, CreatingStore = "1001" });
             var f = Shown(new frmGiftCardBalanceAdjustment(new StoreClasses.GiftCard("J7F-1"), ref cmm));
@@ -374,7 +374,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J8_SelectedLinesBecomeTheReturnList()
+        public void SelectedLinesBecomeTheReturnList()
         {
             Add(Item("J8F-1"));
             Sale(8001, "J8F-1", 1);
@@ -387,7 +387,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J9_ScannedItemsMakeABundle()
+        public void ScannedItemsMakeABundle()
         {
             Add(Item("J9F-1", 5), Item("J9F-2", 7), new Department { Dept_ID = "J9D" }, new Category { Cat_ID = "J9C" });
             var f = Shown(new frmBundleEdit(ref cmm, new Bundle(), true));
@@ -409,7 +409,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J9_KitPickedInTheLookupIsEditedAndFinishedBundlesHandThePanelBack()
+        public void KitPickedInTheLookupIsEditedAndFinishedBundlesHandThePanelBack()
         {
             Add(Item("J9E-1", 5), new Department { Dept_ID = "J9ED" }, new Category { Cat_ID = "J9EC" });
             Assert.True(new Bundle { BundleItemID = "J9E-KIT", BundleItemName = "Kit", CategoryID = "J9EC", DepartmentID = "J9ED", Items = new List<BundleItem> { new BundleItem { ItemID = "J9E-1", Quantity = 1 } } }.SaveOrUpdate());
@@ -443,7 +443,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J10_ChosenCategoryIsTheInput()
+        public void ChosenCategoryIsTheInput()
         {
             Add(new Category { Cat_ID = "J10C", Description = "Cat J10" });
             var f = Shown(new frmCustomReportInput(ReportInputTypes.Category, cmm, false));
@@ -454,7 +454,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J11_DashboardBuildsTheCashiersWidgets()
+        public void DashboardBuildsTheCashiersWidgets()
         {
             cmm.DashboardWidgets = new List<WidgetTypes> { WidgetTypes.LastItemsSold, WidgetTypes.Messaging, WidgetTypes.Todo, WidgetTypes.TopItemsSold };
             var f = Shown(new frmDashboard(ref cmm));
@@ -463,7 +463,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J12_SalesChartHasTodaysNetSales()
+        public void SalesChartHasTodaysNetSales()
         {
             Add(Item("J12F-1"));
             Sale(12001, "J12F-1", 3);
@@ -474,7 +474,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J13_MessageIsSentToTheChosenEmployee()
+        public void MessageIsSentToTheChosenEmployee()
         {
             var box = Shown(new CommunicationBox(cmm));
             Click(box, "btnCompose");
@@ -485,7 +485,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J15_QuickImportAppliesTheStationsDefaults()
+        public void QuickImportAppliesTheStationsDefaults()
         {
             BrePriceBook("J15F-1");
             Add(new Department { Dept_ID = "J15D", Description = "Dept J15" });
@@ -502,7 +502,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J16_OverlappingAppointmentsOfOneResourceConflict()
+        public void OverlappingAppointmentsOfOneResourceConflict()
         {
             var res = new Scheduler.ScheduleResource("ADMIN", "Admin", Scheduler.ScheduleTypes.Employee);
             var nine = DateTime.Today.AddHours(9);
@@ -519,7 +519,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J17_CardSaleIsVoidedAndADebitReturnRefunds()
+        public void CardSaleIsVoidedAndADebitReturnRefunds()
         {
             var p = new Processor(new ProcessorSettings { ProcessingMethod = ProcessingMethods.DSIEMVX, MerchantID = "M1001", EMVDeviceType = "EMV_VX805", PDCXDeviceType = "EMV_VX805", DevicePort = 1, CreditServer1 = "localhost", GiftServer1 = "localhost", LaneID = "1" });
             Assert.True(p.ProcessTransaction(TransactionTypesNoVoid.CreditSale, 17001, 25M, false, false, "ADMIN", "101"));
@@ -537,7 +537,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J18_SettingsFileKeepsTheServer()
+        public void SettingsFileKeepsTheServer()
         {
             var s = new FenvoTia.StoreSettings();
             Assert.True(s.CreateFile("SERVER18\\FENVOTIA", "7597"));
@@ -560,7 +560,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J19_HelpersCentreTextAndTabulateLists()
+        public void HelpersCentreTextAndTabulateLists()
         {
             Assert.Equal("  abc   ", "abc".PadBoth(8));
             var table = new List<PurchaseReport> { new PurchaseReport { ID = "X", Quantity = 2 } }.ToDataTable();

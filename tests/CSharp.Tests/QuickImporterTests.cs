@@ -10,7 +10,7 @@ using Xunit;
 namespace CSharp.Tests
 {
     /// <summary>
-    /// J13, quick import as the back office's QuickImportUtility calls it: from the vendor
+    /// Quick import as the back office's QuickImportUtility calls it: from the vendor
     /// catalogue databases made by VendorClasses' scripts, and from the web sources, content@Ingram through
     /// CWS.CWS and Amazon through AmazonMWS.AmazonProducts, against their stand-ins (started by the
     /// test command; data folders INGRAM_CWS_DATA and AMAZON_MWS_DATA). No script of the project

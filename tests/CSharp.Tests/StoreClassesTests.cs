@@ -29,7 +29,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J1_ItemSavesAndLoadsIgnoringCase()
+        public void ItemSavesAndLoadsIgnoringCase()
         {
             var item = new ItemWrapper() { ItemID = "J1-A", ItemName = "Test item", NewPrice = 9.99M };
             Assert.True(item.SaveOrUpdate());
@@ -45,7 +45,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J2_ItemsAreSearchedCountedAndPaged()
+        public void ItemsAreSearchedCountedAndPaged()
         {
             Add(Item("J2-1", 5), Item("J2-2", 0), Item("J2-3", 1, null));
             var im = new ItemManagement();
@@ -67,7 +67,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J3_BundleIsSavedFetchedAndDeleted()
+        public void BundleIsSavedFetchedAndDeleted()
         {
             Add(Item("J3-A"), Item("J3-B"));
             var b = new Bundle { BundleItemID = "J3-KIT", BundleItemName = "Kit", OverridePrice = 12.5M, Items = new List<BundleItem> { new BundleItem { ItemID = "J3-A", Quantity = 2 }, new BundleItem { ItemID = "J3-B", Quantity = 1 } } };
@@ -86,7 +86,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J4_DepartmentsMerge()
+        public void DepartmentsMerge()
         {
             Assert.True(new DepartmentWrapper { DepartmentID = "J4OLD", Description = "Old" }.SaveOrUpdate());
             Assert.True(new DepartmentWrapper { DepartmentID = "J4NEW", Description = "New" }.SaveOrUpdate());
@@ -103,7 +103,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J5_EmployeeWithPermissionsAndLayouts()
+        public void EmployeeWithPermissionsAndLayouts()
         {
             var e = new EmployeeWrapper { EmployeeID = "J5", FirstName = "Ann", LastName = "Lee", Password = "pw", Active = true, ShowOnSchedule = true };
             e.PermissionList.Reports = true;
@@ -120,7 +120,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J6_MessagesAreSentReadAndDeleted()
+        public void MessagesAreSentReadAndDeleted()
         {
             var mm = new MessagingManagement(DatabasesFixture.Server);
             Assert.True(mm.SendMessage(new MessagingWrapper { EmployeeID = "J6", Sender = "ADMIN", Message = "hello", DateSent = DateTime.Now }));
@@ -133,7 +133,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J7_InvoiceVoidPutsStockBackAndReversesAccount()
+        public void InvoiceVoidPutsStockBackAndReversesAccount()
         {
             var item = Item("J7-I", 3);
             item.Used_In_Stock = 1;
@@ -158,7 +158,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J7_OldInvoicesCannotBeVoided()
+        public void OldInvoicesCannotBeVoided()
         {
             Add(new Invoice_Totals { Invoice_Number = 7002, DateTime = DateTime.Now.AddDays(-2), Status = "C" });
             string msg;
@@ -167,7 +167,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J7_VoidIsRefusedWhenAGiftCardWouldGoNegative()
+        public void VoidIsRefusedWhenAGiftCardWouldGoNegative()
         {
             Add(new Invoice_Totals { Invoice_Number = 7003, DateTime = DateTime.Now, Status = "C" });
             var card = new StoreClasses.GiftCard("J7-GC") { Balance = 5, DateCreated = DateTime.Now, OriginalInvoiceID = 7003 };
@@ -181,7 +181,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J8_OpenSpecialOrdersWithStock()
+        public void OpenSpecialOrdersWithStock()
         {
             Add(Item("J8-I", 2), new SpecialOrder { ItemNum = "J8-I", CustNum = "J8C", Status = "O", Quan = 1, DateTime = DateTime.Now, ScheduledFillDate = DateTime.Now, TotalPrice = 30, AmountPaid = 10 },
                 new SpecialOrder { ItemNum = "J8-I", CustNum = "J8C", Status = "C", Quan = 1, DateTime = DateTime.Now, ScheduledFillDate = DateTime.Now });
@@ -195,7 +195,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J9_PurchaseOrderQuantitiesAndDelete()
+        public void PurchaseOrderQuantitiesAndDelete()
         {
             Add(Item("J9-I"), new PO_Summary { PO_Number = 901, Vendor_Number = "V1", Status = "O", Total_Cost = 12 },
                 new PO_Details { PO_Number = 901, LineNum = 1, ItemNum = "J9-I", Quan_Ordered = 3, LastDateReceived = DateTime.Now },
@@ -210,7 +210,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J10_VendorReturnListedLoadedAndDeleted()
+        public void VendorReturnListedLoadedAndDeleted()
         {
             Add(Item("J10-I"), new Vendor { Vendor_Number = "J10V", Company = "Vendor Co" }, new Ret_Summary { Ret_Number = 1001, Vendor_Number = "J10V", Status = "O", Total_Cost = 8 },
                 new Ret_Details { Ret_Number = 1001, LineNum = 1, ItemNum = "J10-I", Quan_Returned = 2, CostPer = 4 },
@@ -249,7 +249,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J11_IngramOrderFileHasOneLineRecordPerItem()
+        public void IngramOrderFileHasOneLineRecordPerItem()
         {
             string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "j11-" + Guid.NewGuid().ToString("N")) + System.IO.Path.DirectorySeparatorChar;
             System.IO.Directory.CreateDirectory(dir);
@@ -268,7 +268,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J12_IngramAcknowledgementIsSavedWithItems()
+        public void IngramAcknowledgementIsSavedWithItems()
         {
             var ack = new IngramPOASummary(1201) { PONumber = 1201, POStatus = "AC", VendorMessage = "ok", StoreID = "1001" };
             ack.Items.Add(new IngramPOAItem { PONumber = 1201, LineItem = 1, ItemNum = "9780001", POAStatus = "IA", QuanOrdered = 2 });
@@ -279,7 +279,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J14_VendorCatalogueSearchPagesAndFlagsStock()
+        public void VendorCatalogueSearchPagesAndFlagsStock()
         {
             // A BRE price book made by VendorClasses' scripts, with three items.
             QuickImporterTests.CreateCatalogue("BRE", "createBRETables.sql", string.Concat(new[] { "J14-1", "J14-2", "J14-3" }.Select(upc =>
@@ -306,7 +306,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J15_StoreSettingsRoundTrip()
+        public void StoreSettingsRoundTrip()
         {
             var db = EntityUtility.getEntities();
             db.Database.ExecuteSqlCommand("delete from Setup_Expanded where Parameter = 'CostMarkup'");
@@ -326,7 +326,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J16_StationSettingsRoundTrip()
+        public void StationSettingsRoundTrip()
         {
             var s = new StationWrapper(DatabasesFixture.Server, "1");
             s.ReceiptPrinter = "Receipt1";
@@ -340,7 +340,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J17_RepairIsSavedWithItems()
+        public void RepairIsSavedWithItems()
         {
             Add(Item("J17-P"));
             var r = new StoreClasses.Repair { CustomerID = "101", Status = "E", Estimate = 40, DateInitiated = DateTime.Now, Description = "Screen", Items = new List<RepairItem> { new RepairItem { ItemID = "J17-P", ItemName = "Part", Price = 15, Quantity = 1 } } };
@@ -354,7 +354,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J18_StockReceiptIsStored()
+        public void StockReceiptIsStored()
         {
             var i = new InventoryInWrapper { ItemNum = "J18-I", Quantity = 4, CostPer = 2.5M, DateTimeOrdered = DateTime.Now, CashierID = "ADMIN" };
             Assert.True(i.SaveOrUpdate(DatabasesFixture.Server));
@@ -362,7 +362,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void J19_DiscountCardPromotionsAreTheActiveTypeD()
+        public void DiscountCardPromotionsAreTheActiveTypeD()
         {
             Func<string, bool, StoreClasses.Models.Promotion> promo = (type, active) => new StoreClasses.Models.Promotion { Type = type, Active = active, StartDate = DateTime.Today, EndDate = DateTime.Today };
             var d = promo("d", true);

@@ -7,7 +7,7 @@ Imports CrystalDecisions.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' The jobs of garlerex.garlerex (inventory 008 §2a, G1-G15) as the POS calls them, and the
+''' The jobs of garlerex.garlerex as the POS calls them, and the
 ''' scheduling screens, against the stand-ins the fixture starts.
 ''' </summary>
 <Collection("Garlerex")>
@@ -35,7 +35,7 @@ Public Class GarlerexTests
     End Function
 
     <Fact>
-    Public Sub G01_FtpUploadListDownloadAndDelete()
+    Public Sub FtpUploadListDownloadAndDelete()
         Dim Url As String = "ftp://127.0.0.1:" & GarlerexFixture.FtpPort & "/"
         Dim Local As String = Path.Combine(fx.Work, "export.txt")
         File.WriteAllText(Local, "ItemNum" & vbTab & "In Stock" & vbCrLf & "A1" & vbTab & "3")
@@ -52,7 +52,7 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G02_ImportInventorySpreadsheetLoadsTheChosenCsv()
+    Public Sub ImportInventorySpreadsheetLoadsTheChosenCsv()
         Dim Csv As String = Path.Combine(fx.Work, "count.csv")
         File.WriteAllText(Csv, "ItemID,NewQuantityActual,UsedQuantityActual" & vbCrLf & "SKU-1,4,1" & vbCrLf & ",," & vbCrLf & "SKU-2,0,2.5" & vbCrLf)
         Sql("insert into SpreadsheetImport (ItemID, NewQuantityActual) values ('OLD', 9)")
@@ -76,7 +76,7 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G03_LeadsOnlineReportSaleSubmitsTheTradeInTicketOrQueuesIt()
+    Public Sub LeadsOnlineReportSaleSubmitsTheTradeInTicketOrQueuesIt()
         Sql("insert into Customer (CustNum, First_Name, Last_Name, City, Since) values ('C-LO', 'Ann', 'Lee', 'Austin', '2020-01-01')")
         Sql("insert into Customer_Expanded (CustNum, IDNumber, Birthdate, HairColor) values ('C-LO', 'DL123', '1980-02-03', 'Brown')")
         Sql("insert into Inventory (ItemNum, ItemName, Cat_ID, Used_Cost, Used_Price) values ('CONSOLE', 'Game console', 'GAMES', 20, 60)")
@@ -109,7 +109,7 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G04_HoursWagesReportTotalsClockedTimeAndCutsShiftsAtThePeriod()
+    Public Sub HoursWagesReportTotalsClockedTimeAndCutsShiftsAtThePeriod()
         Sql("insert into Employee (Cashier_ID, FirstName, LastName) values ('HW1', 'Sam', 'Ray')")
         ' 08:00-16:00 starts exactly at the period's start; 20:00-23:00 the next day is cut at its end (21:00).
         Sql("insert into Schedule (Cashier_ID, StartDateTime, EndDateTime, Type, NumMinutes) values ('HW1', '2026-05-04 08:00:00', '2026-05-04 16:00:00', 'C', 480)")
@@ -123,7 +123,7 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G05_ExistsChecksAnswerOneZeroOrMinusOne()
+    Public Sub ExistsChecksAnswerOneZeroOrMinusOne()
         Assert.Equal(CInt(ExistsResult.Success), g.DBExists(Server, "ESC_V20"))
         Assert.Equal(CInt(ExistsResult.NotFound), g.DBExists(Server, "NoSuchDb"))
         Assert.Equal(CInt(ExistsResult.Success), g.TableExists(Server, "ESC_V20", "Schedule"))
@@ -134,7 +134,7 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G06_BackupTheNamedDatabaseAndAttachTheBackup()
+    Public Sub BackupTheNamedDatabaseAndAttachTheBackup()
         Utilities.Database.ExecuteSQL("create database GarlerexBak", Server, "master")
         Utilities.Database.ExecuteSQL("create table Notes (Note nvarchar(50))", Server, "GarlerexBak")
         Dim Folder As String = Path.Combine(fx.Work, "backup")
@@ -150,7 +150,7 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G07_MailIsSentOverTlsWithAttachmentsAndTheInventoryExport()
+    Public Sub MailIsSentOverTlsWithAttachmentsAndTheInventoryExport()
         Dim Mail As String = Path.Combine(fx.Work, "mail")
         Dim Note As String = Path.Combine(fx.Work, "note.txt")
         File.WriteAllText(Note, "end of day")
@@ -173,7 +173,7 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G08_ViewReportOpensTheViewerOnTheReportDatabaseAndSelection()
+    Public Sub ViewReportOpensTheViewerOnTheReportDatabaseAndSelection()
         g.ViewReport("/reports/BCItemList.rpt", Server, "EPOSCommerce", False, "sa", "pw", "{OrderItems.OrderID} = 5")
         Dim Viewer As Form = Application.OpenForms.OfType(Of garlerex.frmReportViewer).Single()
         Dim crViewer = GarlerexFixture.Find(Of CrystalReportViewer)(Viewer, "crViewer")
@@ -186,7 +186,7 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G09_ShowReportDisplayChartsDailySales()
+    Public Sub ShowReportDisplayChartsDailySales()
         Sql("insert into Invoice_Totals (Invoice_Number, DateTime, Status, Discount) values (7101, '2026-06-01 10:00:00', 'C', 0.1)")
         Sql("insert into Invoice_Itemized (Invoice_Number, LineNum, ItemNum, Quantity, PricePer) values (7101, 1, 'CONSOLE', 2, 50)")
         Dim Points As Double() = Nothing
@@ -203,7 +203,7 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G10_ShowLaborSchedulerOpensTheDayOverItsOpeningHours()
+    Public Sub ShowLaborSchedulerOpensTheDayOverItsOpeningHours()
         Sql("delete from Setup_Expanded where Parameter in ('HoursStartWed', 'HoursCloseWed')")
         Sql("insert into Setup_Expanded values ('1001', 'HoursStartWed', '9:00 AM'), ('1001', 'HoursCloseWed', '6:00 PM')")
         Dim AxisFrom As Double = 0
@@ -225,13 +225,13 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G11_RawPrintSendsTheBytesAsOneJob()
+    Public Sub RawPrintSendsTheBytesAsOneJob()
         g.RawPrint("^XA^FDSKU-1^FS^XZ" & Chr(27) & "d", "LABELS")
         Assert.Equal("^XA^FDSKU-1^FS^XZ" & Chr(27) & "d", File.ReadAllText(Path.Combine(fx.Work, "printers", "LABELS", "job1.prn")))
     End Sub
 
     <Fact>
-    Public Sub G12_LogEventWritesAnInformationEntryToTheNamedLog()
+    Public Sub LogEventWritesAnInformationEntryToTheNamedLog()
         g.LogEvent("GarlerexTests", "Application", "Till closed", ".", 77, 2)
         Dim Entry As EventLogEntry = New EventLog("Application", ".").Entries.Cast(Of EventLogEntry).Last(Function(x) x.Source = "GarlerexTests")
         Assert.Equal("Till closed", Entry.Message)
@@ -240,7 +240,7 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G13_SaltedHashVerifiesOnlyItsPassword()
+    Public Sub SaltedHashVerifiesOnlyItsPassword()
         Dim SH As String = g.CreateSaltedHash("open sesame")
         Assert.Equal(g.Salt & g.Hash, SH)
         Assert.Equal(24, g.Salt.Length)
@@ -250,7 +250,7 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G14_EncryptedStringsDecryptAndDamagedOnesGiveError()
+    Public Sub EncryptedStringsDecryptAndDamagedOnesGiveError()
         Dim Secret As String = g.e("card 4111-1111")
         Assert.NotEqual(Secret, g.e("card 4111-1111"))
         Assert.Equal("card 4111-1111", g.d(Secret))
@@ -258,7 +258,7 @@ Public Class GarlerexTests
     End Sub
 
     <Fact>
-    Public Sub G15_ParseTakesAnElementsTextAndDocumentsDirectoryIsPersonal()
+    Public Sub ParseTakesAnElementsTextAndDocumentsDirectoryIsPersonal()
         Assert.Equal("Approved", g.Parse("<Response><Status>Approved</Status></Response>", "Status"))
         Assert.Equal("", g.Parse("<Response><Status>Approved</Status></Response>", "Code"))
         Assert.Equal("", g.Parse("", "Status"))
