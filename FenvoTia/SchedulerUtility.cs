@@ -215,7 +215,7 @@ namespace FenvoTia
             // since the number of concurrent bookings can only rise at one of those times.
             foreach (DateTime c in ExistingAppointments.Select(z => z.StartDate > NewAppointment.StartDate ? z.StartDate : NewAppointment.StartDate).ToList())
             {
-                var result = ExistingAppointments.Count(z => z.StartDate <= c && z.EndDate > c);
+                var result = AppointmentCountAtTime(c, ExistingAppointments);
                 if ((result + 1) > cnt)
                 {
                     cnt = result + 1;
@@ -226,9 +226,9 @@ namespace FenvoTia
 
         public static int AppointmentCountAtTime(DateTime Check, List<SC.Appointment> Appointments)
         {
-            // Both ends are inclusive, so a booking ending exactly at the sample time still
-            // counts.
-            return Appointments.Count(z => z.StartDate <= Check && z.EndDate >= Check);
+            // The end is exclusive, so a booking ending exactly at the time does not count, as
+            // in Conflicts.
+            return Appointments.Count(z => z.StartDate <= Check && z.EndDate > Check);
         }
 
         public static bool Conflicts(SC.Appointment a, SC.Appointment b)
