@@ -41,9 +41,11 @@ Public Class EnterpriseSettings
 
         If SettingsExist() Then
             'Load the data from the settings file into this object
-            Dim SettingsFile = New StreamReader(SettingsFileName)
-            Dim myXmlRoot = Xml.Linq.XElement.Load(SettingsFile)
-            SettingsFile.Close()
+            Dim myXmlRoot As Xml.Linq.XElement
+            Using SettingsFile = New StreamReader(SettingsFileName)
+                myXmlRoot = Xml.Linq.XElement.Load(SettingsFile)
+                SettingsFile.Close()
+            End Using
             ' Each loaded value replaces its default even when the element is absent. A file
             ' without CorpPort therefore gives "" rather than 7597.
             CorpServerIP = GetElement(myXmlRoot, "CorpServerIP")
@@ -110,9 +112,10 @@ Public Class EnterpriseSettings
                                         New Xml.Linq.XElement("SC", SC)))
 
             ' False means the whole file is overwritten, not appended to.
-            Dim SettingsFile As StreamWriter = New StreamWriter(SettingsFileName, False)
-            SettingsFile.Write(SettingsXML.ToString)
-            SettingsFile.Close()
+            Using SettingsFile As StreamWriter = New StreamWriter(SettingsFileName, False)
+                SettingsFile.Write(SettingsXML.ToString)
+                SettingsFile.Close()
+            End Using
             Return True
         Catch ex As Exception
             Return False
