@@ -127,9 +127,9 @@ Public Class frmDailySchedule
                 dtpEndTime.Value = FirstGrid.SelectedRows(0).Cells("EndTime").Value
                 cboCashiers.SelectedItem = FirstGrid.SelectedRows(0).Cells("ID").Value.ToString
             Else
-                ' Dates are built from the label text set in Load, in MM/dd/yyyy form.
-                dtpStartTime.Value = lblDateToView.Text & " " & ViewStartTime
-                dtpEndTime.Value = lblDateToView.Text & " " & ViewEndTime
+                ' Dates are built from DateToView and the view start and end times of day.
+                dtpStartTime.Value = DateToView.Date.Add(CDate(ViewStartTime).TimeOfDay)
+                dtpEndTime.Value = DateToView.Date.Add(CDate(ViewEndTime).TimeOfDay)
                 cboCashiers.SelectedItem = "01"
             End If
         Else
