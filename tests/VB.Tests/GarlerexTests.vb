@@ -188,8 +188,10 @@ Public Class GarlerexTests
     <Fact>
     Public Sub ShowReportDisplayChartsDailySales()
         Sql("insert into Invoice_Totals (Invoice_Number, DateTime, Status, Discount) values (7101, '2026-06-01 10:00:00', 'C', 0.1)")
+        Sql("update Invoice_Totals set CustNum = 'RV1' where Invoice_Number = 7101")
         Sql("insert into Invoice_Itemized (Invoice_Number, LineNum, ItemNum, Quantity, PricePer) values (7101, 1, 'CONSOLE', 2, 50)")
         Dim Points As Double() = Nothing
+        Dim Visits As Double() = Nothing
         GarlerexFixture.WithWindows(Sub() g.ShowReportDisplay(Server, "esc_v20", True, "", ""),
             Sub(f)
                 If Points IsNot Nothing Then Exit Sub
@@ -197,9 +199,16 @@ Public Class GarlerexTests
                 GarlerexFixture.Find(Of DateTimePicker)(f, "dtpEnd").Value = #6/2/2026#
                 GarlerexFixture.Find(Of Button)(f, "btnDisplay").PerformClick()
                 Points = GarlerexFixture.Find(Of Chart)(f, "chtDisplay").Series(0).Points.Select(Function(p) p.YValues(0)).ToArray()
+                ' Visits count whole days, whatever time of day the pickers hold.
+                GarlerexFixture.Find(Of ComboBox)(f, "cboDisplay").SelectedItem = "Customer Visits (Top 50)"
+                GarlerexFixture.Find(Of DateTimePicker)(f, "dtpStart").Value = #6/1/2026 11:00:00 AM#
+                GarlerexFixture.Find(Of DateTimePicker)(f, "dtpEnd").Value = #6/1/2026 9:00:00 AM#
+                GarlerexFixture.Find(Of Button)(f, "btnDisplay").PerformClick()
+                Visits = GarlerexFixture.Find(Of Chart)(f, "chtDisplay").Series(0).Points.Select(Function(p) p.YValues(0)).ToArray()
                 f.Close()
             End Sub)
         Assert.Equal({90.0}, Points)
+        Assert.Equal({1.0}, Visits)
     End Sub
 
     <Fact>
