@@ -68,6 +68,7 @@ Partial Class frmSchedulerOptions
         '
         'btnCancel
         '
+        Me.btnCancel.CausesValidation = False
         Me.btnCancel.Location = New System.Drawing.Point(225, 284)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(111, 41)

@@ -14,6 +14,7 @@ Public Class frmSchedulerOptions
         ' full date also passes here.
         If IsDate(sender.Text) = False Then
             MsgBox("Please enter a valid time", , "Invalid Time")
+            e.Cancel = True
             sender.Select()
         End If
     End Sub
@@ -59,6 +60,12 @@ Public Class frmSchedulerOptions
 
             End Select
         Next
+    End Sub
+
+    Private Sub frmSchedulerOptions_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        ' An hour box that fails validation keeps the focus, but Cancel and the close box still
+        ' close the form without saving.
+        e.Cancel = False
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
