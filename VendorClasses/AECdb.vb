@@ -53,7 +53,7 @@ Public Class AECdb
         End If
 
         'create temp table in AEC database
-        DBClasses.DBUtility.ExecuteNonQuery(New StreamReader(AppPath & "\createAECTempTable.sql").ReadToEnd, Conn, 600)
+        DBClasses.DBUtility.ExecuteNonQuery(File.ReadAllText(AppPath & "\createAECTempTable.sql"), Conn, 600)
 
         'Below some files had too long of a text field in the txt file, so if truncated it was shift & would not import correctly w/o schema.ini file
         'the schema.ini file just has to be in the folder with the txt file, will force any field possibly over 255 to be text
@@ -123,6 +123,10 @@ Public Class AECdb
                 If newDR.IsNull("SKU") Then
                     newDR("SKU") = ""
                 End If
+                Try
+                    objData.Table.Rows.Add(newDR)
+                Catch ex2 As Exception
+                End Try
             End Try
             I += 1
         Next
@@ -140,14 +144,17 @@ Public Class AECdb
             DBUtility.ExecuteNonQuery("Update productsupdate set upc = AEC.DBO.fnGetEAN13 (UPC) where len(UPC) = 12", Conn, 600)
             DBUtility.ExecuteNonQuery("Update productsupdate set upc = AEC.DBO.fnGetUPC (UPC) where len(UPC) = 11", Conn, 600)
             'delete the products that are being replaced by the update, then merge the update in
-            DBUtility.ExecuteNonQuery("delete from AEC.DBO.PRODUCTS where UPC in (select upc from AEC.DBO.PRODUCTSUPDATE)", Conn, 600)
             ' Rows flagged 'D' have already removed their UPC from Products in the previous step,
             ' so deleting them here turns them into deletions instead of being inserted again.
-            DBUtility.ExecuteNonQuery("delete from AEC.DBO.PRODUCTSUPDATE where InfoField = 'D'", Conn, 600)
             ' Insert ... select * copies by column position, so ProductsUpdate must match the
             ' Products column layout; Infofield exists only in the update table.
-            DBUtility.ExecuteNonQuery("Alter Table AEC.DBO.PRODUCTSUPDATE drop column Infofield", Conn, 600)
-            DBUtility.ExecuteNonQuery("Insert into AEC.DBO.PRODUCTS select * from AEC.DBO.PRODUCTSUPDATE", Conn, 600)
+            ' The merge is one transaction, so a failed insert leaves PRODUCTS as it was. The insert
+            ' goes through EXEC, so it is compiled only after Infofield is dropped.
+            DBUtility.ExecuteNonQuery("SET XACT_ABORT ON; BEGIN TRANSACTION; " &
+                "delete from AEC.DBO.PRODUCTS where UPC in (select upc from AEC.DBO.PRODUCTSUPDATE); " &
+                "delete from AEC.DBO.PRODUCTSUPDATE where InfoField = 'D'; " &
+                "Alter Table AEC.DBO.PRODUCTSUPDATE drop column Infofield; " &
+                "EXEC('Insert into AEC.DBO.PRODUCTS select * from AEC.DBO.PRODUCTSUPDATE'); COMMIT TRANSACTION", Conn, 600)
             DBUtility.ExecuteNonQuery("Drop table AEC.DBO.PRODUCTSUPDATE", Conn, 600)
         Catch ex As Exception
             MsgBox(My.Resources.DBMResources.rsVPDErrorUpdatingDatabase, MsgBoxStyle.OkOnly + MsgBoxStyle.DefaultButton1, "FenvoTia")
@@ -173,14 +180,14 @@ Public Class AECdb
         End If
         ' This runs on the master connection because AEC does not exist yet. <Datadir> is replaced
         ' with the instance's data directory.
-        DBUtility.ExecuteNonQuery(New StreamReader(AppPath & "\createAECDatabase.sql").ReadToEnd.Replace("<Datadir>", New Server(ServerName).InstallDataDirectory), ConnMaster)
+        DBUtility.ExecuteNonQuery(File.ReadAllText(AppPath & "\createAECDatabase.sql").Replace("<Datadir>", New Server(ServerName).InstallDataDirectory), ConnMaster)
 
         'create AEC tables in AEC database
-        DBUtility.ExecuteNonQuery(New StreamReader(AppPath & "\createAECtables.sql").ReadToEnd, Conn, 600)
+        DBUtility.ExecuteNonQuery(File.ReadAllText(AppPath & "\createAECtables.sql"), Conn, 600)
 
         'create AEC function in AEC database used to convert UPC to EAN13
-        DBUtility.ExecuteNonQuery(New StreamReader(AppPath & "\createAECFunction1.sql").ReadToEnd, Conn, 600)
-        DBUtility.ExecuteNonQuery(New StreamReader(AppPath & "\createAECFunction2.sql").ReadToEnd, Conn, 600)
+        DBUtility.ExecuteNonQuery(File.ReadAllText(AppPath & "\createAECFunction1.sql"), Conn, 600)
+        DBUtility.ExecuteNonQuery(File.ReadAllText(AppPath & "\createAECFunction2.sql"), Conn, 600)
 
         'Below some files had too long of a text field in the txt file, so if truncated it was shift & would not import correctly w/o schema.ini file
         'the schema.ini file just has to be in the folder with the txt file, will force any field possibly over 255 to be text
@@ -247,6 +254,10 @@ Public Class AECdb
                     If newDR.IsNull("SKU") Then
                         newDR("SKU") = ""
                     End If
+                    Try
+                        objData.Table.Rows.Add(newDR)
+                    Catch ex2 As Exception
+                    End Try
                 End Try
                 I += 1
             Next
