@@ -51,7 +51,7 @@ Public Class IngEntdb
             End Try
         End If
 
-        DBClasses.DBUtility.ExecuteNonQuery((New StreamReader(AppPath & "\createIngEntTempTable.sql")).ReadToEnd(), Conn, 600)
+        DBClasses.DBUtility.ExecuteNonQuery(File.ReadAllText(AppPath & "\createIngEntTempTable.sql"), Conn, 600)
 
         'read in file from cd into table in database
         Dim ConnText As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DownloadedPath & ";Extended Properties='text;FMT=Delimited;HDR=Yes'"
@@ -138,6 +138,12 @@ Public Class IngEntdb
                 If drNew.IsNull("SKU") Then
                     drNew("SKU") = ""
                 End If
+                Try
+                    RecalledItems.Table.Rows.Add(drNew)
+                Catch ex2 As Exception
+                    MsgBox(My.Resources.DBMResources.rsVPDErrorUpdatingDatabase, vbOKOnly, "FenvoTia")
+                    Return (False)
+                End Try
             End Try
             i = i + 1
         Next
@@ -154,8 +160,8 @@ Public Class IngEntdb
             ' Merge step: every SKU in the staging table first removes its existing row, so a
             ' re-sent item replaces its old version rather than duplicating it. The insert uses
             ' select *, so both tables must keep the same column order.
-            DBClasses.DBUtility.ExecuteNonQuery("Delete from ingent.dbo.products where sku in (select sku from ingent.dbo.productsupdate)", Conn, 600)
-            DBClasses.DBUtility.ExecuteNonQuery("Insert into IngEnt.DBO.PRODUCTS select * from IngEnt.DBO.PRODUCTSUPDATE", Conn, 600)
+            DBClasses.DBUtility.ExecuteNonQuery("SET XACT_ABORT ON; BEGIN TRANSACTION; Delete from ingent.dbo.products where sku in (select sku from ingent.dbo.productsupdate); " &
+                "Insert into IngEnt.DBO.PRODUCTS select * from IngEnt.DBO.PRODUCTSUPDATE; COMMIT TRANSACTION", Conn, 600)
             ' The staging table is dropped only after a successful merge. A leftover table is
             ' dropped at the start of the next run.
             DBClasses.DBUtility.ExecuteNonQuery("Drop table IngEnt.DBO.PRODUCTSUPDATE", Conn, 600)
@@ -181,8 +187,8 @@ Public Class IngEntdb
             DBClasses.DBUtility.ExecuteNonQuery("Drop Database IngEnt", ConnMaster, 60)
         End If
         'create empty databases to house the new data
-        DBClasses.DBUtility.ExecuteNonQuery((New StreamReader(AppPath & "\createIngEntDatabase.sql")).ReadToEnd().Replace("<Datadir>", (New Server(ServerName)).InstallDataDirectory), ConnMaster)
-        DBClasses.DBUtility.ExecuteNonQuery((New StreamReader(AppPath & "\createIngEnttables.sql")).ReadToEnd(), Conn, 600)
+        DBClasses.DBUtility.ExecuteNonQuery(File.ReadAllText(AppPath & "\createIngEntDatabase.sql").Replace("<Datadir>", (New Server(ServerName)).InstallDataDirectory), ConnMaster)
+        DBClasses.DBUtility.ExecuteNonQuery(File.ReadAllText(AppPath & "\createIngEnttables.sql"), Conn, 600)
 
         RaiseEvent StatusChanged("Transferring items from text file to database...")
 
@@ -260,6 +266,12 @@ Public Class IngEntdb
                 If drNew.IsNull("SKU") Then
                     drNew("SKU") = ""
                 End If
+                Try
+                    RecalledItems.Table.Rows.Add(drNew)
+                Catch ex2 As Exception
+                    MsgBox(My.Resources.DBMResources.rsVPDErrorUpdatingDatabase, vbOKOnly, "FenvoTia")
+                    Return (False)
+                End Try
             End Try
             i = i + 1
         Next

@@ -22,7 +22,7 @@ sealed partial class Session
     readonly Dictionary<string, string> varTypes = new(StringComparer.OrdinalIgnoreCase);
     readonly HashSet<string> attached = new(StringComparer.OrdinalIgnoreCase);
     Dictionary<string, SqlT> colTypes;
-    bool inTran, noCount, fmtOnly, browse, rpc, hadError;
+    bool inTran, noCount, fmtOnly, browse, rpc, hadError, xactAbort, aborted;
     long tranId, rowCount; object lastId = DBNull.Value;
     readonly Rewriter rw;
 
@@ -216,7 +216,7 @@ sealed partial class Session
     // ---------------- requests ----------------
     void Batch(string sql, bool isRpc)
     {
-        rpc = isRpc; hadError = false; Trace("batch", sql);
+        rpc = isRpc; hadError = false; aborted = false; Trace("batch", sql);
         try
         {
             foreach (var s in Parser.Parse(Lexer.Lex(sql))) if (!Run(s)) break;
@@ -258,7 +258,7 @@ sealed partial class Session
         rpc = true;
         do
         {
-            hadError = false;
+            hadError = false; aborted = false;
             try
             {
                 int nameLen = inp.U16(); string proc = nameLen == 0xFFFF ? "#" + inp.U16() : inp.Uni(nameLen);
@@ -300,7 +300,7 @@ sealed partial class Session
 
     void Tm(TdsIn inp)
     {
-        rpc = false; hadError = false;
+        rpc = false; hadError = false; aborted = false;
         try
         {
             int req = inp.U16();
@@ -340,6 +340,7 @@ sealed partial class Session
     /// <summary>Runs a statement; false stops the batch (RETURN).</summary>
     bool Run(Stmt s)
     {
+        if (aborted) return false;
         if (s.Block != null) { foreach (var b in s.Block) if (!Run(b)) return false; return true; }
         if (s.Cond != null)
         {
@@ -354,7 +355,9 @@ sealed partial class Session
         {
             Error(e);
             o.Done(DoneTok, 0x02 | 0x01, 0, 0);
-            return true;
+            // SET XACT_ABORT ON: an error rolls the open transaction back and ends the batch.
+            if (xactAbort && inTran) { Rollback(); aborted = true; }
+            return !aborted;
         }
     }
     byte DoneTok => rpc ? (byte)0xFF : (byte)0xFD;
@@ -489,6 +492,7 @@ sealed partial class Session
         if (opt == "NOCOUNT") noCount = on;
         else if (opt == "FMTONLY") fmtOnly = on;
         else if (opt == "NO_BROWSETABLE") browse = on;
+        else if (opt == "XACT_ABORT") xactAbort = on;
     }
 
     void Declare(List<Tok> t)
