@@ -60,6 +60,7 @@ Public Class Superfiledb
 
         sr = New StreamReader(AppPath & "\createSuperfileTempTable.sql")
         srString = sr.ReadToEnd
+        sr.Close()
         DBUtility.ExecuteNonQuery(srString, Conn, 600)
 
         Dim sConString As String
@@ -157,6 +158,10 @@ Public Class Superfiledb
             Catch ex As Exception
                 If newrow.IsNull("UPC") Then newrow("UPC") = ""
                 If newrow.IsNull("SKU") Then newrow("SKU") = ""
+                Try
+                    dcText.Table.Rows.Add(newrow)
+                Catch
+                End Try
             End Try
             ind = ind + 1
         Next
@@ -179,10 +184,13 @@ Public Class Superfiledb
             ' This order matters. Rows flagged 'D' must first delete their match from PRODUCTS,
             ' and only then be removed. InfoField must be dropped before the insert, because
             ' SELECT * has to match the PRODUCTS columns.
-            DBUtility.ExecuteNonQuery("delete from Superfile.DBO.PRODUCTS where UPC in (select upc from Superfile.DBO.PRODUCTSUPDATE)", Conn, 600)
-            DBUtility.ExecuteNonQuery("delete from Superfile.DBO.PRODUCTSUPDATE where InfoField = 'D'", Conn, 600)
-            DBUtility.ExecuteNonQuery("Alter Table Superfile.DBO.PRODUCTSUPDATE drop column Infofield", Conn, 600)
-            DBUtility.ExecuteNonQuery("Insert into Superfile.DBO.PRODUCTS select * from Superfile.DBO.PRODUCTSUPDATE", Conn, 600)
+            ' The merge is one transaction, so a failed insert leaves PRODUCTS as it was. The insert
+            ' goes through EXEC, so it is compiled only after Infofield is dropped.
+            DBUtility.ExecuteNonQuery("SET XACT_ABORT ON; BEGIN TRANSACTION; " &
+                "delete from Superfile.DBO.PRODUCTS where UPC in (select upc from Superfile.DBO.PRODUCTSUPDATE); " &
+                "delete from Superfile.DBO.PRODUCTSUPDATE where InfoField = 'D'; " &
+                "Alter Table Superfile.DBO.PRODUCTSUPDATE drop column Infofield; " &
+                "EXEC('Insert into Superfile.DBO.PRODUCTS select * from Superfile.DBO.PRODUCTSUPDATE'); COMMIT TRANSACTION", Conn, 600)
             DBUtility.ExecuteNonQuery("Drop table Superfile.DBO.PRODUCTSUPDATE", Conn, 600)
         Catch ex As Exception
             MsgBox(My.Resources.DBMResources.rsVPDErrorUpdatingDatabase)
@@ -212,6 +220,7 @@ Public Class Superfiledb
 
         Dim sr As StreamReader = New StreamReader(AppPath & "\createSuperfileDatabase.sql")
         Dim srString As String = sr.ReadToEnd
+        sr.Close()
         ' The create script holds a <Datadir> token, which is replaced with the server's own data
         ' directory.
         srString = srString.Replace("<Datadir>", serv.InstallDataDirectory)
@@ -219,16 +228,19 @@ Public Class Superfiledb
 
         sr = New StreamReader(AppPath & "\createSuperfiletables.sql")
         srString = sr.ReadToEnd
+        sr.Close()
         DBUtility.ExecuteNonQuery(srString, Conn, 600)
 
         ' fnGetEAN13 and fnGetUPC are created by these scripts and must exist before the UPC
         ' updates below.
         sr = New StreamReader(AppPath & "\createSuperfileFunction1.sql")
         srString = sr.ReadToEnd
+        sr.Close()
         DBUtility.ExecuteNonQuery(srString, Conn, 600)
 
         sr = New StreamReader(AppPath & "\createSuperfileFunction2.sql")
         srString = sr.ReadToEnd
+        sr.Close()
         DBUtility.ExecuteNonQuery(srString, Conn, 600)
 
         Dim sConString As String
@@ -319,6 +331,10 @@ Public Class Superfiledb
                 Catch ex As Exception
                     If newrow.IsNull("UPC") Then newrow("UPC") = ""
                     If newrow.IsNull("SKU") Then newrow("SKU") = ""
+                    Try
+                        dcText.Table.Rows.Add(newrow)
+                    Catch
+                    End Try
                 End Try
                 ind = ind + 1
             Next
