@@ -52,12 +52,18 @@ Public Class VGPCdb
             Dim Reader As New IO.StreamReader(DownloadedPath + "\VGPC.dat")
             Dim OldDate As Date   ' Old date from the .dat file
             Dim NewDate As Date   ' New date from the downloaded file
-            OldDate = CDate(Reader.ReadLine)
-            Reader.Close()
+            Try
+                OldDate = CDate(Reader.ReadLine)
+            Finally
+                Reader.Close()
+            End Try
 
             Dim FileReader As New IO.StreamReader(DownloadedPath + "\NewVGPC.dat")
-            NewDate = CDate(FileReader.ReadLine)
-            FileReader.Close()
+            Try
+                NewDate = CDate(FileReader.ReadLine)
+            Finally
+                FileReader.Close()
+            End Try
             If NewDate <= OldDate Then
                 Return 0
             Else
@@ -93,22 +99,27 @@ Public Class VGPCdb
                     ' Each load starts from an empty itemsnew.
                     DBClasses.DBUtility.ExecuteNonQuery("truncate table itemsnew", ConnVGPC)
                 Else
-                    ' Reached when VGPC exists without itemsnew. If items is also absent, the drop
-                    ' throws and UpdateFile returns False.
-                    DBClasses.DBUtility.ExecuteNonQuery("drop table items", ConnVGPC)
-                    Dim Reader As New IO.StreamReader(AppPath & "\createVGPCTables.sql")
-                    DBClasses.DBUtility.ExecuteNonQuery(Reader.ReadToEnd, ConnVGPC)
+                    ' Reached when VGPC exists without itemsnew. An existing items table is
+                    ' dropped first.
+                    If Svr.Databases("VGPC").Tables.Contains("items") Then
+                        DBClasses.DBUtility.ExecuteNonQuery("drop table items", ConnVGPC)
+                    End If
+                    Using Reader As New IO.StreamReader(AppPath & "\createVGPCTables.sql")
+                        DBClasses.DBUtility.ExecuteNonQuery(Reader.ReadToEnd, ConnVGPC)
+                    End Using
                 End If
             Else
-                Dim Reader As New IO.StreamReader(AppPath & "\createVGPCDatabase.sql")
+                Using Reader As New IO.StreamReader(AppPath & "\createVGPCDatabase.sql")
                 ' The create script's <Datadir> placeholder is filled with the server's install
                 ' data directory. The script runs on the Master connection because VGPC does not
                 ' exist yet.
                 Dim DataDir As String = New Microsoft.SqlServer.Management.Smo.Server(ServerName).InstallDataDirectory()
                 DBClasses.DBUtility.ExecuteNonQuery(Reader.ReadToEnd.Replace("<Datadir>", DataDir), ConnMaster)
+                End Using
 
-                Dim Reader2 As New IO.StreamReader(AppPath & "\createVGPCTables.sql")
-                DBClasses.DBUtility.ExecuteNonQuery(Reader2.ReadToEnd, ConnVGPC)
+                Using Reader2 As New IO.StreamReader(AppPath & "\createVGPCTables.sql")
+                    DBClasses.DBUtility.ExecuteNonQuery(Reader2.ReadToEnd, ConnVGPC)
+                End Using
             End If
         Catch ex As Exception
             My.Application.Log.WriteEntry("Exception creating or clearing VGPC database")
@@ -261,9 +272,9 @@ Public Class VGPCdb
         End If
     End Function
     Public Function UpdateStoreDB(ByVal TradeIn As Boolean, ByVal Used As Boolean, ByVal NewUpdate As Boolean) As Integer
-        ' Returns 0 without updating when neither TradeIn nor Used is set, even if NewUpdate is
-        ' true. With one of them set, the SET list is never empty and each comma follows a clause.
-        If Not TradeIn And Not Used Then
+        ' Returns 0 without updating when none of TradeIn, Used or NewUpdate is set. With one of
+        ' them set, the SET list is never empty and each comma follows a clause.
+        If Not TradeIn And Not Used And Not NewUpdate Then
             Return 0
         Else
             Try
@@ -368,7 +379,7 @@ Public Class VGPCdb
             ' Only "/" and ":" are replaced, so other culture separators stay in the name. A
             ' second run in the same minute overwrites the report.
             Dim Location As String = FilePath + "\" + Date.Now.ToShortDateString.Replace("/", "-") + "_" + Now.ToShortTimeString.Replace(":", "-") + ".txt"
-            Dim OutputFile As New IO.StreamWriter(Location, False)
+            Using OutputFile As New IO.StreamWriter(Location, False)
             OutputFile.WriteLine("Price Change Report for " + Now.ToString)
             OutputFile.WriteLine("Used Prices:")
             OutputFile.WriteLine("Old prices are listed in the first row, new in the second")
@@ -397,6 +408,7 @@ Public Class VGPCdb
                 OutputFile.WriteLine(Format(row(0), "C") + vbTab + Format(row(1), "C") + vbTab + row(2).ToString + vbTab + row(3).ToString)
             Next
             OutputFile.Close()
+            End Using
             MsgBox("Report saved as: " + Location, MsgBoxStyle.OkOnly, "RetailSuite")
             Process.Start(Location)
         Else
@@ -406,7 +418,7 @@ Public Class VGPCdb
                 NoUsedPriceChangesFound = True
             End If
             Dim Location As String = FilePath + "\" + Date.Now.ToShortDateString.Replace("/", "-") + "_" + Now.ToShortTimeString.Replace(":", "-") + ".txt"
-            Dim OutputFile As New IO.StreamWriter(Location, False)
+            Using OutputFile As New IO.StreamWriter(Location, False)
             OutputFile.WriteLine("Price Change Report for " + Now.ToString)
             OutputFile.WriteLine("Used Prices:")
             OutputFile.WriteLine("Old prices are listed in the first row, new in the second")
@@ -434,6 +446,7 @@ Public Class VGPCdb
                 OutputFile.WriteLine(Format(row(0), "C") + vbTab + Format(row(1), "C") + vbTab + row(2).ToString + vbTab + row(3).ToString)
             Next
             OutputFile.Close()
+            End Using
             MsgBox("Report saved as: " + Location, MsgBoxStyle.OkOnly, "RetailSuite")
             Process.Start(Location)
         End If

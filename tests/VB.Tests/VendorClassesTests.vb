@@ -183,6 +183,10 @@ Public Class VendorClassesTests
             Assert.True(VGPC.DownloadFile(False))
             Assert.True(VGPC.UpdateFile())
         End Using
+        ' New prices alone are a store update too.
+        Assert.Equal(1, VGPC.UpdateStoreDB(False, False, True))
+        Assert.Equal(54.99D, CDec(Item("045496900001", "Price")))
+        Assert.Equal(20D, CDec(Item("045496900001", "Used_Price")))
         Assert.Equal(1, VGPC.UpdateStoreDB(True, True, True))
         Assert.Equal(54.99D, CDec(Item("045496900001", "Price")))
         Assert.Equal(22D, CDec(Item("045496900001", "Used_Price")))
