@@ -153,20 +153,23 @@ Public Class AppFunctions
     End Function
 
     Public Shared Function GetNumPadInput(AllowNegative As Boolean, SetRangeAllowed As Boolean, Max As Decimal, Min As Decimal, NumDecimalPlaces As Integer) As String
-        Dim NP As NumPad = New NumPad(AllowNegative, SetRangeAllowed, Max, Min, NumDecimalPlaces)
-        NP.ShowDialog()
-        Return NP.txtScreen.Text.Trim
+        Using NP As NumPad = New NumPad(AllowNegative, SetRangeAllowed, Max, Min, NumDecimalPlaces)
+            NP.ShowDialog()
+            Return NP.txtScreen.Text.Trim
+        End Using
     End Function
 
     Public Shared Function GetKeyboardInput() As String
-        Dim KB As Keyboard = New Keyboard
-        KB.ShowDialog()
-        Return KB.txtScreen.Text.Trim
+        Using KB As Keyboard = New Keyboard
+            KB.ShowDialog()
+            Return KB.txtScreen.Text.Trim
+        End Using
     End Function
     Public Shared Function GetKeyboardInput(MaskCharacters As Boolean) As String
-        Dim KB As Keyboard = New Keyboard(MaskCharacters)
-        KB.ShowDialog()
-        Return KB.txtScreen.Text.Trim
+        Using KB As Keyboard = New Keyboard(MaskCharacters)
+            KB.ShowDialog()
+            Return KB.txtScreen.Text.Trim
+        End Using
     End Function
 
     Public Shared Function CleanSQL(SQL As String) As String
@@ -189,6 +192,7 @@ Public Class AppFunctions
         Try
             Process.Start(proc)
         Catch ex As System.Exception
+            Exit Sub
         End Try
 
         Application.Exit()
@@ -206,6 +210,7 @@ Public Class AppFunctions
         Try
             Process.Start(proc)
         Catch ex As System.Exception
+            Exit Sub
         End Try
 
         Application.Exit()
@@ -306,7 +311,7 @@ Public Class AppFunctions
             If BCEnabled Then
                 writer.WriteElementString("BCEnabled", "TRUE")
             Else
-                writer.WriteElementString("BCEnabled", "TRUE")
+                writer.WriteElementString("BCEnabled", "FALSE")
             End If
         ElseIf BCEnabled Then
             writer.WriteElementString("StoreServerComputer", myEnterpriseSettings.StoreServerComputer)
