@@ -44,7 +44,7 @@ Public Class frmCategoryAdjustments
             For Each drItem As DataRow In ds.Tables(0).Rows
                 ' Categories already in settings keep their saved values; only unseen ones are
                 ' added, with 100% and Update on.
-                If Not MyAdjustmentItems.Exists(Function(p) p.CatID = drItem(0).ToString.Trim()) Then
+                If Not MyAdjustmentItems.Exists(Function(p) p.CatID.Trim() = drItem(0).ToString.Trim()) Then
                     Dim item As New CatAdjustment
                     item.CatID = drItem(0).ToString()
                     MyAdjustmentItems.Add(item)
@@ -71,13 +71,13 @@ Public Class frmCategoryAdjustments
                 dgvExclusions.Rows(e.RowIndex).ErrorText = "Percentages must be a valid number"
                 e.Cancel = True
             Else
-                ' The accepted range is 0 to 30000 inclusive; CInt rounds fractions half to even,
+                ' The accepted range is 0 to 30000 inclusive; Math.Round rounds fractions half to even,
                 ' so 12.5 becomes 12.
-                If CInt(e.FormattedValue.ToString()) < 0 Then
+                If Math.Round(CDbl(e.FormattedValue.ToString())) < 0 Then
                     dgvExclusions.Rows(e.RowIndex).ErrorText = "Percentages must be at least zero"
                     e.Cancel = True
                 End If
-                If CInt(e.FormattedValue.ToString()) > 30000 Then
+                If Math.Round(CDbl(e.FormattedValue.ToString())) > 30000 Then
                     dgvExclusions.Rows(e.RowIndex).ErrorText = "Percentages must be less than 30000%"
                     e.Cancel = True
                 End If
