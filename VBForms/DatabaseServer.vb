@@ -19,9 +19,9 @@ Public Class DatabaseServer
         If Suspect Then
             ' Directory is joined with a backslash, so it should not end in one. The path is
             ' resolved on the SQL Server host, not on this machine.
-            Fname = Directory & "\Suspect_ESC_V20_" & Format(Now(), "yyyy-MM-dd_hh-mm-ss.bak")
+            Fname = Directory & "\Suspect_ESC_V20_" & Format(Now(), "yyyy-MM-dd_HH-mm-ss.bak")
         Else
-            Fname = Directory & "\ESC_V20_" & Format(Now(), "yyyy-MM-dd_hh-mm-ss.bak")
+            Fname = Directory & "\ESC_V20_" & Format(Now(), "yyyy-MM-dd_HH-mm-ss.bak")
         End If
 
         ' Single quotes are doubled to keep the path inside the T-SQL literal. WITH INIT
@@ -90,21 +90,21 @@ Public Class DatabaseServer
             Dim srreader As New StreamReader(Application.StartupPath & "\" & "create_escV20_database.sql")
             Dim s As New Server(ServerName)
             Dim cmdString As String = srreader.ReadToEnd
+            srreader.Close()
             ' The placeholder becomes the server's default data directory, so the database files
             ' land on a path that exists on that server.
             cmdString = cmdString.Replace("<Datadir>", s.InstallDataDirectory)
             DBUtility.ExecuteNonQuery(cmdString, SysConn)
-            srreader.Close()
 
             Dim sreader As New StreamReader(Application.StartupPath & "\" & "create_escV20_database_tables.sql")
             cmdString = sreader.ReadToEnd
-            DBUtility.ExecuteNonQuery(cmdString, SysConn)
             sreader.Close()
+            DBUtility.ExecuteNonQuery(cmdString, SysConn)
 
             Dim sr_starterdata As New StreamReader(Application.StartupPath & "\write_starter_data.sql")
             cmdString = sr_starterdata.ReadToEnd
-            DBUtility.ExecuteNonQuery(cmdString, SysConn)
             sr_starterdata.Close()
+            DBUtility.ExecuteNonQuery(cmdString, SysConn)
 
             Return True
         Catch ex As Exception
@@ -117,10 +117,12 @@ Public Class DatabaseServer
             Dim SysConn As SqlConnection = CreateConnection("Master", ServerName)
             Dim srreader As New StreamReader(Application.StartupPath & "\" & "create_fenvotial_database.sql")
             Dim cmdString As String = srreader.ReadToEnd
+            srreader.Close()
             DBUtility.ExecuteNonQuery(cmdString, SysConn)
 
             Dim sreader As New StreamReader(Application.StartupPath & "\" & "create_fenvotial_tables.sql")
             cmdString = sreader.ReadToEnd
+            sreader.Close()
             DBUtility.ExecuteNonQuery(cmdString, SysConn)
 
             Return True
