@@ -306,7 +306,8 @@ Public Class EnterpriseImporter
 
     ''' <summary>
     ''' Returns True for an empty vendor number or one already in Vendors, without contacting the
-    ''' server. Otherwise it fetches the vendor and imports it; only an exception returns False.
+    ''' server. Otherwise it fetches the vendor and imports it; an exception or a failed import
+    ''' returns False.
     ''' </summary>
     Public Function CheckVendor(ByVal VendorID As String) As Boolean
         If Not String.IsNullOrEmpty(VendorID) Then
@@ -315,10 +316,10 @@ Public Class EnterpriseImporter
                     Dim CorpClient As New Clients.CorpSClient(myEnterpriseSettings.CorpServerIP, myEnterpriseSettings.CorpPort, New Clients.Credentials(myEnterpriseSettings.UserName, myEnterpriseSettings.Password, myEnterpriseSettings.SC, ""))
                     Dim CorpVendor As Vendor
                     Dim ErrorMessage As String = ""
-                    ' ErrorMessage is not examined; only an exception from the call or the import
-                    ' aborts.
+                    ' ErrorMessage is not examined; an exception from the call or the import, or a
+                    ' False result from the import, aborts.
                     CorpVendor = CorpClient.GetVendor(ErrorMessage, VendorID)
-                    ImportVendor(CorpVendor)
+                    If Not ImportVendor(CorpVendor) Then Return False
                 Catch ex As Exception
                     MsgBox("Error importing vendor with vendor number " & VendorID & ".  Task aborted; if this error persists, contact Brightfield support.")
                     Return False
