@@ -195,7 +195,7 @@ Public Class NumPad
                 End If
                 ' Counts digits after the period. Example: "12.345" gives 3 places, rejected when
                 ' NumDecimalPlaces is 2; "5." gives 0.
-                idxPeriod = txtScreen.Text.IndexOf(".")
+                idxPeriod = txtScreen.Text.Trim.IndexOf(".")
                 If idxPeriod = -1 Then
                     DecPlaces = 0
                 Else
