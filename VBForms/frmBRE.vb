@@ -6,6 +6,7 @@ Public Class frmBRE
     Private WithEvents BRE As BREdb
     Private Conn As SqlClient.SqlConnection
     Private mServerName As String
+    Private mUpdated As Boolean
 
     Public Sub New(Servername As String, ByVal License As eposl.License)
         BRE = New BREdb(FileIO.SpecialDirectories.MyDocuments, Application.StartupPath, Servername, License)
@@ -43,6 +44,7 @@ Public Class frmBRE
                 End If
             Case Else
                 lblStatus.Text = My.Resources.DBMResources.rsBREErrorChecking
+                EnableButtons(True)
                 Exit Sub
         End Select
         lblStatus.Text = My.Resources.DBMResources.rsBREDownloading
@@ -59,6 +61,7 @@ Public Class frmBRE
             Exit Sub
         End If
         lblStatus.Text = My.Resources.DBMResources.rsSuccessfullyCompletedBREUpdate
+        mUpdated = True
         btnAdjustPricing.Enabled = True
         btnAdjustCents.Enabled = True
         EnableButtons(True)
@@ -169,7 +172,7 @@ Public Class frmBRE
     Private Sub EnableButtons(Val As Boolean)
         btnUpdate.Enabled = Val
         btnUpdates.Enabled = Val
-        btnAdjustCents.Enabled = Val
+        btnAdjustCents.Enabled = Val AndAlso mUpdated
     End Sub
 
     Private Sub btnChangeReport_Click(sender As Object, e As EventArgs) Handles btnChangeReport.Click
