@@ -47,13 +47,13 @@ Public Class frmExportLeadsOnline
             End Using
         End Using
 
-        Dim FileDestination As String = Application.LocalUserAppDataPath & "\" & Format(Now, "yyyyMMddhhhhmmmm") & ".csv"
+        Dim FileDestination As String = Application.LocalUserAppDataPath & "\" & Format(Now, "yyyyMMddHHmmss") & ".csv"
         ' An earlier export with the same time-based name is replaced.
         If System.IO.File.Exists(FileDestination) Then
             System.IO.File.Delete(FileDestination)
         End If
 
-        Dim SW As New IO.StreamWriter(FileDestination, False)
+        Using SW As New IO.StreamWriter(FileDestination, False)
         SW.WriteLine("""ticket_type"",""ticket_number"",""enter_date"",""clerk_nm"",""firstname"",""lastname"",""address1"",""address2"",""city"",""state"",""zip"",""phone"",""item_sku"",""serial_number"",""item_description"",""item_category"",""amount_of_loan"",""id_type"",""id_number""")
         Dim myDetail As String = ""
         For Each row As DataRow In CustDS.Tables(0).Rows
@@ -61,12 +61,12 @@ Public Class frmExportLeadsOnline
             ' Fields must follow the header order: ticket_type is always 1, item_sku is left
             ' blank, item_description joins dept_id and diffitemname with no separator, and
             ' item_category is always 0.
-            myDetail &= """1"",""" & row("invoice_number").ToString & """,""" & CDate(row("datetime").ToString).ToString("MM/dd/yyyy") & """,""" &
-                row("cashier_id").ToString & """,""" & row("first_name").ToString & """,""" & row("last_name").ToString & """,""" &
-                row("address_1").ToString & """,""" & row("address_2").ToString & """,""" & row("city").ToString & """,""" &
-                row("state").ToString & """,""" & row("zip_code").ToString & """,""" & row("phone_1").ToString & """,""" &
-                "" & """,""" & row("serialnum").ToString & """,""" & row("dept_id").ToString & row("diffitemname").ToString &
-                """,""0"",""" & row("priceper").ToString & ""","""
+            myDetail &= """1"",""" & CsvText(row("invoice_number").ToString) & """,""" & CDate(row("datetime").ToString).ToString("MM/dd/yyyy") & """,""" &
+                CsvText(row("cashier_id").ToString) & """,""" & CsvText(row("first_name").ToString) & """,""" & CsvText(row("last_name").ToString) & """,""" &
+                CsvText(row("address_1").ToString) & """,""" & CsvText(row("address_2").ToString) & """,""" & CsvText(row("city").ToString) & """,""" &
+                CsvText(row("state").ToString) & """,""" & CsvText(row("zip_code").ToString) & """,""" & CsvText(row("phone_1").ToString) & """,""" &
+                "" & """,""" & CsvText(row("serialnum").ToString) & """,""" & CsvText(row("dept_id").ToString & row("diffitemname").ToString) &
+                """,""0"",""" & CsvText(row("priceper").ToString) & ""","""
             ' id_type prefers the plain Misc2 value and only decrypts UserDefined2 when Misc2 is
             ' empty; with both empty the field is written as "".
             If row("Misc2").ToString <> "" Then
@@ -87,11 +87,16 @@ Public Class frmExportLeadsOnline
         ' The writer must be closed before the file is opened, or buffered rows may not be on disk
         ' yet.
         SW.Close()
+        End Using
 
         MsgBox("Report was saved as " & FileDestination, , "FenvoTia")
         System.Diagnostics.Process.Start(FileDestination)
 
     End Sub
+
+    Private Function CsvText(ByVal Value As String) As String
+        Return Value.Replace("""", """""")
+    End Function
 
     Private Sub btnExit_Click(sender As Object, e As EventArgs) Handles btnExit.Click
 

@@ -531,7 +531,7 @@ Public Class VBFormsTests
         LauncherFixture.Exec("insert into customer (custnum, first_name, last_name, since, userdefined1, userdefined2) values ('VB14-E', 'Bo', 'Kim', @P0, 'gPu76R+bd1rU40TqdEbFLGSxOh1rkHmmFgABK1fKT1Y=', 'L7FMNzASq/Gccbt5iGKkpCGuEvzjOGKArloGPmut3Eg=')", Today)
         For Each Invoice In {New With {.Number = 9014, .Customer = "VB14-C"}, New With {.Number = 9015, .Customer = "VB14-E"}}
             LauncherFixture.Exec("insert into invoice_totals (invoice_number, custnum, status, datetime, cashier_id) values (@P0, @P1, 'c', @P2, 'ADMIN')", Invoice.Number, Invoice.Customer, Today.AddHours(10))
-            LauncherFixture.Exec("insert into invoice_itemized (invoice_number, linenum, itemnum, trade_in, diffitemname, priceper) values (@P0, 1, @P1, 1, 'Traded game', 12.5)", Invoice.Number, LauncherFixture.ItemNum)
+            LauncherFixture.Exec("insert into invoice_itemized (invoice_number, linenum, itemnum, trade_in, diffitemname, priceper) values (@P0, 1, @P1, 1, 'Traded 12"" figure', 12.5)", Invoice.Number, LauncherFixture.ItemNum)
         Next
         Dim Export As New frmExportLeadsOnline(LauncherFixture.Server)
         Dim Window As Form = Host(Export)
@@ -542,5 +542,7 @@ Public Class VBFormsTests
         Dim Lines As String() = File.ReadAllLines(Saved)
         Assert.Contains(Lines, Function(l) l.StartsWith("""1"",""9014"",") AndAlso l.Contains("""Ann"",""Lee""") AndAlso l.EndsWith(",""Licence"",""D1234"""))
         Assert.Contains(Lines, Function(l) l.StartsWith("""1"",""9015"",") AndAlso l.EndsWith(",""Passport"",""P-55443322"""))
+        ' A quote in a field is doubled, so the row keeps its fields.
+        Assert.Contains(Lines, Function(l) l.StartsWith("""1"",""9014"",") AndAlso l.Contains("Traded 12"""" figure"",""0"","""))
     End Sub
 End Class
