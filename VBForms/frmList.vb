@@ -103,10 +103,11 @@ Public Class frmList
     End Sub
 
     Private Sub btnSelect_Click(sender As Object, e As EventArgs) Handles btnSelect.Click
-        Dim dlg As New frmAddChange
+        Using dlg As New frmAddChange
         Dim drv As DataGridViewRow
 
         drv = grdItems.CurrentRow
+        If drv Is Nothing Then Exit Sub
         If dlg.InitializeData(drv.Cells("ItemNum").Value.ToString) Then
             Dim sti As CorpPOCO.StoreTransferItem = Nothing
             ' If the same ItemID appears more than once, the last match is the one updated.
@@ -151,6 +152,7 @@ Public Class frmList
             End If
             drv = Nothing
         End If
+        End Using
     End Sub
 
     Private Sub grdItems_CellContentDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles grdItems.CellContentDoubleClick
