@@ -76,6 +76,7 @@ Partial Public Class frmVGPC
 
         lblStatus.Text = My.Resources.DBMResources.rsSuccessfullyCompletedVGPCUpdate
         btnAdjustPricing.Enabled = True
+        EnableButtons(True)
     End Sub
 
     Private Sub frmVGPC_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -97,10 +98,19 @@ Partial Public Class frmVGPC
                     EnableButtons(True)
                     Exit Sub
                 Case MsgBoxResult.Yes
-                    If chkUsed.Checked Then Total += VGPC.QueueUsedLabels()
-                    If chkNewPrices.Checked Then Total += VGPC.QueueNewLabels()
-                    ' Total adds both queue counts, and any negative sum is reported as a queueing
-                    ' error.
+                    Dim Queued As Integer
+                    Dim QueueFailed As Boolean = False
+                    If chkUsed.Checked Then
+                        Queued = VGPC.QueueUsedLabels()
+                        If Queued < 0 Then QueueFailed = True Else Total += Queued
+                    End If
+                    If chkNewPrices.Checked Then
+                        Queued = VGPC.QueueNewLabels()
+                        If Queued < 0 Then QueueFailed = True Else Total += Queued
+                    End If
+                    ' Total adds the successful queue counts, and a failure of either queue call is
+                    ' reported as a queueing error.
+                    If QueueFailed Then Total = -1
                     Select Case Total
                         Case Is < 0
                             MsgBox(My.Resources.DBMResources.rsVGPCErrorQueueingLabels, MsgBoxStyle.OkOnly, "FenvoTia")
@@ -125,15 +135,15 @@ Partial Public Class frmVGPC
     End Sub
 
     Private Sub chkTradeIn_CheckedChanged(sender As Object, e As EventArgs) Handles chkTradeIn.CheckedChanged
-        If chkTradeIn.Checked = True Or chkUsed.Checked = True Then
+        If chkTradeIn.Checked = True Or chkUsed.Checked = True Or chkNewPrices.Checked = True Then
             btnUpdate.Enabled = True
         Else
             btnUpdate.Enabled = False
         End If
     End Sub
 
-    Private Sub chkUsed_CheckedChanged(sender As Object, e As EventArgs) Handles chkUsed.CheckedChanged
-        If chkTradeIn.Checked = True Or chkUsed.Checked = True Then
+    Private Sub chkUsed_CheckedChanged(sender As Object, e As EventArgs) Handles chkUsed.CheckedChanged, chkNewPrices.CheckedChanged
+        If chkTradeIn.Checked = True Or chkUsed.Checked = True Or chkNewPrices.Checked = True Then
             btnUpdate.Enabled = True
         Else
             btnUpdate.Enabled = False
