@@ -61,11 +61,17 @@ Public Class BREdb
         Dim ReadDate As StreamReader
         ReadDate = New StreamReader(DownloadedPath & "\BRE.dat")
         'get current file date
-        CurrentDate = CDate(ReadDate.ReadLine)
-        ReadDate.Close()
+        Try
+            CurrentDate = CDate(ReadDate.ReadLine)
+        Finally
+            ReadDate.Close()
+        End Try
         ReadDate = New StreamReader(DownloadedPath & "\NewBRE.dat")
-        NewFileDate = CDate(ReadDate.ReadLine)
-        ReadDate.Close()
+        Try
+            NewFileDate = CDate(ReadDate.ReadLine)
+        Finally
+            ReadDate.Close()
+        End Try
 
         'check if newest file date is newer than current
         If NewFileDate <= CurrentDate Then
@@ -116,8 +122,8 @@ Public Class BREdb
             If myServer.Databases.Contains("BRE") Then
                 ExecuteNonQuery("truncate table items", ConnBRE)
             Else
-                ExecuteNonQuery(New StreamReader(AppPath & "\createBREDatabase.sql").ReadToEnd.Replace("<Datadir>", New Microsoft.SqlServer.Management.Smo.Server(ServerName).InstallDataDirectory), ConnMaster)
-                ExecuteNonQuery(New StreamReader(AppPath & "\createBRETables.sql").ReadToEnd, ConnBRE)
+                ExecuteNonQuery(File.ReadAllText(AppPath & "\createBREDatabase.sql").Replace("<Datadir>", New Microsoft.SqlServer.Management.Smo.Server(ServerName).InstallDataDirectory), ConnMaster)
+                ExecuteNonQuery(File.ReadAllText(AppPath & "\createBRETables.sql"), ConnBRE)
             End If
         Catch ex As Exception
             My.Application.Log.WriteEntry("Exception creating or clearing BRE database")
