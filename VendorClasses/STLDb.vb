@@ -70,6 +70,7 @@ Public Class STLdb
                 Dim CRSTLDBSQL As String
                 Dim CRSTLDBSR As IO.StreamReader = New IO.StreamReader(AppPath & "\createSTLDatabase.sql")
                 CRSTLDBSQL = CRSTLDBSR.ReadToEnd()
+                CRSTLDBSR.Close()
                 CRSTLDBSQL = CRSTLDBSQL.Replace("<Datadir>", New Server(ServerName).InstallDataDirectory)
                 DBClasses.DBUtility.ExecuteNonQuery(CRSTLDBSQL, GConn)
 
@@ -77,6 +78,7 @@ Public Class STLdb
                 Dim CRSTLTBLSQL As String
                 Dim CRSTLTBLSR As IO.StreamReader = New IO.StreamReader(AppPath & "\createSTLTables.sql")
                 CRSTLTBLSQL = CRSTLTBLSR.ReadToEnd()
+                CRSTLTBLSR.Close()
                 DBClasses.DBUtility.ExecuteNonQuery(CRSTLTBLSQL, Conn)
             End If
 
