@@ -35,9 +35,12 @@ namespace FenvoTia
             }
             if (SettingsExist())
             {
-                StreamReader reader = new StreamReader(SettingsFileName);
-                XElement g = XElement.Load(reader);
-                reader.Close();
+                XElement g;
+                using (StreamReader reader = new StreamReader(SettingsFileName))
+                {
+                    g = XElement.Load(reader);
+                    reader.Close();
+                }
                 DatabaseServer = GetElement(g, "DatabaseServer");
                 VB6Location = GetElement(g, "VB6Location");
             }
