@@ -143,21 +143,24 @@ namespace Utilities
             {
                 // Create database.
                 StreamReader SR = new StreamReader(Application.StartupPath + "\\create_escV20_database.sql");
-                Server S = new Server(ServerName);
-                Database.ExecuteSQL(SR.ReadToEnd().Replace("<Datadir>", S.InstallDataDirectory), ServerName, "Master");
+                string Script = SR.ReadToEnd();
                 SR.Close();
+                Server S = new Server(ServerName);
+                Database.ExecuteSQL(Script.Replace("<Datadir>", S.InstallDataDirectory), ServerName, "Master");
                 //
                 // Create tables.
                 //
                 SR = new StreamReader(Application.StartupPath + "\\create_escV20_database_tables.sql");
-                Database.ExecuteSQL(SR.ReadToEnd(), ServerName, "esc_v20");
+                Script = SR.ReadToEnd();
                 SR.Close();
+                Database.ExecuteSQL(Script, ServerName, "esc_v20");
                 //
                 // Load starter data.
                 //
                 SR = new StreamReader(Application.StartupPath + "\\write_starter_data.sql");
-                Database.ExecuteSQL(SR.ReadToEnd(), ServerName, "esc_v20");
+                Script = SR.ReadToEnd();
                 SR.Close();
+                Database.ExecuteSQL(Script, ServerName, "esc_v20");
                 return true;
 
             }
@@ -173,15 +176,17 @@ namespace Utilities
             {
                 // Create database.
                 StreamReader SR = new StreamReader(Application.StartupPath + "\\create_fenvotial_database.sql");
-                Server S = new Server(ServerName);
-                Database.ExecuteSQL(SR.ReadToEnd().Replace("<Datadir>", S.InstallDataDirectory), ServerName, "Master");
+                string Script = SR.ReadToEnd();
                 SR.Close();
+                Server S = new Server(ServerName);
+                Database.ExecuteSQL(Script.Replace("<Datadir>", S.InstallDataDirectory), ServerName, "Master");
                 //
                 // Create tables.
                 //
                 SR = new StreamReader(Application.StartupPath + "\\create_fenvotial_tables.sql");
-                Database.ExecuteSQL(SR.ReadToEnd(), ServerName, "fenvotial");
+                Script = SR.ReadToEnd();
                 SR.Close();
+                Database.ExecuteSQL(Script, ServerName, "fenvotial");
                 return true;
 
             }
