@@ -351,7 +351,7 @@ Public Class garlerex
             End If
             Cashiers.Add(ci)
         Next
-        DS = DBClasses.DBUtility.GetDataset("select * from schedule where type = 'C' and startdatetime >= '" & StartDate & "' and enddatetime <= '" & EndDate & "' and numminutes is not null order by cashier_id asc", "Schedule", Conn)
+        DS = DBClasses.DBUtility.GetDataset("select * from schedule where type = 'C' and startdatetime >= '" & StartDate.ToString("yyyyMMdd HH:mm:ss") & "' and enddatetime <= '" & EndDate.ToString("yyyyMMdd HH:mm:ss") & "' and numminutes is not null order by cashier_id asc", "Schedule", Conn)
         For Each dr As DataRow In DS.Tables(0).Rows
             If MinuteTotals.Exists(Function(x) (x.CashierID.ToUpper = dr("cashier_id").ToString.ToUpper)) Then
                 MinuteTotals.First(Function(x) x.CashierID.ToUpper = dr("cashier_id").ToString.ToUpper).Minutes += CInt(dr("numminutes"))
@@ -372,7 +372,7 @@ Public Class garlerex
         Next
         DS = Nothing
         'Shifts crossing the start or end of the period, count only the minutes inside it
-        Dim Ds2 As DataSet = DBClasses.DBUtility.GetDataset("select * from schedule where type = 'C' and ((startdatetime < '" & StartDate & "' and enddatetime > '" & StartDate & "') or (startdatetime < '" & EndDate & "' and enddatetime > '" & EndDate & "')) and numminutes is not null order by cashier_id asc", "Schedule", Conn)
+        Dim Ds2 As DataSet = DBClasses.DBUtility.GetDataset("select * from schedule where type = 'C' and ((startdatetime < '" & StartDate.ToString("yyyyMMdd HH:mm:ss") & "' and enddatetime > '" & StartDate.ToString("yyyyMMdd HH:mm:ss") & "') or (startdatetime < '" & EndDate.ToString("yyyyMMdd HH:mm:ss") & "' and enddatetime > '" & EndDate.ToString("yyyyMMdd HH:mm:ss") & "')) and numminutes is not null order by cashier_id asc", "Schedule", Conn)
         For Each dr As DataRow In Ds2.Tables(0).Rows
             Dim ShiftStart As Date
             Dim ShiftEnd As Date
