@@ -188,7 +188,7 @@ sealed class Rewriter
     };
     static readonly HashSet<string> DatePartFuncs = new(StringComparer.OrdinalIgnoreCase) { "DATEADD", "DATEDIFF", "DATEPART", "DATENAME" };
     public static readonly HashSet<string> StrFuncs = new(StringComparer.OrdinalIgnoreCase) { "UPPER", "LOWER", "LTRIM", "RTRIM", "TRIM", "SUBSTRING", "LEFT", "RIGHT", "REPLACE", "REVERSE", "CONCAT", "CHAR", "NCHAR", "DATENAME", "__left", "__right" };
-    static readonly Regex UsDate = new(@"^(\d{1,2})[-/](\d{1,2})[-/](\d{4})(\s+\d{1,2}:\d{2}(:\d{2}(\.\d+)?)?\s*([AaPp][Mm])?)?$|^\d{4}-\d\d-\d\d[ T]\d\d:\d\d(:\d\d(\.\d{1,7})?)?$");
+    static readonly Regex UsDate = new(@"^(\d{1,2})[-/](\d{1,2})[-/](\d{4})(\s+\d{1,2}:\d{2}(:\d{2}(\.\d+)?)?\s*([AaPp][Mm])?)?$|^\d{4}-\d\d-\d\d[ T]\d\d:\d\d(:\d\d(\.\d{1,7})?)?$|^(19|20)\d{6}( \d\d:\d\d:\d\d)?$");
 
     /// <summary>Full rewrite of a statement's tokens to SQLite text.</summary>
     public string Sql(List<Tok> toks)
