@@ -357,7 +357,7 @@ sealed partial class Session
             o.Done(DoneTok, 0x02 | 0x01, 0, 0);
             // SET XACT_ABORT ON: an error rolls the open transaction back and ends the batch.
             if (xactAbort && inTran) { Rollback(); aborted = true; }
-            return !aborted;
+            return true;
         }
     }
     byte DoneTok => rpc ? (byte)0xFF : (byte)0xFD;
