@@ -73,10 +73,8 @@ Public Class Customer
 
     Public Property Balance As Double
         Get
-            ' A stored balance of exactly 1 reads back as 0, and every other value passes through
-            ' unchanged: 1 gives 0, 1.5 gives 1.5. The setter stores the value as given, so
-            ' setting 1 and reading it back returns 0.
-            If myCustomer.Balance = 1D Then
+            ' A customer with no stored balance reads as 0.
+            If Not myCustomer.Balance.HasValue Then
                 Return 0
 
             Else : Return myCustomer.Balance.GetValueOrDefault()
@@ -98,9 +96,8 @@ Public Class Customer
 
     Public Property CreditLimit As Double
         Get
-            ' The credit limit follows the same rule as Balance: exactly 1 reads as 0, so a limit
-            ' set to 1 reads back as 0, while 250 reads back as 250.
-            If myCustomer.CreditLimit = 1D Then
+            ' The credit limit follows the same rule as Balance: none stored reads as 0.
+            If Not myCustomer.CreditLimit.HasValue Then
                 Return 0
 
             Else : Return myCustomer.CreditLimit.GetValueOrDefault()

@@ -72,6 +72,7 @@ Public Class ClientsCOMTests
         Dim c As New ClientsCOM.Customer
         c.CustomerID = "C-1"
         c.FirstName = "Ann"
+        c.CreditLimit = 1
         Assert.True(Store.SaveCustomer(Response, c))
         Dim t As New ClientsCOM.CustomerTransaction
         t.CustomerID = "C-1"
@@ -82,8 +83,13 @@ Public Class ClientsCOMTests
         t.Amount = -5.5
         Assert.True(Store.SaveCustomerTransaction(Response, t))
         Assert.Equal(19.5, Corp.GetCustomerBalance("C-1"))
+        t.TransactionID = 3
+        t.Amount = -18.5
+        Assert.True(Corp.SaveCustomerTransaction(Response, t))
 
         c = Corp.GetCustomer("C-1")
+        Assert.Equal(1.0, c.Balance)
+        Assert.Equal(1.0, c.CreditLimit)
         c.FirstName = "Anne"
         Assert.True(Corp.UpdateCustomer(Response, c, "1001"))
         Assert.Equal("Anne", Store.GetCustomer("C-1").FirstName)
