@@ -573,7 +573,7 @@ namespace StoreClasses
                     emp.PriceChangeLimit = (decimal)PermissionList.PriceChangeLimit;
                     db.Employees.Add(emp);
                     db.Entry(emp).State = System.Data.Entity.EntityState.Modified;
-                    db.Database.ExecuteSqlCommand("delete from employeepermissions where EmployeeID = {0}", EmployeeID);
+                    db.EmployeePermissions.RemoveRange(db.EmployeePermissions.Where(z => z.EmployeeID == EmployeeID));
                     db.EmployeePermissions.Add(new Models.EmployeePermission
                     {
                         EmployeeID = EmployeeID,

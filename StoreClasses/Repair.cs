@@ -196,9 +196,9 @@ namespace StoreClasses
                 // Null Items leaves stored parts untouched; an empty list deletes them all.
                 if (Items != null)
                 {
-                    // Parts are replaced wholesale: the delete runs at once, before the inserts,
-                    // so a failed SaveChanges leaves the repair with no parts.
-                    db.Database.ExecuteSqlCommand("delete from repair_items where repairid = @p0", RepairID);
+                    // Parts are replaced wholesale: the delete is saved with the inserts, so a
+                    // failed SaveChanges keeps the stored parts.
+                    db.Repair_Items.RemoveRange(db.Repair_Items.Where(z => z.RepairID == RepairID));
 
                     foreach (RepairItem item in Items)
                     {

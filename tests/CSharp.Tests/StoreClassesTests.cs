@@ -112,6 +112,12 @@ namespace CSharp.Tests
             Assert.Equal("Ann", back.FirstName);
             Assert.True(back.PermissionList.Reports);
             Assert.False(back.PermissionList.VoidPast);
+            back.PermissionList.VoidPast = true;
+            Assert.True(back.SaveOrUpdate());
+            Assert.True(new EmployeeWrapper("J5").PermissionList.VoidPast);
+            var failing = new EmployeeWrapper("J5") { PayrollID = new string('9', 51) };
+            Assert.False(failing.SaveOrUpdate());
+            Assert.True(new EmployeeWrapper("J5").PermissionList.Reports);
             Assert.True(back.SaveItemGridLayout(new List<string> { "ItemID", "ItemName" }));
             Assert.Equal(new[] { "ItemID", "ItemName" }, new EmployeeWrapper("J5").GetItemGrid());
             Assert.True(back.SaveDashboardLayout(new List<int> { 1, 5 }));
@@ -349,6 +355,10 @@ namespace CSharp.Tests
             var db = EntityUtility.getEntities();
             Assert.Equal("Screen", db.Repairs.Single(z => z.RepairID == r.RepairID).Description);
             Assert.Equal(15, db.Repair_Items.Single(z => z.RepairID == r.RepairID).Price);
+            // The same part entered twice cannot be stored, and the stored part stays.
+            r.Items.Add(new RepairItem { ItemID = "J17-P", ItemName = "Part", Price = 20, Quantity = 1 });
+            Assert.False(r.SaveOrUpdate());
+            Assert.Equal(15, EntityUtility.getEntities().Repair_Items.Single(z => z.RepairID == r.RepairID).Price);
             // A repair saved before any status is set.
             Assert.True(new StoreClasses.Repair { CustomerID = "101", DateInitiated = DateTime.Now, Description = "Not yet looked at" }.SaveOrUpdate());
         }
