@@ -21,7 +21,7 @@ namespace FenvoTia
 
         /// <summary>
         /// Result for the caller to read after DialogResult.OK. It is left unchanged for NoInput
-        /// and when a number fails to parse.
+        /// and when a number fails to parse. A date range gives its start and end, split by '|'.
         /// </summary>
         public string InputString;
 
@@ -210,7 +210,7 @@ namespace FenvoTia
                     break;
 
                 case ReportInputTypes.DateRange:
-                    InputString = this.dtpDate1.Value.ToString();
+                    InputString = this.dtpDate1.Value.ToString() + "|" + this.dtpDate2.Value.ToString();
                     this.DialogResult = System.Windows.Forms.DialogResult.OK;
                     break;
 

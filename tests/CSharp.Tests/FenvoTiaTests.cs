@@ -443,7 +443,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void ChosenCategoryIsTheInput()
+        public void ChosenCategoryOrDateRangeIsTheInput()
         {
             Add(new Category { Cat_ID = "J10C", Description = "Cat J10" });
             var f = Shown(new frmCustomReportInput(ReportInputTypes.Category, cmm, false));
@@ -451,6 +451,12 @@ namespace CSharp.Tests
             cbo.SelectedItem = cbo.Items.Cast<CategoryWrapper>().First(c => c.CategoryID == "J10C");
             Click(f, "btnOK");
             Assert.Equal("J10C", f.InputString);
+            f = Shown(new frmCustomReportInput(ReportInputTypes.DateRange, cmm, false));
+            DateTime start = new DateTime(2026, 3, 1), end = new DateTime(2026, 3, 31);
+            Find<DateTimePicker>(f, "dtpDate1").Value = start;
+            Find<DateTimePicker>(f, "dtpDate2").Value = end;
+            Click(f, "btnOK");
+            Assert.Equal(start + "|" + end, f.InputString);
         }
 
         [Fact]
