@@ -86,6 +86,8 @@ namespace Utilities
                 P.StartInfo.UseShellExecute = false;
                 P.Start();
                 P.WaitForExit();
+                // 3010: installed, and Windows asks for a restart.
+                if (P.ExitCode != 0 && P.ExitCode != 3010) return false;
             }
 
             catch
@@ -117,7 +119,7 @@ namespace Utilities
                 //
                 if (DBExists(ServerName, "esc_v20") == 0)
                 {
-                    CreateV20Database(ServerName);
+                    if (!CreateV20Database(ServerName)) return false;
                 }
 
                 //
@@ -125,7 +127,7 @@ namespace Utilities
                 //
                 if (DBExists(ServerName, "fenvotial") == 0)
                 {
-                    CreateFenvoTialDatabase(ServerName);
+                    if (!CreateFenvoTialDatabase(ServerName)) return false;
                 }
 
                 return true;

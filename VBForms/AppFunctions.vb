@@ -102,6 +102,8 @@ Public Class AppFunctions
             sqlinstall.StartInfo.UseShellExecute = False
             sqlinstall.Start()
             sqlinstall.WaitForExit()
+            ' 3010: installed, and Windows asks for a restart.
+            If sqlinstall.ExitCode <> 0 AndAlso sqlinstall.ExitCode <> 3010 Then Return False
         Catch ex As Exception
             Return False
         End Try
