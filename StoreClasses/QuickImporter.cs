@@ -348,9 +348,8 @@ namespace StoreClasses
                     retItem.NewCost = decimal.Parse(ds.Tables[0].Rows[0]["Cost"].ToString());
                     retItem.NewPrice = decimal.Parse(ds.Tables[0].Rows[0]["Price"].ToString());
                     retItem.RetailPrice = decimal.Parse(ds.Tables[0].Rows[0]["Price"].ToString());
-                    // An empty or invalid Preorder value throws here. The lookup returns null even
-                    // though any category or department rows inserted above remain.
-                    retItem.PreorderDate = DateTime.Parse(ds.Tables[0].Rows[0]["Preorder"].ToString());
+                    // An item that is no preorder has no Preorder date and gets no PreorderDate.
+                    retItem.PreorderDate = ds.Tables[0].Rows[0]["Preorder"] is DBNull ? (DateTime?)null : DateTime.Parse(ds.Tables[0].Rows[0]["Preorder"].ToString());
                     return retItem;
                 }
             }

@@ -448,7 +448,7 @@ namespace StoreClasses
             {
                 try
                 {
-                    IngramEntResults myResult = new IngramEntResults() { SKU = dr["SKU"].ToString(), Title=dr["Title"].ToString(), UPC=dr["UPC"].ToString(), Category= dr["Category"].ToString(), Cost= Decimal.Parse(dr["Cost"].ToString()), Department= dr["Department"].ToString(), PlatGenre=dr["PlatGenre"].ToString(), Preorder= DateTime.Parse(dr["Preorder"].ToString()), Price= Decimal.Parse(dr["Price"].ToString()), Publisher= dr["Publisher"].ToString(), Street=DateTime.Parse(dr["Street"].ToString()) };
+                    IngramEntResults myResult = new IngramEntResults() { SKU = dr["SKU"].ToString(), Title=dr["Title"].ToString(), UPC=dr["UPC"].ToString(), Category= dr["Category"].ToString(), Cost= Decimal.Parse(dr["Cost"].ToString()), Department= dr["Department"].ToString(), PlatGenre=dr["PlatGenre"].ToString(), Preorder= dr["Preorder"] is DBNull ? (DateTime?)null : DateTime.Parse(dr["Preorder"].ToString()), Price= Decimal.Parse(dr["Price"].ToString()), Publisher= dr["Publisher"].ToString(), Street=DateTime.Parse(dr["Street"].ToString()) };
                     res.Add(myResult);
                 }
                 catch 

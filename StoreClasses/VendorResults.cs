@@ -78,7 +78,10 @@ namespace StoreClasses
         public string Publisher { get; set; }
         public decimal Cost { get; set; }
         public decimal Price { get; set; }
-        public DateTime Preorder { get; set; }
+        /// <summary>
+        /// Null for an item that is no preorder.
+        /// </summary>
+        public DateTime? Preorder { get; set; }
         public DateTime Street { get; set; }
     }
 

@@ -73,7 +73,8 @@ namespace CSharp.Tests
                 "insert into Products (SKU, Label_Ab, Configuration, Artist, Title, Music_Cat_3, SellPrice, ListPrice, UPC) values ('A100', 'BLN', 'CD', 'Art Blakey', 'Moanin', 'JAZZ', 9.5, 15.98, '724349532421'); " +
                 "insert into Categories values ('JAZZ', 'Jazz'); insert into Configurations values ('CD', 'Compact Disc')");
             CreateCatalogue("IngEnt", "createIngEnttables.sql",
-                "insert into Products values ('XBX123', 'Halo', 'XBOX/SHOOTER', 'Bungie', 59.99, 45, '710425370612', '2026-11-20', '2026-12-01', 'XBX', 'GAMES')");
+                "insert into Products values ('XBX123', 'Halo', 'XBOX/SHOOTER', 'Bungie', 59.99, 45, '710425370612', '2026-11-20', '2026-12-01', 'XBX', 'GAMES'); " +
+                "insert into Products values ('XBX124', 'Halo 2', 'XBOX/SHOOTER', 'Bungie', 19.99, 9, '710425370629', null, '2004-11-09', 'XBX', 'GAMES')");
             CreateCatalogue("BRE", "createBRETables.sql",
                 "insert into Items values ('045496730000', 'B-1', 'Zelda', 'SNES', 'Super Nintendo', 20, 12, 10, 6, 8, 4)");
             Execute("delete from Categories where Cat_ID in ('JAZZ', 'XBX', 'SNES'); delete from Departments where Dept_ID in ('CD', 'GAMES'); " +
@@ -90,6 +91,8 @@ namespace CSharp.Tests
                 // department the store has.
                 item = QuickImporter.GetFromIngent("710425370612", new ItemWrapper(), DatabasesFixture.Server, true, true);
                 Assert.Equal("XBX123|Halo|XBOX/SHOOTER|Bungie|45.0000|59.9900|2026-11-20|XBX|GAMES", Fields(item, i => i.ItemID2, i => i.ItemName, i => i.ItemDesc1, i => i.Manufacturer, i => i.NewCost, i => i.NewPrice, i => i.PreorderDate?.ToString("yyyy-MM-dd"), i => i.CategoryID, i => i.DepartmentID));
+                // An item that is no preorder has no preorder date.
+                Assert.Equal("XBX124|", Fields(QuickImporter.GetFromIngent("710425370629", new ItemWrapper(), DatabasesFixture.Server, false, false), i => i.ItemID2, i => i.PreorderDate));
 
                 // BRE names the new category by the catalogue's category name.
                 item = QuickImporter.GetFromBRE("045496730000", new ItemWrapper { Autofill = true }, DatabasesFixture.Server, true);

@@ -304,10 +304,15 @@ namespace CSharp.Tests
                 Assert.Equal(4, first[1].NewStock);
                 f.StartRecord = 2;
                 Assert.Equal("J14-3", vdf.SearchBRE(ref f).Single().UPC);
+                // An Ingram item that is no preorder has no preorder date and is still found.
+                QuickImporterTests.CreateCatalogue("IngEnt", "createIngEnttables.sql",
+                    "insert into Products values ('XBX124', 'Halo 2', 'XBOX/SHOOTER', 'Bungie', 19.99, 9, '710425370629', null, '2004-11-09', 'XBX', 'GAMES')");
+                var ingram = new IngramFilter { Title = "halo", PageSize = 2 };
+                Assert.Null(vdf.SearchIngramENT(ref ingram).Single().Preorder);
             }
             finally
             {
-                QuickImporterTests.DropCatalogues("BRE");
+                QuickImporterTests.DropCatalogues("BRE", "IngEnt");
             }
         }
 
