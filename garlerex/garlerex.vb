@@ -403,7 +403,7 @@ Public Class garlerex
 
         For Each Total In (From x In MinuteTotals Order By x.CashierID)
             Answer &= Total.CashierID.ToString.PadRight(10) & "  "
-            Dim FName As CashierInfo = Cashiers.First(Function(n) n.CashierID = Total.CashierID)
+            Dim FName As CashierInfo = Cashiers.First(Function(n) n.CashierID.ToUpper = Total.CashierID.ToUpper)
             Answer &= (FName.FirstName & " " & FName.LastName).PadRight(20) & "  "
             Answer &= (Math.Truncate(Total.Minutes / 60) & " hrs, " & (Total.Minutes Mod 60).ToString & " mins").PadRight(17) & "(" & Math.Round(Total.Minutes / 60, 2).ToString & " hrs)" & vbCrLf
         Next
@@ -413,7 +413,7 @@ Public Class garlerex
         For Each sh In Shifts
             If CurrentCashier.ToUpper <> sh.CashierID.ToUpper Then
                 Answer &= vbCrLf & "Cashier " & sh.CashierID
-                Dim FName As CashierInfo = Cashiers.First(Function(n) n.CashierID = sh.CashierID)
+                Dim FName As CashierInfo = Cashiers.First(Function(n) n.CashierID.ToUpper = sh.CashierID.ToUpper)
                 If (FName.FirstName <> "" And FName.LastName <> "") Then
                     Answer &= " (" & FName.FirstName & " " & FName.LastName & ")"
                 End If

@@ -115,11 +115,16 @@ Public Class GarlerexTests
         Sql("insert into Schedule (Cashier_ID, StartDateTime, EndDateTime, Type, NumMinutes) values ('HW1', '2026-05-04 08:00:00', '2026-05-04 16:00:00', 'C', 480)")
         Sql("insert into Schedule (Cashier_ID, StartDateTime, EndDateTime, Type, NumMinutes) values ('HW1', '2026-05-05 20:00:00', '2026-05-05 23:00:00', 'C', 180)")
         Sql("insert into Schedule (Cashier_ID, StartDateTime, EndDateTime, Type, NumMinutes) values ('HW1', '2026-05-05 11:00:00', '2026-05-05 12:00:00', 'L', 60)")
+        ' A schedule row may spell the cashier ID in another case than the employee table.
+        Sql("insert into Employee (Cashier_ID, FirstName, LastName) values ('HW2', 'Ann', 'Lee')")
+        Sql("insert into Schedule (Cashier_ID, StartDateTime, EndDateTime, Type, NumMinutes) values ('hw2', '2026-05-05 08:00:00', '2026-05-05 09:00:00', 'C', 60)")
 
         Dim Report As String = g.HoursWagesReport(#5/4/2026 8:00:00 AM#, #5/5/2026 9:00:00 PM#, Server, "esc_v20")
         Assert.Contains("HW1         Sam Ray               9 hrs, 0 mins    (9 hrs)", Report)
         Assert.Contains("05/04/26 08:00:00 - 05/04/26 16:00:00  8 hrs, 0 mins   (8 hrs)" & vbCrLf, Report)
         Assert.Contains("05/05/26 20:00:00 - 05/05/26 21:00:00  1 hrs, 0 mins   (1 hrs)*", Report)
+        Assert.Contains("hw2         Ann Lee               1 hrs, 0 mins    (1 hrs)", Report)
+        Assert.Contains("Cashier hw2 (Ann Lee) Shift List:", Report)
     End Sub
 
     <Fact>
